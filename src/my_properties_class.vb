@@ -1,0 +1,285 @@
+Option Strict Off
+Option Explicit On
+Imports Janus.Windows
+Imports Janus.Windows.GridEX.EditControls
+Imports Janus.Windows.GridEX
+Imports System.Windows.Forms
+Imports System.Windows.Forms.Control
+Imports System.Windows.Forms.MessageBoxButtons
+Imports System.Drawing
+Imports System.Drawing.SystemIcons
+Imports System.Globalization.CultureInfo
+Imports DataDynamics.ActiveReports
+Imports ddActiveReports = DataDynamics.ActiveReports
+Imports Microsoft.VisualBasic.ControlChars
+
+
+<ComponentModel.DefaultPropertyAttribute("Title")> _
+Public Class my_properties
+
+    Private _Text As String
+    Private _Width As Integer
+    Private _Height As Integer
+    Private _Font As Font
+    Private _ForeColor As Color
+    Private _BackColor As Color
+    Private _SummaryRunning As ddActiveReports.SummaryRunning
+    Private _SummaryType As ddActiveReports.SummaryType
+    Private _CheckAlignment As ContentAlignment
+    Private _Image As Image
+    Private _SizeMode As DataDynamics.ActiveReports.SizeModes
+    Private _PictureAlignment As ddActiveReports.PictureAlignment
+    Private _LineStyle As ddActiveReports.LineStyle
+    Private _LineColor As Color
+    Private _LineWeight As Single
+
+
+    <ComponentModel.ReadOnlyAttribute(False), _
+    ComponentModel.DesignOnlyAttribute(False), _
+    ComponentModel.BrowsableAttribute(True), _
+    ComponentModel.DescriptionAttribute("Linie Stil"), _
+    ComponentModel.CategoryAttribute("Grafik"), _
+    ComponentModel.DefaultValueAttribute(""), _
+    ComponentModel.BindableAttribute(False)> _
+    Public Property LineStyle() As ddActiveReports.LineStyle
+        Get
+            Return _LineStyle
+        End Get
+        Set(ByVal Value As ddActiveReports.LineStyle)
+            _LineStyle = Value
+        End Set
+    End Property
+
+    <ComponentModel.ReadOnlyAttribute(False), _
+    ComponentModel.DesignOnlyAttribute(False), _
+    ComponentModel.BrowsableAttribute(True), _
+    ComponentModel.DescriptionAttribute("Linie Art"), _
+    ComponentModel.CategoryAttribute("Grafik"), _
+    ComponentModel.DefaultValueAttribute(""), _
+    ComponentModel.BindableAttribute(False)> _
+    Public Property LineWeight() As Long
+        Get
+            Return _LineWeight
+        End Get
+        Set(ByVal Value As Long)
+            _LineWeight = Value
+        End Set
+    End Property
+
+    <ComponentModel.ReadOnlyAttribute(False), _
+    ComponentModel.DesignOnlyAttribute(False), _
+    ComponentModel.BrowsableAttribute(True), _
+    ComponentModel.DescriptionAttribute("Linie Farbe"), _
+    ComponentModel.CategoryAttribute("Grafik"), _
+    ComponentModel.DefaultValueAttribute(""), _
+    ComponentModel.BindableAttribute(False)> _
+    Public Property LineColor() As Color
+        Get
+            Return _LineColor
+        End Get
+        Set(ByVal Value As Color)
+            _LineColor = Value
+        End Set
+    End Property
+
+    '##################################################### text
+    <ComponentModel.ReadOnlyAttribute(False), _
+    ComponentModel.DesignOnlyAttribute(False), _
+    ComponentModel.BrowsableAttribute(True), _
+    ComponentModel.DescriptionAttribute("Text Inhalt"), _
+    ComponentModel.CategoryAttribute("Allgemein"), _
+    ComponentModel.DefaultValueAttribute(""), _
+    ComponentModel.BindableAttribute(False)> _
+    Public Property Text() As String
+        Get
+            Return _Text
+        End Get
+        Set(ByVal Value As String)
+            _Text = Value
+        End Set
+    End Property
+
+    '##################################################### seitenzahl
+    <ComponentModel.ReadOnlyAttribute(False), _
+    ComponentModel.DesignOnlyAttribute(False), _
+    ComponentModel.BrowsableAttribute(False), _
+    ComponentModel.DescriptionAttribute("Seitenzahl"), _
+    ComponentModel.CategoryAttribute("Allgemein"), _
+    ComponentModel.DefaultValueAttribute(""), _
+    ComponentModel.BindableAttribute(False)> _
+    Public Property SummaryRunning() As ddActiveReports.SummaryRunning
+        Get
+            Return _SummaryRunning
+        End Get
+        Set(ByVal Value As ddActiveReports.SummaryRunning)
+            _SummaryRunning = Value
+        End Set
+    End Property
+
+    '##################################################### seitenzahl stil
+    <ComponentModel.ReadOnlyAttribute(False), _
+    ComponentModel.DesignOnlyAttribute(False), _
+    ComponentModel.BrowsableAttribute(False), _
+    ComponentModel.DescriptionAttribute("Seitenzahl stil"), _
+    ComponentModel.CategoryAttribute("Allgemein"), _
+    ComponentModel.DefaultValueAttribute(""), _
+    ComponentModel.BindableAttribute(False)> _
+    Public Property SummaryType() As ddActiveReports.SummaryType
+        Get
+            Return _SummaryType
+        End Get
+        Set(ByVal Value As ddActiveReports.SummaryType)
+            _SummaryType = Value
+        End Set
+    End Property
+
+    '##################################################### Height
+    <ComponentModel.ReadOnlyAttribute(False), _
+    ComponentModel.DesignOnlyAttribute(False), _
+    ComponentModel.BrowsableAttribute(True), _
+    ComponentModel.DescriptionAttribute("Objekt Height"), _
+    ComponentModel.CategoryAttribute("Allgemein"), _
+    ComponentModel.DefaultValueAttribute("True"), _
+    ComponentModel.BindableAttribute(False)> _
+    Public Property Height() As Integer
+        Get
+            Return _Height
+        End Get
+        Set(ByVal Value As Integer)
+            _Height = Value
+        End Set
+    End Property
+
+    '##################################################### Width
+    <ComponentModel.ReadOnlyAttribute(False), _
+    ComponentModel.DesignOnlyAttribute(False), _
+    ComponentModel.BrowsableAttribute(True), _
+    ComponentModel.DescriptionAttribute("Objekt Width"), _
+    ComponentModel.CategoryAttribute("Allgemein"), _
+    ComponentModel.DefaultValueAttribute("0"), _
+    ComponentModel.BindableAttribute(False)> _
+    Public Property Width() As Short
+        Get
+            Return _Width
+        End Get
+        Set(ByVal Value As Short)
+            _Width = Value
+        End Set
+    End Property
+
+    '##################################################### Font
+    <ComponentModel.BrowsableAttribute(False), _
+    ComponentModel.DescriptionAttribute("Text Font"), _
+    ComponentModel.CategoryAttribute("Allgemein"), _
+    ComponentModel.DefaultValueAttribute("")> _
+    Public Property Font() As Font
+        Get
+            Return _Font
+        End Get
+        Set(ByVal Value As Font)
+            _Font = Value
+        End Set
+    End Property
+
+    '##################################################### ForeColor
+    <ComponentModel.DescriptionAttribute("Text farbe"), _
+    ComponentModel.CategoryAttribute("Allgemein"), _
+    ComponentModel.DefaultValueAttribute("")> _
+    Public Property ForeColor() As Color
+        Get
+            Return _ForeColor
+        End Get
+        Set(ByVal Value As Color)
+            _ForeColor = Value
+        End Set
+    End Property
+
+    '##################################################### BackColor
+    <ComponentModel.DescriptionAttribute("Objekte farbe"), _
+    ComponentModel.CategoryAttribute("Allgemein"), _
+    ComponentModel.DefaultValueAttribute("")> _
+    Public Property BackColor() As Color
+        Get
+            Return _BackColor
+        End Get
+        Set(ByVal Value As Color)
+            _BackColor = Value
+        End Set
+    End Property
+
+    '##################################################### CheckAlign
+    <ComponentModel.DescriptionAttribute("Checkbox Alignment"), _
+    ComponentModel.CategoryAttribute("Allgemein"), _
+    ComponentModel.DefaultValueAttribute("")> _
+    Public Property CheckAlignment() As ContentAlignment
+        Get
+            Return _CheckAlignment
+        End Get
+        Set(ByVal Value As ContentAlignment)
+            _CheckAlignment = Value
+        End Set
+    End Property
+
+    '##################################################### Image
+    <ComponentModel.DescriptionAttribute("Bild Pfad"), _
+    ComponentModel.CategoryAttribute("Bild"), _
+    ComponentModel.DefaultValueAttribute("")> _
+    Public Property Image() As Image
+        Get
+            Return _Image
+        End Get
+        Set(ByVal Value As Image)
+            _Image = Value
+        End Set
+    End Property
+
+    '##################################################### PicAlign
+    <ComponentModel.DescriptionAttribute("Bild alignment"), _
+    ComponentModel.CategoryAttribute("Bild"), _
+    ComponentModel.DefaultValueAttribute("")> _
+    Public Property PictureAlignment() As ddActiveReports.PictureAlignment
+        Get
+            Return _PictureAlignment
+        End Get
+        Set(ByVal Value As ddActiveReports.PictureAlignment)
+            _PictureAlignment = Value
+        End Set
+    End Property
+
+    '##################################################### SizeMode
+    <ComponentModel.DescriptionAttribute("Bild Zoom"), _
+    ComponentModel.CategoryAttribute("Bild"), _
+    ComponentModel.DefaultValueAttribute("")> _
+    Public Property SizeMode() As ddActiveReports.SizeModes
+        Get
+            Return _SizeMode
+        End Get
+        Set(ByVal Value As ddActiveReports.SizeModes)
+            _SizeMode = Value
+        End Set
+    End Property
+
+
+End Class
+
+Public Class MyMultiColumnCombo
+    Inherits Janus.Windows.GridEX.EditControls.MultiColumnCombo
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Protected Overrides Sub OnClick(ByVal e As System.EventArgs)
+        MyBase.OnClick(e)
+        If Me.ComboStyle = Janus.Windows.GridEX.ComboStyle.DropDown AndAlso _
+            Me.DroppedDown = False Then Me.DroppedDown = True
+    End Sub
+
+    Private Sub MyMultiColumnCombo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
+        Dim dummy = sender
+    End Sub
+
+    Private Sub MyMultiColumnCombo_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ValueChanged
+        Dim dummy = sender
+    End Sub
+End Class

@@ -1,0 +1,66 @@
+Partial Public Class testxml
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TreeView1 As System.Windows.Forms.TreeView
+    Friend WithEvents SFD As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents OFD As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents node_text As System.Windows.Forms.TextBox
+    Friend WithEvents MainMenu As System.Windows.Forms.MainMenu
+    Friend WithEvents menu_help As System.Windows.Forms.MenuItem
+    Friend WithEvents TXBMenu As System.Windows.Forms.MenuItem
+    Friend WithEvents TXBLoad As System.Windows.Forms.MenuItem
+    Friend WithEvents TXBSave As System.Windows.Forms.MenuItem
+    Friend WithEvents TXBSaveAs As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents Tool_collapse As System.Windows.Forms.MenuItem
+    Friend WithEvents Tool_Expand As System.Windows.Forms.MenuItem
+    Friend WithEvents Tool1 As search_tool
+    Friend WithEvents mnu_spell_check_single_text As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_new_item As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_cut As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_copy As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_paste As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem14 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem13 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem17 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem18 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_status_bearbeitung As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_status_freigegeben As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem22 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_bold_normal As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_new_tree As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_undo As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_redo As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_edit As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_expand_status As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_exp_bearbeitung As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_exp_frei As System.Windows.Forms.MenuItem
+    Friend WithEvents Cmenu As System.Windows.Forms.ContextMenu
+    Friend WithEvents cm_cut As System.Windows.Forms.MenuItem
+    Friend WithEvents cm_copy As System.Windows.Forms.MenuItem
+    Friend WithEvents cm_paste As System.Windows.Forms.MenuItem
+    Friend WithEvents cm_reset As System.Windows.Forms.MenuItem
+    Friend WithEvents ImageList As System.Windows.Forms.ImageList
+    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_status_options_subnodes As System.Windows.Forms.MenuItem
+    Friend WithEvents DotNetMenuProvider1 As DotNetWidgets.DotNetMenuProvider
+    Friend WithEvents mnu_export As System.Windows.Forms.MenuItem
+    Friend WithEvents tool2 As search_tool
+    Friend WithEvents mnu_import As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_properties As System.Windows.Forms.MenuItem
+    Friend WithEvents tb1 As DotNetWidgets.DotNetToolbar
+    Friend WithEvents tb1_btn_new As DotNetWidgets.DotNetToolbarButtonItem
+    Friend WithEvents tb1_btn_open As DotNetWidgets.DotNetToolbarButtonItem
+    Friend WithEvents tb1_btn_save As DotNetWidgets.DotNetToolbarButtonItem
+    Friend WithEvents tb1_btn_undo As DotNetWidgets.DotNetToolbarButtonItem
+    Friend WithEvents tb1_btn_redo As DotNetWidgets.DotNetToolbarButtonItem
+    Friend WithEvents tb1_btn_cut As DotNetWidgets.DotNetToolbarButtonItem
+    Friend WithEvents tb1_btn_paste As DotNetWidgets.DotNetToolbarButtonItem
+    Friend WithEvents tb1_btn_copy As DotNetWidgets.DotNetToolbarButtonItem
+    Friend WithEvents tb1_btn_add As DotNetWidgets.DotNetToolbarButtonItem
+    Friend WithEvents tb1_btn_delete As DotNetWidgets.DotNetToolbarButtonItem
+
+End Class
