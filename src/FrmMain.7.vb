@@ -54,7 +54,7 @@ Partial Public Class FrmMain
             Case stat.mitarbeiter
                 ' Deleting employees needs the BV right. The other record types need no right
                 ' here.
-                If Not BV Then
+                If Not BEN.BV Then
                     MessageBox.Show("Sie verfügen nicht über die notwendigen Rechte, um Benutzer zu löschen.", "Benutzer löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
@@ -86,7 +86,7 @@ Partial Public Class FrmMain
         End If
 
         If MsgBox(msg2, MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
-        Dim id_str As New Text.StringBuilder
+        Dim id_str As New System.Text.StringBuilder
 
         ' Administrator rows in a multi-selection are skipped without a message. user_count is
         ' lowered so the final summary fits the rows that remain.
@@ -284,7 +284,7 @@ Partial Public Class FrmMain
                 Exit Sub
             End If
             If bs = 3 Then
-                If Not BF Then
+                If Not BEN.BF Then
                     MsgBox("Sie verfügen nicht über die Berechtigung Berichte freizugeben.", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
                     Exit Sub
                 End If
@@ -357,7 +357,7 @@ Partial Public Class FrmMain
     ''' </summary>
     Function do_change_status(ByVal bs As Integer) As Integer
         Dim table As String
-        Dim statement As New Text.StringBuilder
+        Dim statement As New System.Text.StringBuilder
         Try
 
             table = "T_CROSS"

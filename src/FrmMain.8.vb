@@ -337,7 +337,7 @@ Partial Public Class FrmMain
     End Sub
 
 
-    Public Sub save_printer_settings(ByVal printer As Printing.PrinterSettings)
+    Public Sub save_printer_settings(ByVal printer As System.Drawing.Printing.PrinterSettings)
         Dim strSQl As String
         Try
             ' t_config keeps a single printer row. It is emptied first so that the insert below
@@ -355,7 +355,7 @@ Partial Public Class FrmMain
         End Try
     End Sub
 
-    Public Function load_printer_settings(ByRef printer As Printing.PrinterSettings)
+    Public Function load_printer_settings(ByRef printer As System.Drawing.Printing.PrinterSettings)
         Dim strSQL As String
         Dim printer_name As String
         Try
@@ -623,7 +623,7 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub mnu_formular_organisieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_formular_organisieren.Click
-        Dim frm_organisieren As New frm_organisieren
+        Dim frm_organisieren As New frm_groups
         frm_organisieren.ShowDialog()
         ' Rebuilt after organising, since templates may have moved between folders.
         init_treeview()

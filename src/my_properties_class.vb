@@ -14,7 +14,7 @@ Imports ddActiveReports = DataDynamics.ActiveReports
 Imports Microsoft.VisualBasic.ControlChars
 
 
-<ComponentModel.DefaultPropertyAttribute("Title")> _
+<System.ComponentModel.DefaultPropertyAttribute("Title")> _
 Public Class my_properties
 
     Private _Text As String
@@ -34,13 +34,13 @@ Public Class my_properties
     Private _LineWeight As Single
 
 
-    <ComponentModel.ReadOnlyAttribute(False), _
-    ComponentModel.DesignOnlyAttribute(False), _
-    ComponentModel.BrowsableAttribute(True), _
-    ComponentModel.DescriptionAttribute("Linie Stil"), _
-    ComponentModel.CategoryAttribute("Grafik"), _
-    ComponentModel.DefaultValueAttribute(""), _
-    ComponentModel.BindableAttribute(False)> _
+    <System.ComponentModel.ReadOnlyAttribute(False), _
+    System.ComponentModel.DesignOnlyAttribute(False), _
+    System.ComponentModel.BrowsableAttribute(True), _
+    System.ComponentModel.DescriptionAttribute("Linie Stil"), _
+    System.ComponentModel.CategoryAttribute("Grafik"), _
+    System.ComponentModel.DefaultValueAttribute(""), _
+    System.ComponentModel.BindableAttribute(False)> _
     Public Property LineStyle() As ddActiveReports.LineStyle
         Get
             Return _LineStyle
@@ -50,13 +50,13 @@ Public Class my_properties
         End Set
     End Property
 
-    <ComponentModel.ReadOnlyAttribute(False), _
-    ComponentModel.DesignOnlyAttribute(False), _
-    ComponentModel.BrowsableAttribute(True), _
-    ComponentModel.DescriptionAttribute("Linie Art"), _
-    ComponentModel.CategoryAttribute("Grafik"), _
-    ComponentModel.DefaultValueAttribute(""), _
-    ComponentModel.BindableAttribute(False)> _
+    <System.ComponentModel.ReadOnlyAttribute(False), _
+    System.ComponentModel.DesignOnlyAttribute(False), _
+    System.ComponentModel.BrowsableAttribute(True), _
+    System.ComponentModel.DescriptionAttribute("Linie Art"), _
+    System.ComponentModel.CategoryAttribute("Grafik"), _
+    System.ComponentModel.DefaultValueAttribute(""), _
+    System.ComponentModel.BindableAttribute(False)> _
     Public Property LineWeight() As Long
         Get
             Return _LineWeight
@@ -66,13 +66,13 @@ Public Class my_properties
         End Set
     End Property
 
-    <ComponentModel.ReadOnlyAttribute(False), _
-    ComponentModel.DesignOnlyAttribute(False), _
-    ComponentModel.BrowsableAttribute(True), _
-    ComponentModel.DescriptionAttribute("Linie Farbe"), _
-    ComponentModel.CategoryAttribute("Grafik"), _
-    ComponentModel.DefaultValueAttribute(""), _
-    ComponentModel.BindableAttribute(False)> _
+    <System.ComponentModel.ReadOnlyAttribute(False), _
+    System.ComponentModel.DesignOnlyAttribute(False), _
+    System.ComponentModel.BrowsableAttribute(True), _
+    System.ComponentModel.DescriptionAttribute("Linie Farbe"), _
+    System.ComponentModel.CategoryAttribute("Grafik"), _
+    System.ComponentModel.DefaultValueAttribute(""), _
+    System.ComponentModel.BindableAttribute(False)> _
     Public Property LineColor() As Color
         Get
             Return _LineColor
@@ -83,13 +83,13 @@ Public Class my_properties
     End Property
 
     '##################################################### text
-    <ComponentModel.ReadOnlyAttribute(False), _
-    ComponentModel.DesignOnlyAttribute(False), _
-    ComponentModel.BrowsableAttribute(True), _
-    ComponentModel.DescriptionAttribute("Text Inhalt"), _
-    ComponentModel.CategoryAttribute("Allgemein"), _
-    ComponentModel.DefaultValueAttribute(""), _
-    ComponentModel.BindableAttribute(False)> _
+    <System.ComponentModel.ReadOnlyAttribute(False), _
+    System.ComponentModel.DesignOnlyAttribute(False), _
+    System.ComponentModel.BrowsableAttribute(True), _
+    System.ComponentModel.DescriptionAttribute("Text Inhalt"), _
+    System.ComponentModel.CategoryAttribute("Allgemein"), _
+    System.ComponentModel.DefaultValueAttribute(""), _
+    System.ComponentModel.BindableAttribute(False)> _
     Public Property Text() As String
         Get
             Return _Text
@@ -100,13 +100,13 @@ Public Class my_properties
     End Property
 
     '##################################################### seitenzahl
-    <ComponentModel.ReadOnlyAttribute(False), _
-    ComponentModel.DesignOnlyAttribute(False), _
-    ComponentModel.BrowsableAttribute(False), _
-    ComponentModel.DescriptionAttribute("Seitenzahl"), _
-    ComponentModel.CategoryAttribute("Allgemein"), _
-    ComponentModel.DefaultValueAttribute(""), _
-    ComponentModel.BindableAttribute(False)> _
+    <System.ComponentModel.ReadOnlyAttribute(False), _
+    System.ComponentModel.DesignOnlyAttribute(False), _
+    System.ComponentModel.BrowsableAttribute(False), _
+    System.ComponentModel.DescriptionAttribute("Seitenzahl"), _
+    System.ComponentModel.CategoryAttribute("Allgemein"), _
+    System.ComponentModel.DefaultValueAttribute(""), _
+    System.ComponentModel.BindableAttribute(False)> _
     Public Property SummaryRunning() As ddActiveReports.SummaryRunning
         Get
             Return _SummaryRunning
@@ -117,13 +117,13 @@ Public Class my_properties
     End Property
 
     '##################################################### seitenzahl stil
-    <ComponentModel.ReadOnlyAttribute(False), _
-    ComponentModel.DesignOnlyAttribute(False), _
-    ComponentModel.BrowsableAttribute(False), _
-    ComponentModel.DescriptionAttribute("Seitenzahl stil"), _
-    ComponentModel.CategoryAttribute("Allgemein"), _
-    ComponentModel.DefaultValueAttribute(""), _
-    ComponentModel.BindableAttribute(False)> _
+    <System.ComponentModel.ReadOnlyAttribute(False), _
+    System.ComponentModel.DesignOnlyAttribute(False), _
+    System.ComponentModel.BrowsableAttribute(False), _
+    System.ComponentModel.DescriptionAttribute("Seitenzahl stil"), _
+    System.ComponentModel.CategoryAttribute("Allgemein"), _
+    System.ComponentModel.DefaultValueAttribute(""), _
+    System.ComponentModel.BindableAttribute(False)> _
     Public Property SummaryType() As ddActiveReports.SummaryType
         Get
             Return _SummaryType
@@ -134,13 +134,13 @@ Public Class my_properties
     End Property
 
     '##################################################### Height
-    <ComponentModel.ReadOnlyAttribute(False), _
-    ComponentModel.DesignOnlyAttribute(False), _
-    ComponentModel.BrowsableAttribute(True), _
-    ComponentModel.DescriptionAttribute("Objekt Height"), _
-    ComponentModel.CategoryAttribute("Allgemein"), _
-    ComponentModel.DefaultValueAttribute("True"), _
-    ComponentModel.BindableAttribute(False)> _
+    <System.ComponentModel.ReadOnlyAttribute(False), _
+    System.ComponentModel.DesignOnlyAttribute(False), _
+    System.ComponentModel.BrowsableAttribute(True), _
+    System.ComponentModel.DescriptionAttribute("Objekt Height"), _
+    System.ComponentModel.CategoryAttribute("Allgemein"), _
+    System.ComponentModel.DefaultValueAttribute("True"), _
+    System.ComponentModel.BindableAttribute(False)> _
     Public Property Height() As Integer
         Get
             Return _Height
@@ -151,13 +151,13 @@ Public Class my_properties
     End Property
 
     '##################################################### Width
-    <ComponentModel.ReadOnlyAttribute(False), _
-    ComponentModel.DesignOnlyAttribute(False), _
-    ComponentModel.BrowsableAttribute(True), _
-    ComponentModel.DescriptionAttribute("Objekt Width"), _
-    ComponentModel.CategoryAttribute("Allgemein"), _
-    ComponentModel.DefaultValueAttribute("0"), _
-    ComponentModel.BindableAttribute(False)> _
+    <System.ComponentModel.ReadOnlyAttribute(False), _
+    System.ComponentModel.DesignOnlyAttribute(False), _
+    System.ComponentModel.BrowsableAttribute(True), _
+    System.ComponentModel.DescriptionAttribute("Objekt Width"), _
+    System.ComponentModel.CategoryAttribute("Allgemein"), _
+    System.ComponentModel.DefaultValueAttribute("0"), _
+    System.ComponentModel.BindableAttribute(False)> _
     Public Property Width() As Short
         Get
             Return _Width
@@ -168,10 +168,10 @@ Public Class my_properties
     End Property
 
     '##################################################### Font
-    <ComponentModel.BrowsableAttribute(False), _
-    ComponentModel.DescriptionAttribute("Text Font"), _
-    ComponentModel.CategoryAttribute("Allgemein"), _
-    ComponentModel.DefaultValueAttribute("")> _
+    <System.ComponentModel.BrowsableAttribute(False), _
+    System.ComponentModel.DescriptionAttribute("Text Font"), _
+    System.ComponentModel.CategoryAttribute("Allgemein"), _
+    System.ComponentModel.DefaultValueAttribute("")> _
     Public Property Font() As Font
         Get
             Return _Font
@@ -182,9 +182,9 @@ Public Class my_properties
     End Property
 
     '##################################################### ForeColor
-    <ComponentModel.DescriptionAttribute("Text farbe"), _
-    ComponentModel.CategoryAttribute("Allgemein"), _
-    ComponentModel.DefaultValueAttribute("")> _
+    <System.ComponentModel.DescriptionAttribute("Text farbe"), _
+    System.ComponentModel.CategoryAttribute("Allgemein"), _
+    System.ComponentModel.DefaultValueAttribute("")> _
     Public Property ForeColor() As Color
         Get
             Return _ForeColor
@@ -195,9 +195,9 @@ Public Class my_properties
     End Property
 
     '##################################################### BackColor
-    <ComponentModel.DescriptionAttribute("Objekte farbe"), _
-    ComponentModel.CategoryAttribute("Allgemein"), _
-    ComponentModel.DefaultValueAttribute("")> _
+    <System.ComponentModel.DescriptionAttribute("Objekte farbe"), _
+    System.ComponentModel.CategoryAttribute("Allgemein"), _
+    System.ComponentModel.DefaultValueAttribute("")> _
     Public Property BackColor() As Color
         Get
             Return _BackColor
@@ -208,9 +208,9 @@ Public Class my_properties
     End Property
 
     '##################################################### CheckAlign
-    <ComponentModel.DescriptionAttribute("Checkbox Alignment"), _
-    ComponentModel.CategoryAttribute("Allgemein"), _
-    ComponentModel.DefaultValueAttribute("")> _
+    <System.ComponentModel.DescriptionAttribute("Checkbox Alignment"), _
+    System.ComponentModel.CategoryAttribute("Allgemein"), _
+    System.ComponentModel.DefaultValueAttribute("")> _
     Public Property CheckAlignment() As ContentAlignment
         Get
             Return _CheckAlignment
@@ -221,9 +221,9 @@ Public Class my_properties
     End Property
 
     '##################################################### Image
-    <ComponentModel.DescriptionAttribute("Bild Pfad"), _
-    ComponentModel.CategoryAttribute("Bild"), _
-    ComponentModel.DefaultValueAttribute("")> _
+    <System.ComponentModel.DescriptionAttribute("Bild Pfad"), _
+    System.ComponentModel.CategoryAttribute("Bild"), _
+    System.ComponentModel.DefaultValueAttribute("")> _
     Public Property Image() As Image
         Get
             Return _Image
@@ -234,9 +234,9 @@ Public Class my_properties
     End Property
 
     '##################################################### PicAlign
-    <ComponentModel.DescriptionAttribute("Bild alignment"), _
-    ComponentModel.CategoryAttribute("Bild"), _
-    ComponentModel.DefaultValueAttribute("")> _
+    <System.ComponentModel.DescriptionAttribute("Bild alignment"), _
+    System.ComponentModel.CategoryAttribute("Bild"), _
+    System.ComponentModel.DefaultValueAttribute("")> _
     Public Property PictureAlignment() As ddActiveReports.PictureAlignment
         Get
             Return _PictureAlignment
@@ -247,9 +247,9 @@ Public Class my_properties
     End Property
 
     '##################################################### SizeMode
-    <ComponentModel.DescriptionAttribute("Bild Zoom"), _
-    ComponentModel.CategoryAttribute("Bild"), _
-    ComponentModel.DefaultValueAttribute("")> _
+    <System.ComponentModel.DescriptionAttribute("Bild Zoom"), _
+    System.ComponentModel.CategoryAttribute("Bild"), _
+    System.ComponentModel.DefaultValueAttribute("")> _
     Public Property SizeMode() As ddActiveReports.SizeModes
         Get
             Return _SizeMode
