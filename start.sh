@@ -4,8 +4,9 @@
 set -eo pipefail
 cd "$(dirname "$0")"
 app="/Starke Berichte 4"
-mkdir -p "$app/DB" "$app/config"
+mkdir -p "$app/DB" "$app/config" "$app/TempXML"
 rm -f "$app/DB/DATABASE.SBD"
 sqlite3 "$app/DB/DATABASE.SBD" < src/DB/schema.sql
 dotnet build src/EndUserDesigner.vbproj -nologo -v q
+export COMPUTERNAME="${COMPUTERNAME:-$(hostname)}"
 MONO_IOMAP=all exec mono src/bin/Debug/net48/EndUserDesigner.exe "$@"

@@ -935,7 +935,7 @@ Partial Class B_Editor_2
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_text, Me.mnu_field, Me.mnu_optionen, Me.mnu_preview, Me.MenuItem3, Me.MenuItem4})
+        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_text, Me.mnu_field, Me.mnu_optionen, Me.mnu_preview, Me.MenuItem3, Me.MenuItem4, Me.MenuItem1})
         '
         'mnu_preview
         '
@@ -970,7 +970,7 @@ Partial Class B_Editor_2
         'MenuItem1
         '
         Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem1, True)
-        Me.MenuItem1.Index = -1
+        Me.MenuItem1.Index = 0
         Me.MenuItem1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_save, Me.mnu_save_as, Me.MenuItem2, Me.mnu_close})
         Me.MenuItem1.Text = "Datei"
         '
@@ -1046,6 +1046,7 @@ Partial Class B_Editor_2
         Me.Controls.Add(Me.pan_bottom)
         Me.HelpButton = True
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Menu = Me.MainMenu1
         Me.KeyPreview = True
         Me.MinimizeBox = False
         Me.Name = "B_Editor_2"

@@ -457,6 +457,7 @@ Partial Public Class B_Editor_2
 
         If initialized = False Then
             WSC.benutzer_id = BEN.ID
+            select_fachbereit()
             init()
             ' Loading stored values must not count as a user edit, so the dirty flag is reset
             ' after init.

@@ -268,6 +268,7 @@ Partial Public Class B_Editor_2
         pan_left_middle.Controls.Add(usercontrol)
         AddHandler usercontrol.splitter_moved, AddressOf handle_splitter
         AddHandler usercontrol.data_changed, AddressOf handle_data_changed
+        AddHandler usercontrol.CheckBox1.CheckedChanged, Sub() handle_checkbox_changed(usercontrol.CheckBox1.Checked)
     End Sub
 
     Public Sub show_usercontrol(ByVal name As String)

@@ -85,6 +85,7 @@ Partial Public Class B_Editor_2
 
             If NEU = True Then
                 db_functions.AddNew_Generic_Record("T_CROSS", as_changes, False)
+                update_bericht_counter()
                 WSS.WSC.created = True
                 ' CR_ID is read back as the highest T_CROSS ID for this author, right after the
                 ' insert.

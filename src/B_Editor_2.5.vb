@@ -371,7 +371,7 @@ Partial Public Class B_Editor_2
                 ' The filter picks up both the .ber and the .bercfg file next to the archive, and
                 ' False keeps subfolders out. Both files are deleted afterwards, so only the
                 ' archive remains.
-                zipper.CreateZip(Path.GetFileName(zip_name), Path.GetDirectoryName(zip_name), False, Path.GetFileNameWithoutExtension(exportFile) & ".ber*")
+                zipper.CreateZip(zip_name, Path.GetDirectoryName(zip_name), False, Path.GetFileNameWithoutExtension(exportFile) & ".ber*")
                 If File.Exists(exportFile) Then
                     File.Delete(exportFile)
                 End If

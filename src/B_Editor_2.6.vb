@@ -416,6 +416,7 @@ Public Class clsSpellMe
     Public Sub InitializeMe()
         ' Requires Reference to Microsoft Word 9.0 Object Library
         ' This procedure configures the Word Application.
+        If Not moApp Is Nothing Then Exit Sub
         Try
             ' Attaches to a running Word instance. If none is running, GetObject throws and a
             ' new instance is created, and only then is mbKillMe set.

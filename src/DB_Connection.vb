@@ -107,7 +107,7 @@ Public Class DB_Connection
             Quit = False
             Dim OpenFileDialog As New OpenFileDialog
             OpenFileDialog.Title = "Datenbank auswählen"
-            OpenFileDialog.Filter = "Access Datenbanken (*.mdb)|*.mdb"
+            OpenFileDialog.Filter = "Access Datenbanken (*.mdb)|*.mdb;*.MDB"
             OpenFileDialog.FileName = AccessDB
             OpenFileDialog.RestoreDirectory = True
             Dim R As DialogResult = OpenFileDialog.ShowDialog()

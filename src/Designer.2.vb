@@ -297,15 +297,15 @@ Partial Public Class Designer
 
     End Function
 
-    Private Sub mnuPageSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPageSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPageSetup.Click
         Designer1.ExecuteAction(DataDynamics.ActiveReports.Design.DesignerAction.PageSetup)
     End Sub
 
-    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         Close()
     End Sub
 
-    Private Sub MnuView_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MnuView_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_view.Click
         Try
             Dim r As dd.ActiveReport
             r = New dd.ActiveReport
@@ -337,7 +337,7 @@ Partial Public Class Designer
         End Try
     End Sub
 
-    Private Sub mnuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSave.Click
 
         ' An f_id above 0 means the form already has a record to overwrite.
         If WSS.WSF.f_id > 0 Then
@@ -348,7 +348,7 @@ Partial Public Class Designer
 
     End Sub
 
-    Private Sub mnu_save_and_exit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnu_save_and_exit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_save_and_exit.Click
         save_report()
     End Sub
 
@@ -393,7 +393,7 @@ Partial Public Class Designer
         End If
     End Sub
 
-    Private Sub Field_Definition_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Field_Definition_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Field_Definition.Click
 
         Try
             ' Without a selected control there is nothing to show properties for.
@@ -444,7 +444,7 @@ Partial Public Class Designer
 
     End Function
 
-    Private Sub mnu_new_formular_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnu_new_formular_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_new_formular.Click
         clear_formular()
         Me.Text = "Neues Formular"
     End Sub

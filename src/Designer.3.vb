@@ -296,7 +296,7 @@ Partial Public Class Designer
         End With
     End Sub
     Private Sub Designer_Closing(ByVal sender As Object, _
-        ByVal e As System.ComponentModel.CancelEventArgs)
+        ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         If Designer1.Report.IsDirty Then
             Select Case MsgBox("Möchten Sie die Änderungen im Formular " & WSS.WSF.title & " speichern ?", _
@@ -315,7 +315,7 @@ Partial Public Class Designer
         Designer1.Dispose()
 
     End Sub
-    Private Sub mnu_export_formular_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnu_export_formular_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_export_formular.Click
         export_formular()
     End Sub
     Private Sub export_formular()
@@ -362,12 +362,12 @@ Partial Public Class Designer
             MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Designer - Arzt -> Empfänger Änderung")
         End Try
     End Sub
-    Private Sub MenuItem17_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem17_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
         Dim dlg As New test()
         dlg.ShowDialog()
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
         Dim c As System.Windows.Forms.Control
         Panel4.Visible = Not Panel4.Visible
         Me.Designer1.Report.Sections.Item(1).Visible = Not Me.Designer1.Report.Sections.Item(1).Visible

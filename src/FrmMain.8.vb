@@ -531,7 +531,7 @@ Partial Public Class FrmMain
         ' Only report and staff rows are coloured; every other view keeps the grid's default row
         ' style.
         If Me.status = stat.bericht Or Me.status = stat.mitarbeiter Then
-            If e.Row.RowType = Janus.Windows.GridEX.RowType.Record Then
+            If e.Row.RowType = Janus.Windows.GridEX.RowType.Record AndAlso IsNumeric(e.Row.Cells(1).Value) Then
                 ' Cell 1 of each record row picks the style by its value. A row whose cell 1 is 3
                 ' gets rowstyle(3), coloured like column 3. A value of 0 selects the unfilled slot
                 ' 0, and a value above the array bound throws.

@@ -517,7 +517,7 @@ Public Class UserControl1
         End Try
     End Function
 
-    Private Sub TreeView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub TreeView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TreeView1.MouseDown
         If e.Button = MouseButtons.Right Then
             TreeView1.SelectedNode = TreeView1.GetNodeAt(TreeView1.PointToClient(New Point(MousePosition.X, MousePosition.Y)))
         End If

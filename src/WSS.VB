@@ -194,7 +194,7 @@ Module WSS
     Public txb_icon As System.Drawing.Icon
     Public node_status() As Integer = {Color.Black.ToArgb, Color.Green.ToArgb, Color.Blue.ToArgb}
     Public memoPath As String
-    Public saveAs As Boolean
+    Public saveAs As String
     Public MyInputBoxRetstring As String
 
     Public copy_ar As New ArrayList

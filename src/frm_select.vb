@@ -119,6 +119,8 @@ Public Class frm_select
 
             Case "T_DOCTORS"
                 my_form = New frm_doctors
+            Case "T_BENUTZER"
+                my_form = New Frm_Benutzer
         End Select
         my_form.neu = True
         my_form.ShowDialog()
@@ -318,6 +320,8 @@ Public Class frm_select
 
                     Case "T_DOCTORS"
                         my_form = New frm_doctors
+                    Case "T_BENUTZER"
+                        my_form = New Frm_Benutzer
                 End Select
                 my_form.id = id
                 my_form.ShowDialog()

@@ -83,7 +83,7 @@ Partial Public Class testxml
         End Try
     End Sub
 
-    Private Sub cmn_spell_check_mk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_mk.Click
+    Private Sub cmn_spell_check_mk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_mk.Click, MenuItem52.Click
 
         WSS.spellcheck = True
         spellcheck_markierter_knoten()
@@ -95,7 +95,7 @@ Partial Public Class testxml
 
     End Sub
 
-    Private Sub cmn_spell_check_mz_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_mz.Click
+    Private Sub cmn_spell_check_mz_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_mz.Click, MenuItem53.Click
 
         WSS.spellcheck = True
         spellcheck_markierter_zweig()
@@ -108,7 +108,7 @@ Partial Public Class testxml
     End Sub
 
 
-    Private Sub cmn_spell_check_whole_tree_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_whole_tree.Click
+    Private Sub cmn_spell_check_whole_tree_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_whole_tree.Click, MenuItem54.Click
 
         WSS.spellcheck = True
         spellcheck_whole_tree()
@@ -419,7 +419,7 @@ Partial Public Class testxml
     End Sub
 
 
-    Private Sub mnu_undo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_undo.Click
+    Private Sub mnu_undo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_undo.Click, c_mnu_undo.Click
         ' The counter moves before the restore. Example: with three snapshots, two undos show 2
         ' and then 1, and undo is disabled at 1 because snapshot 1 is the earliest state.
         undo_count -= 1
@@ -436,7 +436,7 @@ Partial Public Class testxml
 
     End Sub
 
-    Private Sub mnu_redo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_redo.Click
+    Private Sub mnu_redo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_redo.Click, c_mnu_redo.Click
         undo_count += 1
 
         get_undo()

@@ -1,0 +1,256 @@
+Imports Janus.Windows.GridEX
+Imports Mono.Data.Sqlite
+
+''' <summary>
+''' Answers the modal dialogs the program opens during a test, one step per dialog in order;
+''' dialogs beyond the steps are cancelled.
+''' </summary>
+Friend Class DialogDriver
+    Implements IDisposable
+    Private ReadOnly steps As New Queue(Of Action(Of Form))
+    Private ReadOnly seen As New List(Of Form)
+    Public ReadOnly Titles As New List(Of String)
+    Private WithEvents tmr As New Timer With {.Interval = 50}
+
+    Public Sub New(ByVal ParamArray actions() As Action(Of Form))
+        For Each a As Action(Of Form) In actions
+            steps.Enqueue(a)
+        Next
+        tmr.Start()
+    End Sub
+
+    Public Shared Function Answer(ByVal result As DialogResult) As Action(Of Form)
+        Return Sub(f As Form) f.DialogResult = result
+    End Function
+
+    Private Sub tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmr.Tick
+        For Each f As Form In New ArrayList(Application.OpenForms)
+            If f.Modal AndAlso f.Visible AndAlso Not seen.Contains(f) Then
+                seen.Add(f)
+                Titles.Add(f.Text)
+                If steps.Count > 0 Then steps.Dequeue()(f) Else f.DialogResult = DialogResult.Cancel
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        tmr.Stop()
+        tmr.Dispose()
+    End Sub
+End Class
+
+Public Class MasterDataTests
+    Public Sub New()
+        TestDb.Create()
+        WSS.Mandant = "Alle"
+        WSS.BEN.ID = 0
+        WSS.BEN.OwnUserOnly = False
+    End Sub
+
+    Private Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
+        Using c As New SqliteConnection("Data Source=" & WSS.AccessDB.Replace("\"c, "/"c))
+            c.Open()
+            Using cmd As New SqliteCommand(text, c)
+                For i As Integer = 0 To args.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, args(i))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Shared Sub Click(ByVal f As Form, ByVal name As String)
+        CType(f.Controls(name), Button).PerformClick()
+    End Sub
+
+    Private Shared Sub SelectId(ByVal grid As GridEX, ByVal id As Object)
+        Assert.True(grid.FindAll(New GridEXFilterCondition(grid.RootTable.Columns(0), ConditionOperator.Equal, id)) > 0)
+    End Sub
+
+    Private Function OpenList(ByVal table As String) As frm_select
+        Dim sel As New frm_select
+        sel.table = table
+        sel.show_select_button = False
+        sel.Show()
+        Return sel
+    End Function
+
+    ''' <summary>Neu, Bearbeiten, Auswählen and Löschen in frm_select for patients or recipients.</summary>
+    Private Sub MasterRecordRoundTrip(ByVal table As String, ByVal refusal_title As String, ByVal cross_column As String)
+        Dim sel As frm_select = OpenList(table)
+        Using d As New DialogDriver(Sub(f As Form)
+                                        f.Controls("NAME").Text = "Muster"
+                                        f.Controls("VORNAME").Text = "Max"
+                                        f.Controls("ORT").Text = "Köln"
+                                        Click(f, "cmd_ok")
+                                    End Sub)
+            Click(sel, "cmd_new")
+        End Using
+        Dim id As Integer = CInt(Sql("select ID from " & table & " where NAME = 'Muster'"))
+        Assert.Equal(1L, Sql("select AKTIV from " & table & " where ID = @p0", id))
+        Assert.Equal(id.ToString, sel.datagrid.SelectedItems(0).GetRow.Cells(0).Text)
+
+        Dim loaded As String = ""
+        Using d As New DialogDriver(Sub(f As Form)
+                                        loaded = f.Controls("ORT").Text
+                                        f.Controls("VORNAME").Text = "Moritz"
+                                        Click(f, "cmd_ok")
+                                    End Sub)
+            SelectId(sel.datagrid, id)
+            Click(sel, "cmd_update")
+        End Using
+        Assert.Equal("Köln", loaded)
+        Assert.Equal("Moritz", Sql("select VORNAME from " & table & " where ID = @p0", id))
+
+        SelectId(sel.datagrid, id)
+        Click(sel, "cmd_ok")
+        Assert.False(sel.Visible)
+        Assert.Equal(id, If(table = "T_PATIENTS", WSS.WSC.patient_id, WSS.WSC.doctor_id))
+
+        sel = OpenList(table)
+        Sql("insert into T_CROSS (ID, STATUS, " & cross_column & ") values (9001, 1, @p0)", id)
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Yes), DialogDriver.Answer(DialogResult.OK))
+            SelectId(sel.datagrid, id)
+            Click(sel, "cmd_delete")
+            Assert.Equal(refusal_title, d.Titles(1))
+        End Using
+        Assert.Equal(1L, Sql("select AKTIV from " & table & " where ID = @p0", id))
+
+        Sql("update T_CROSS set STATUS = -1 where ID = 9001")
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Yes))
+            SelectId(sel.datagrid, id)
+            Click(sel, "cmd_delete")
+        End Using
+        Assert.Equal(0L, Sql("select AKTIV from " & table & " where ID = @p0", id))
+        sel.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PatientIsCreatedEditedPickedAndDeleted()
+        MasterRecordRoundTrip("T_PATIENTS", "Patient löschen", "PATIENT_ID")
+    End Sub
+
+    <Fact>
+    Public Sub DoctorIsCreatedEditedPickedAndDeleted()
+        MasterRecordRoundTrip("T_DOCTORS", "Empfänger löschen", "DOCTOR_ID")
+    End Sub
+
+    <Fact>
+    Public Sub FachbereichIsCreatedAndDeleted()
+        Dim frm As New frm_fachbereich
+        frm.neu = True
+        Using d As New DialogDriver(Sub(f As Form)
+                                        f.Controls("TITLE").Text = "Kardiologie"
+                                        f.Controls("DESCRIPTION").Text = "Herz"
+                                        Click(f, "cmd_ok")
+                                    End Sub)
+            frm.ShowDialog()
+        End Using
+        Dim id As Integer = CInt(Sql("select ID from T_FACHBEREIT where TITLE = 'Kardiologie'"))
+        Assert.True(id > 1)
+
+        Dim sel As frm_select = OpenList("T_FACHBEREIT")
+        Using d As New DialogDriver()
+            SelectId(sel.datagrid, id)
+            sel.delete_entry()
+        End Using
+        Assert.Null(Sql("select ID from T_FACHBEREIT where ID = @p0", id))
+        sel.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UserIsCreatedWithRightsAndLogsOn()
+        Dim sel As frm_select = OpenList("T_BENUTZER")
+        Using d As New DialogDriver(Sub(f As Form)
+                                        f.Controls("KURZNAME").Text = "mm"
+                                        f.Controls("NAME").Text = "Max Muster"
+                                        Dim art As ComboBox = f.Controls("ART"), ba As ComboBox = f.Controls("BA")
+                                        art.SelectedIndex = CType(art.Tag, ArrayList).IndexOf(1)
+                                        ba.SelectedIndex = CType(ba.Tag, ArrayList).IndexOf(2)
+                                        CType(f.Controls("BS"), CheckBox).Checked = True
+                                        CType(f.Controls("FB"), CheckBox).Checked = True
+                                        Click(f, "cmd_ok")
+                                    End Sub)
+            Click(sel, "cmd_new")
+        End Using
+        Dim id As Integer = CInt(Sql("select ID from T_BENUTZER where KURZNAME = 'mm'"))
+        Dim ben As New BEN_info
+        db_functions.Get_Benutzer_Info(id, ben)
+        Assert.Equal("mm", ben.kurzname)
+        Assert.Equal("Max Muster", ben.name)
+        Assert.Equal(1, ben.Art)
+        Assert.Equal(2, ben.BA)
+        Assert.True(ben.BS And ben.FB)
+        Assert.False(ben.BF Or ben.TB Or ben.BV)
+
+        Dim loaded As Boolean
+        Using d As New DialogDriver(Sub(f As Form)
+                                        loaded = CType(f.Controls("BS"), CheckBox).Checked
+                                        CType(f.Controls("BF"), CheckBox).Checked = True
+                                        Click(f, "cmd_ok")
+                                    End Sub)
+            SelectId(sel.datagrid, id)
+            Click(sel, "cmd_update")
+        End Using
+        Assert.True(loaded)
+        db_functions.Get_Benutzer_Info(id, ben)
+        Assert.True(ben.BF)
+        sel.Close()
+
+        Using d As New DialogDriver(Sub(f As Form) Click(f, "cmd_cancel"))
+            Dim frm As New Login
+            frm.ShowDialog()
+        End Using
+        Assert.Equal(0, WSS.BEN.ID)
+        Using d As New DialogDriver(Sub(f As Form)
+                                        Dim lst As ListBox = f.Controls("lst_benutzer")
+                                        lst.SelectedIndex = CType(lst.Tag, ArrayList).IndexOf(id)
+                                        Click(f, "cmd_ok")
+                                    End Sub)
+            Dim frm As New Login
+            frm.ShowDialog()
+        End Using
+        Assert.Equal(id, WSS.BEN.ID)
+    End Sub
+
+    <Fact>
+    Public Sub FormGroupIsAddedRenamedAndDeleted()
+        Dim frm As New frm_groups
+        frm.Show()
+        For Each name As String In New String() {"Befunde", "Briefe"}
+            Using d As New DialogDriver(Sub(f As Form)
+                                            f.Controls("TextBox1").Text = name
+                                            Click(f, "btnOk")
+                                        End Sub)
+                Click(frm, "btn_new")
+            End Using
+        Next
+        Dim id As Integer = CInt(Sql("select ID from T_DESCGROUP where DESC_GROUP = 'Befunde'"))
+
+        Using d As New DialogDriver(Sub(f As Form)
+                                        f.Controls("TextBox1").Text = "Befundberichte"
+                                        Click(f, "btnOk")
+                                    End Sub)
+            SelectId(frm.datagrid, id)
+            Click(frm, "brn_edit")
+        End Using
+        Assert.Equal("Befundberichte", Sql("select DESC_GROUP from T_DESCGROUP where ID = @p0", id))
+
+        Sql("insert into T_FORMULAR (F_ID, TITLE, GROUP_ID, AKTIV) values (9001, 'Arztbrief', @p0, 1)", id)
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
+            SelectId(frm.datagrid, id)
+            Click(frm, "btn_delete")
+            Assert.Equal(1, d.Titles.Count)
+        End Using
+        Assert.NotNull(Sql("select ID from T_DESCGROUP where ID = @p0", id))
+
+        Sql("update T_FORMULAR set AKTIV = -1 where F_ID = 9001")
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
+            SelectId(frm.datagrid, id)
+            Click(frm, "btn_delete")
+        End Using
+        Assert.Null(Sql("select ID from T_DESCGROUP where ID = @p0", id))
+        frm.Close()
+    End Sub
+End Class

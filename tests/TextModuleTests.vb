@@ -1,0 +1,394 @@
+Imports System.Reflection
+Imports Mono.Data.Sqlite
+
+''' <summary>The text module editor testxml, opened as FrmMain opens it, with its database records in T_TXB.</summary>
+Public Class TextModuleTests
+    Implements IDisposable
+
+    Private ReadOnly editors As New List(Of testxml)
+
+    Public Sub New()
+        TestDb.Create()
+        IO.Directory.CreateDirectory(WSS.AppPath & "\TempXML")
+        WSS.TXB = New TXB_info
+        WSS.copy_ar.Clear()
+        WSS.BEN.ID = 1
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each ed As testxml In editors
+            ed.Dispose()
+        Next
+    End Sub
+
+    Private Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
+        Using c As New SqliteConnection("Data Source=" & WSS.AccessDB.Replace("\"c, "/"c))
+            c.Open()
+            Using cmd As New SqliteCommand(text, c)
+                For i As Integer = 0 To args.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, args(i))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Calls a private member of the form, as its events do.</summary>
+    Private Shared Function CallPrivate(ByVal o As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return o.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(o, args)
+    End Function
+
+    ''' <summary>FrmMain "Neu": the properties dialog txb_choice first, then the editor.</summary>
+    Private Function NewModule(ByVal name As String) As testxml
+        WSS.TXB.ID = 0
+        WSS.TXB.name = ""
+        WSS.TXB.neue = True
+        Using New DialogDriver(Sub(f As Form)
+                                   Dim c As txb_choice = f
+                                   c.txt_name.Text = name
+                                   c.txt_description.Text = "Befunde"
+                                   c.btn_ok.PerformClick()
+                               End Sub)
+            Dim txb_c As New txb_choice
+            txb_c.ShowDialog()
+        End Using
+        Assert.True(WSS.TXB.created)
+        Return Open(New testxml)
+    End Function
+
+    ''' <summary>FrmMain "Bearbeiten": the record's info, then do_load_textbaustein.</summary>
+    Private Function EditModule(ByVal id As Integer) As testxml
+        WSS.TXB.neue = False
+        WSS.TXB.ID = id
+        Dim ed As New testxml
+        db_functions.get_Textbaustein_info(WSS.TXB.ID)
+        ed.do_load_textbaustein(ed.TreeView1, ed.ht)
+        Return Open(ed)
+    End Function
+
+    Private Function Open(ByVal ed As testxml) As testxml
+        editors.Add(ed)
+        ed.Show()
+        Application.DoEvents()
+        Return ed
+    End Function
+
+    Private Shared Sub SelectNode(ByVal ed As testxml, ByVal n As TreeNode)
+        ed.TreeView1.SelectedNode = n
+    End Sub
+
+    ''' <summary>"Neuer Knoten" below the selected node, named by typing and Enter.</summary>
+    Private Shared Function AddNode(ByVal ed As testxml, ByVal text As String) As TreeNode
+        ed.mnu_new_item.PerformClick()
+        ed.node_text.Text = text
+        CallPrivate(ed, "node_text_KeyDown", ed.node_text, New KeyEventArgs(Keys.Enter))
+        Return ed.TreeView1.SelectedNode
+    End Function
+
+    ''' <summary>Befund > (Herz > Rhythmus), Lunge; Herz is a structure node, codes and statuses set.</summary>
+    Private Shared Sub BuildTree(ByVal ed As testxml)
+        Dim root As TreeNode = AddNode(ed, "Befund")
+        Dim herz As TreeNode = AddNode(ed, "Herz")
+        AddNode(ed, "Rhythmus regelmäßig")
+        SelectNode(ed, root)
+        Dim lunge As TreeNode = AddNode(ed, "Lunge frei")
+        SelectNode(ed, herz)
+        ed.mnu_struktur.PerformClick()
+        ed.mnu_Bearbeitet_Zweig.PerformClick()
+        SelectNode(ed, lunge)
+        ed.mnu_Freigegeben_Knoten.PerformClick()
+        db_functions.save_code_to_hashtable(herz, "HZ", ed.ht)
+        db_functions.save_code_to_hashtable(lunge, "LU", ed.ht)
+    End Sub
+
+    Private Shared Function Find(ByVal nodes As TreeNodeCollection, ByVal text As String) As TreeNode
+        For Each n As TreeNode In nodes
+            If n.Text = text Then Return n
+            Dim f As TreeNode = Find(n.Nodes, text)
+            If f IsNot Nothing Then Return f
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function Code(ByVal ed As testxml, ByVal n As TreeNode) As String
+        Return CType(ed.ht(n), db_functions.s_attrib).codice
+    End Function
+
+    Private Shared Sub AssertStatus(ByVal status As Integer, ByVal n As TreeNode)
+        Assert.Equal(Color.FromArgb(WSS.node_status(status)).ToString, n.ForeColor.ToString)
+    End Sub
+
+    Private Shared Sub Save(ByVal ed As testxml, ByVal ParamArray answers() As Action(Of Form))
+        Using d As New DialogDriver(answers)
+            ed.TXBSave.PerformClick()
+            Assert.Equal(answers.Length, d.Titles.Count)
+        End Using
+    End Sub
+
+    Private Shared Sub CloseEditor(ByVal ed As testxml)
+        Using d As New DialogDriver()
+            ed.Close()
+            Assert.Empty(d.Titles)
+        End Using
+    End Sub
+
+    ''' <summary>Answers a file dialog with the given path.</summary>
+    Private Shared Function FileAnswer(ByVal path As String) As Action(Of Form)
+        Return Sub(f As Form)
+                   FileNameBox(f).Text = path
+                   f.AcceptButton.PerformClick()
+               End Sub
+    End Function
+
+    Private Shared Function FileNameBox(ByVal c As Control) As ComboBox
+        For Each x As Control In c.Controls
+            If x.GetType() Is GetType(ComboBox) AndAlso CType(x, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then Return x
+            Dim r As ComboBox = FileNameBox(x)
+            If r IsNot Nothing Then Return r
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub NewModuleWithNestedNodesIsSavedAndLoadedBack()
+        Dim ed As testxml = NewModule("Befund Thorax")
+        BuildTree(ed)
+        SelectNode(ed, ed.TreeView1.Nodes(0))
+        ed.txt_code.Text = "BF"
+        Save(ed)
+        Dim id As Integer = WSS.TXB.ID
+        Assert.True(id > 0)
+        Assert.Equal(id, CInt(Sql("select ID from T_TXB where NAME = 'Befund Thorax' and STATUS_ID = 1")))
+        Assert.Equal("Befunde", Sql("select DESCRIPTION from T_TXB where ID = @p0", id))
+        CloseEditor(ed)
+
+        Dim ed2 As testxml = EditModule(id)
+        Assert.Equal("Textbaustein: Befund Thorax", ed2.Text)
+        Dim root As TreeNode = ed2.TreeView1.Nodes(0)
+        Assert.Equal(1, ed2.TreeView1.Nodes.Count)
+        Assert.Equal("Befund", root.Text)
+        Assert.Equal({"Herz", "Lunge frei"}, (From n As TreeNode In root.Nodes Select n.Text).ToArray)
+        Dim herz As TreeNode = root.Nodes(0), lunge As TreeNode = root.Nodes(1)
+        Assert.Equal("Rhythmus regelmäßig", herz.Nodes(0).Text)
+        Assert.True(herz.NodeFont.Bold)
+        Assert.False(lunge.NodeFont.Bold)
+        Assert.False(root.NodeFont.Bold)
+        AssertStatus(0, root)
+        AssertStatus(2, herz)
+        AssertStatus(2, herz.Nodes(0))
+        AssertStatus(1, lunge)
+        Assert.Equal("BF", Code(ed2, root))
+        Assert.Equal("HZ", Code(ed2, herz))
+        Assert.Equal("LU", Code(ed2, lunge))
+        SelectNode(ed2, herz)
+        Assert.Equal("HZ", ed2.txt_code.Text)
+        Assert.True(ed2.check_structure.Checked)
+
+        ed2.txt_code.Text = "lu"
+        ed2.btn_code_search.PerformClick()
+        Assert.Same(lunge, ed2.TreeView1.SelectedNode)
+        CloseEditor(ed2)
+    End Sub
+
+    <Fact>
+    Public Sub SpeichernUnterMakesASecondRecord()
+        Dim ed As testxml = NewModule("Original")
+        BuildTree(ed)
+        Save(ed)
+        Dim first As Integer = WSS.TXB.ID
+        SelectNode(ed, ed.TreeView1.Nodes(0))
+        AddNode(ed, "Nur in der Kopie")
+        Using d As New DialogDriver(Sub(f As Form)
+                                        Dim s As TxbSaveAs = f
+                                        Assert.Equal("Original", s.txt_name.Text)
+                                        s.txt_name.Text = "Kopie"
+                                        s.btn_ok.PerformClick()
+                                    End Sub)
+            ed.TXBSaveAs.PerformClick()
+            Assert.Equal(1, d.Titles.Count)
+        End Using
+        Assert.NotEqual(first, WSS.TXB.ID)
+        Assert.Equal("Kopie", WSS.TXB.name)
+        Assert.Equal("Textbaustein: Kopie", ed.Text)
+        Assert.Equal(2L, Sql("select count(*) from T_TXB"))
+        Assert.Equal(WSS.TXB.ID, CInt(Sql("select ID from T_TXB where NAME = 'Kopie'")))
+        Assert.Equal(first, CInt(Sql("select ID from T_TXB where NAME = 'Original'")))
+        Assert.Contains("Nur in der Kopie", CStr(Sql("select BIN from T_TXB where NAME = 'Kopie'")))
+        Assert.DoesNotContain("Nur in der Kopie", CStr(Sql("select BIN from T_TXB where NAME = 'Original'")))
+        CloseEditor(ed)
+    End Sub
+
+    <Fact>
+    Public Sub SavingUnderAnExistingNameAsksToOverwrite()
+        Dim ed As testxml = NewModule("Doppelt")
+        BuildTree(ed)
+        Save(ed)
+        Dim first As Integer = WSS.TXB.ID
+        CloseEditor(ed)
+
+        Dim ed2 As testxml = NewModule("Doppelt")
+        AddNode(ed2, "Zweite Fassung")
+        Save(ed2, DialogDriver.Answer(DialogResult.No))
+        Assert.Equal(0, WSS.TXB.ID)
+        Assert.Equal(1L, Sql("select count(*) from T_TXB"))
+        Assert.DoesNotContain("Zweite Fassung", CStr(Sql("select BIN from T_TXB where ID = @p0", first)))
+
+        Save(ed2, DialogDriver.Answer(DialogResult.Yes))
+        Assert.Equal(first, WSS.TXB.ID)
+        Assert.Equal(1L, Sql("select count(*) from T_TXB"))
+        Assert.Contains("Zweite Fassung", CStr(Sql("select BIN from T_TXB where ID = @p0", first)))
+        CloseEditor(ed2)
+    End Sub
+
+    <Fact>
+    Public Sub UndoThenRedo()
+        Dim ed As testxml = NewModule("Undo")
+        Dim root As TreeNode = AddNode(ed, "Befund")
+        Assert.False(ed.mnu_undo.Enabled)
+        AddNode(ed, "Herz")
+        Assert.True(ed.mnu_undo.Enabled)
+        Assert.False(ed.mnu_redo.Enabled)
+
+        ed.mnu_undo.PerformClick()
+        Assert.Equal(0, ed.TreeView1.Nodes(0).Nodes.Count)
+        Assert.False(ed.mnu_undo.Enabled)
+        Assert.True(ed.mnu_redo.Enabled)
+
+        ed.mnu_redo.PerformClick()
+        Assert.Equal(1, ed.TreeView1.Nodes(0).Nodes.Count)
+        Assert.True(ed.mnu_undo.Enabled)
+        Assert.False(ed.mnu_redo.Enabled)
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchAndReplace()
+        Dim ed As testxml = NewModule("Suchen")
+        Dim root As TreeNode = AddNode(ed, "Befund")
+        Dim herz As TreeNode = AddNode(ed, "Herz unauffällig")
+        SelectNode(ed, root)
+        Dim lunge As TreeNode = AddNode(ed, "Lunge unauffällig")
+        SelectNode(ed, root)
+        AddNode(ed, "Abdomen weich")
+
+        ed.menSearch.PerformClick()
+        Assert.True(ed.panSearch.Visible)
+        Assert.False(ed.panEdit.Visible)
+        ed.tool2.CB_text = "UNAUFFÄLLIG"
+        ed.tool2.btn_find.PerformClick()
+        Assert.Same(herz, ed.TreeView1.SelectedNode)
+        ed.tool2.btn_find.PerformClick()
+        Assert.Same(lunge, ed.TreeView1.SelectedNode)
+
+        ed.tool2.CB_text = "unauffällig"
+        ed.tool2.replace_text = "o.B."
+        ed.tool2.btn_replace.PerformClick()
+        Assert.Equal("Lunge o.B.", lunge.Text)
+        Assert.Equal("Herz unauffällig", herz.Text)
+        ed.tool2.btn_replace_all.PerformClick()
+        Assert.Equal("Herz o.B.", herz.Text)
+        Assert.Equal("Abdomen weich", root.Nodes(2).Text)
+
+        ed.tool2.ch_whole = True
+        ed.tool2.CB_text = "herz o.b."
+        ed.tool2.btn_find.PerformClick()
+        Assert.Same(herz, ed.TreeView1.SelectedNode)
+
+        ed.menSearch.PerformClick()
+        Assert.True(ed.panEdit.Visible)
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportedToAFileAndImportedBack()
+        Dim ed As testxml = NewModule("Datei")
+        BuildTree(ed)
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "txb_" & Guid.NewGuid.ToString("N") & ".xml")
+        Using d As New DialogDriver(FileAnswer(file))
+            ed.mnu_ExportToFile.PerformClick()
+            Assert.Equal(1, d.Titles.Count)
+        End Using
+        Assert.True(IO.File.Exists(file))
+
+        Dim lunge As TreeNode = Find(ed.TreeView1.Nodes, "Lunge frei")
+        SelectNode(ed, lunge)
+        Using d As New DialogDriver(FileAnswer(file))
+            ed.mnu_ImportFromFile.PerformClick()
+            Assert.Equal(1, d.Titles.Count)
+        End Using
+        Dim copy As TreeNode = lunge.Nodes(0)
+        Assert.Equal("Befund", copy.Text)
+        Dim herz As TreeNode = copy.Nodes(0)
+        Assert.Equal("Herz", herz.Text)
+        Assert.Equal("Rhythmus regelmäßig", herz.Nodes(0).Text)
+        Assert.True(herz.NodeFont.Bold)
+        AssertStatus(2, herz)
+        AssertStatus(1, copy.Nodes(1))
+        Assert.Equal("HZ", Code(ed, herz))
+        Assert.Equal("LU", Code(ed, copy.Nodes(1)))
+
+        ed.mnu_undo.PerformClick()
+        Assert.Equal(0, Find(ed.TreeView1.Nodes, "Lunge frei").Nodes.Count)
+        IO.File.Delete(file)
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BranchExportedToTheDatabaseAsANewModule()
+        Dim ed As testxml = NewModule("Thorax")
+        BuildTree(ed)
+        Save(ed)
+        Dim id As Integer = WSS.TXB.ID
+        SelectNode(ed, Find(ed.TreeView1.Nodes, "Herz"))
+        ed.mnu_ExportToDatabase.PerformClick()
+        Assert.Equal(id, WSS.TXB.ID)
+        Assert.Equal("Thorax", WSS.TXB.name)
+        Dim branch As Integer = CInt(Sql("select ID from T_TXB where NAME = 'Thorax_Herz'"))
+        Assert.NotEqual(id, branch)
+        CloseEditor(ed)
+
+        Dim ed2 As testxml = EditModule(branch)
+        Assert.Equal(1, ed2.TreeView1.Nodes.Count)
+        Dim herz As TreeNode = ed2.TreeView1.Nodes(0)
+        Assert.Equal("Herz", herz.Text)
+        Assert.Equal("Rhythmus regelmäßig", herz.Nodes(0).Text)
+        Assert.Equal("HZ", Code(ed2, herz))
+        AssertStatus(2, herz)
+        CloseEditor(ed2)
+    End Sub
+
+    <Fact>
+    Public Sub ContextMenuUndoFollowsMnuUndo()
+        Dim ed As testxml = NewModule("Kontext")
+        AddNode(ed, "Befund")
+        Dim popup As MethodInfo = GetType(ContextMenu).GetMethod("OnPopup", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+
+        popup.Invoke(ed.Cmenu, {EventArgs.Empty})
+        Assert.False(ed.c_mnu_undo.Enabled)
+        Assert.False(ed.c_mnu_redo.Enabled)
+
+        AddNode(ed, "Herz")
+        popup.Invoke(ed.Cmenu, {EventArgs.Empty})
+        Assert.True(ed.c_mnu_undo.Enabled)
+        Assert.False(ed.c_mnu_redo.Enabled)
+
+        ed.c_mnu_undo.PerformClick()
+        Assert.Equal(0, ed.TreeView1.Nodes(0).Nodes.Count)
+        popup.Invoke(ed.Cmenu, {EventArgs.Empty})
+        Assert.False(ed.c_mnu_undo.Enabled)
+        Assert.True(ed.c_mnu_redo.Enabled)
+
+        ed.c_mnu_redo.PerformClick()
+        Assert.Equal(1, ed.TreeView1.Nodes(0).Nodes.Count)
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
+    End Sub
+
+End Class
