@@ -8,5 +8,5 @@ mkdir -p "$app/DB" "$app/config" "$app/TempXML"
 rm -f "$app/DB/DATABASE.SBD"
 sqlite3 "$app/DB/DATABASE.SBD" < src/DB/schema.sql
 dotnet build src/EndUserDesigner.vbproj -nologo -v q
-export COMPUTERNAME="${COMPUTERNAME:-$(hostname)}"
+export COMPUTERNAME="${COMPUTERNAME:-$(hostname)}" LANG=de_DE.UTF-8
 MONO_IOMAP=all exec mono src/bin/Debug/net48/EndUserDesigner.exe "$@"

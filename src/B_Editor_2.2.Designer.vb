@@ -935,7 +935,7 @@ Partial Class B_Editor_2
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_text, Me.mnu_field, Me.mnu_optionen, Me.mnu_preview, Me.MenuItem3, Me.MenuItem4, Me.MenuItem1})
+        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem1, Me.mnu_text, Me.mnu_field, Me.mnu_optionen, Me.mnu_preview, Me.MenuItem3, Me.MenuItem4})
         '
         'mnu_preview
         '

@@ -251,7 +251,7 @@ Public Class F_DEF_2
         End Try
     End Sub
 
-    Private Sub GridEX1_FormattingRow(ByVal sender As Object, ByVal e As Janus.Windows.GridEX.RowLoadEventArgs) Handles GridEX1.FormattingRow
+    Private Sub GridEX1_FormattingRow(ByVal sender As Object, ByVal e As Janus.Windows.GridEX.RowLoadEventArgs)
         change_background(e.Row.Cells(0).Value)
     End Sub
 

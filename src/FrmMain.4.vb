@@ -218,6 +218,8 @@ Partial Public Class FrmMain
         ' The order sets the layout: WinForms docks from the last control in the collection to the
         ' first, so tb1, Panel1 and the bars take their edges first. TreeView1 then splitter1 take
         ' the left side, and datagrid, listed first, fills what remains.
+        ' Mono keeps controls added again in place (.NET sends them to the back), so they are taken out first.
+        Me.Controls.Clear() : Me.Controls.Add(Me.TabControl1)
         Me.Controls.AddRange(New Control() {Me.datagrid, Me.lbl_msg, splitter1, Me.TreeView1, splitter2, Me.ButtonBar1, Me.StatusBar1, Me.Panel1, Me.tb1})
 
 

@@ -16,7 +16,7 @@ Public Class cls_update
         Try
             upd.Open()
             Dim forms As New DataTable
-            Dim da As New OleDb.OleDbDataAdapter("select TITLE, VERSION, GROUP_ID, LAYOUT from T_FORMULAR where AKTIV = 1", upd)
+            Dim da As New OleDb.OleDbDataAdapter("select TITLE, VERSION, GROUP_ID, AUTHOR_ID, LAYOUT from T_FORMULAR where AKTIV = 1", upd)
             da.Fill(forms)
             alle_formular_flag = False
             For Each row As DataRow In forms.Rows
@@ -34,7 +34,8 @@ Public Class cls_update
 
                 Dim rpt As New DataDynamics.ActiveReports.ActiveReport
                 rpt.LoadLayout(New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(row("LAYOUT").ToString)))
-                Dim f_id As Integer = AddNew_Formular(rpt, BEN.ID, formular_name, CInt(row("VERSION")), CInt(row("GROUP_ID")))
+                Dim f_id As Integer = AddNew_Formular(rpt, CInt(row("AUTHOR_ID")), formular_name, CInt(row("VERSION")), CInt(row("GROUP_ID")))
+                If f_id = 0 Then Throw New Exception("Das Formular " & formular_name & " konnte nicht gespeichert werden.")
                 create_bericht_table(f_id, rpt)
                 cmd = New OleDb.OleDbCommand("update T_FORMULAR set AKTIV = 0 where TITLE = ? and F_ID <> ?", access_connection)
                 cmd.Parameters.AddWithValue("@TITLE", formular_name)

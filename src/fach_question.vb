@@ -29,17 +29,17 @@ Public Class fach_question
     End Sub
 
     Private Sub fach_question_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        Dim cmd As New OleDb.OleDbCommand("", WSS.access_connection)
+        Dim da As New OleDb.OleDbDataAdapter("", WSS.access_connection)
         Dim marks As New List(Of String)
         For Each s As String In Split(userdata, ";")
             If IsNumeric(s) Then
                 marks.Add("?")
-                cmd.Parameters.AddWithValue("@ID" & marks.Count, CInt(s))
+                da.SelectCommand.Parameters.AddWithValue("@ID" & marks.Count, CInt(s))
             End If
         Next
-        cmd.CommandText = "select ID, title from T_FACHBEREIT where ID in (" & Join(marks.ToArray, ",") & ") order by title"
+        da.SelectCommand.CommandText = "select ID, title from T_FACHBEREIT where ID in (" & Join(marks.ToArray, ",") & ") order by title"
         Dim dt As New DataTable
-        If marks.Count > 0 Then dt.Load(cmd.ExecuteReader())
+        If marks.Count > 0 Then da.Fill(dt)
         lst_fach.DataSource = dt
     End Sub
 

@@ -34,9 +34,9 @@ Public Class frm_txb_choice
         cmd = New OleDb.OleDbCommand("select DESC_GROUP from T_DESCGROUP where ID = ?", WSS.access_connection)
         cmd.Parameters.AddWithValue("@ID", Val(zuo_form))
         Text &= " (Formulargruppe '" & Convert.ToString(cmd.ExecuteScalar()) & "')"
-        cmd = New OleDb.OleDbCommand("select ID, NAME from T_TXB where STATUS_ID > 0 order by NAME", WSS.access_connection)
         Dim dt As New DataTable
-        dt.Load(cmd.ExecuteReader())
+        Dim da As New OleDb.OleDbDataAdapter("select ID, NAME from T_TXB where STATUS_ID > 0 order by NAME", WSS.access_connection)
+        da.Fill(dt)
         lst_txb.DataSource = dt
         WSS.TXB.ID = 0
     End Sub

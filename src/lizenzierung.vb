@@ -142,6 +142,8 @@ Module Lizenzierung
 
         MyStringBuilder = New StringBuilder()
 
+        ' Without WMI (not Windows) the ID stays empty; no code is made from it.
+        Try
         With MyStringBuilder
             For Each MyManagementObject In MyManagementObjectSearcher.Get()
                 .Append("Name: " & MyManagementObject.Item("name").ToString())
@@ -152,6 +154,8 @@ Module Lizenzierung
                 .Append(MyManagementObject.Item("windowsdirectory").ToString())
             Next MyManagementObject
         End With
+        Catch ex As NotImplementedException
+        End Try
 
         Return MyStringBuilder.ToString()
 

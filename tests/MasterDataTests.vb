@@ -150,6 +150,19 @@ Public Class MasterDataTests
         Dim id As Integer = CInt(Sql("select ID from T_FACHBEREIT where TITLE = 'Kardiologie'"))
         Assert.True(id > 1)
 
+        frm = New frm_fachbereich
+        frm.id = id
+        Dim loaded As String = ""
+        Using d As New DialogDriver(Sub(f As Form)
+                                        loaded = f.Controls("DESCRIPTION").Text
+                                        f.Controls("DESCRIPTION").Text = "Herz und Kreislauf"
+                                        Click(f, "cmd_ok")
+                                    End Sub)
+            frm.ShowDialog()
+        End Using
+        Assert.Equal("Herz", loaded)
+        Assert.Equal("Herz und Kreislauf", Sql("select DESCRIPTION from T_FACHBEREIT where ID = @p0", id))
+
         Dim sel As frm_select = OpenList("T_FACHBEREIT")
         Using d As New DialogDriver()
             SelectId(sel.datagrid, id)

@@ -133,23 +133,39 @@ Public Class ReportEditorTests
         Return If(fi Is Nothing, f.Text, CStr(fi.GetValue(f)))
     End Function
 
-    ''' <summary>Fills a file dialog with path and presses its Save/Open button.</summary>
+    ''' <summary>
+    ''' Fills a file dialog with path and presses its Save/Open button, after a second in which the dialog
+    ''' lists its folder (Mono's file dialog lists it on a thread of its own).
+    ''' </summary>
     Private Shared Function ChooseFile(ByVal path As String) As Action(Of Form)
         Return Sub(f As Form)
-                   For Each c As Control In f.Controls
-                       If c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = path
-                   Next
-                   For Each c As Control In f.Controls
-                       If TypeOf c Is Button AndAlso (c.Text = "Save" OrElse c.Text = "Open") Then CType(c, Button).PerformClick()
-                   Next
+                   Dim wait As New Timer With {.Interval = 1000}
+                   AddHandler wait.Tick, Sub()
+                                             wait.Dispose()
+                                             For Each c As Control In f.Controls
+                                                 If c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = path
+                                             Next
+                                             For Each c As Control In f.Controls
+                                                 If TypeOf c Is Button AndAlso (c.Text = "Save" OrElse c.Text = "Open") Then CType(c, Button).PerformClick()
+                                             Next
+                                         End Sub
+                   wait.Start()
                End Sub
     End Function
 
     <Fact>
     Public Sub NewReportIsSavedWithItsFieldValues()
         Using d As New DialogDriver()
-            Dim cr_id As Integer = NewReport("Keine Auffälligkeiten.")
+            Dim ed As B_Editor_2 = OpenEditor(0)
+            Header(ed)
+            Fill(ed, Vals("Keine Auffälligkeiten.", True))
+            Dim fertig As Object = GetType(B_Editor_2).GetField("pan_fertig", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(ed)
+            CType(Member(fertig, "opt_status3"), RadioButton).Checked = True
+            Finish(ed)
+            Assert.True(ed.IsDisposed)
+            Dim cr_id As Integer = CInt(Sql("select max(ID) from T_CROSS"))
             Assert.Empty(d.Titles)
+            Assert.Equal(3L, CLng(Sql("select STATUS from T_CROSS where ID = @p0", cr_id)))
             Assert.Equal(pat_id, CInt(Sql("select PATIENT_ID from T_CROSS where ID = @p0", cr_id)))
             Assert.Equal("Muster, Erika", Sql("select TITLE from T_CROSS where ID = @p0", cr_id))
             Assert.Equal("Kontrolle", Sql("select BETREFF from T_CROSS where ID = @p0", cr_id))

@@ -566,12 +566,14 @@ Namespace Global.Janus.Windows.GridEX
         Implements ISupportInitialize
 
         Friend ReadOnly View As New DataGridView
+        Private ReadOnly navigator As New Label With {.Dock = DockStyle.Bottom, .Height = 18, .Visible = False}
         Private _rootTable As GridEXTable
         Private _dataSource As Object
         Private _allowEdit As InheritableBoolean
         Private _rowHeaders As InheritableBoolean
         Private _selectionMode As SelectionMode
         Private _columnAutoResize As Boolean
+        Private _recordNavigator As Boolean
         Private syncing As Boolean
         Private ReadOnly texts As New Dictionary(Of GridEXBuiltInText, String)
 
@@ -590,7 +592,6 @@ Namespace Global.Janus.Windows.GridEX
         Public Property FlatBorderColor As Color
         Public Property GridLineColor As Color
         Public Property TreeLineColor As Color
-        Public Property RecordNavigator As Boolean
         Public Property GroupByBoxVisible As Boolean
         Public Property EditMode As EditMode
 
@@ -604,12 +605,19 @@ Namespace Global.Janus.Windows.GridEX
             View.MultiSelect = False
             View.BackgroundColor = SystemColors.Window
             Controls.Add(View)
+            Controls.Add(navigator)
             RootTable = New GridEXTable
             AddHandler View.Click, Sub(s, e) OnClick(e)
             AddHandler View.DoubleClick, Sub(s, e) OnDoubleClick(e)
             AddHandler View.MouseUp, Sub(s, e) OnMouseUp(e)
-            AddHandler View.SelectionChanged, Sub(s, e) RaiseEvent SelectionChanged(Me, e)
-            AddHandler View.DataBindingComplete, Sub(s, e) FormatRows()
+            AddHandler View.SelectionChanged, Sub(s, e)
+                                                  ShowNavigator()
+                                                  RaiseEvent SelectionChanged(Me, e)
+                                              End Sub
+            AddHandler View.DataBindingComplete, Sub(s, e)
+                                                     FormatRows()
+                                                     ShowNavigator()
+                                                 End Sub
             AddHandler View.CurrentCellDirtyStateChanged, Sub(s, e) If TypeOf View.CurrentCell Is DataGridViewCheckBoxCell Then View.CommitEdit(DataGridViewDataErrorContexts.Commit)
             AddHandler View.CellValueChanged, AddressOf View_CellValueChanged
             AddHandler View.CellDoubleClick, AddressOf View_CellDoubleClick
@@ -697,16 +705,32 @@ Namespace Global.Janus.Windows.GridEX
             End Set
         End Property
 
-        Public Property BuiltInTexts(ByVal key As GridEXBuiltInText) As String
-            Get
-                Dim t As String = Nothing
-                texts.TryGetValue(key, t)
-                Return t
-            End Get
+        Public WriteOnly Property BuiltInTexts(ByVal key As GridEXBuiltInText) As String
             Set(ByVal value As String)
                 texts(key) = value
+                ShowNavigator()
             End Set
         End Property
+
+        ''' <summary>A line below the grid: "Datensatz: 3 von 8" from the RecordNavigator text "Datensatz:| von".</summary>
+        Public Property RecordNavigator As Boolean
+            Get
+                Return _recordNavigator
+            End Get
+            Set(ByVal value As Boolean)
+                _recordNavigator = value
+                navigator.Visible = value
+                ShowNavigator()
+            End Set
+        End Property
+
+        Private Sub ShowNavigator()
+            Dim t As String = Nothing
+            If Not texts.TryGetValue(GridEXBuiltInText.RecordNavigator, t) Then t = "Record:| of"
+            Dim parts() As String = t.Split("|"c)
+            Dim current As Integer = If(View.CurrentRow Is Nothing, 0, View.CurrentRow.Index + 1)
+            navigator.Text = parts(0) & " " & current & If(parts.Length > 1, parts(1), " /") & " " & RecordCount
+        End Sub
 
         Public Property DesignTimeLayout As GridEXLayout
             Get
@@ -803,11 +827,7 @@ Namespace Global.Janus.Windows.GridEX
             End Get
         End Property
 
-        Public Property Col As Integer
-            Get
-                If View.CurrentCell Is Nothing Then Return -1
-                Return _rootTable.Columns.IndexOf(CType(View.Columns(View.CurrentCell.ColumnIndex).Tag, GridEXColumn))
-            End Get
+        Public WriteOnly Property Col As Integer
             Set(ByVal value As Integer)
                 Dim vc As DataGridViewColumn = ViewColumn(_rootTable.Columns(value))
                 If vc IsNot Nothing AndAlso vc.Visible AndAlso View.CurrentRow IsNot Nothing Then View.CurrentCell = View.CurrentRow.Cells(vc.Index)

@@ -23,8 +23,8 @@ Namespace Global.Microsoft.Office.Interop.Word
         Public WindowState As WdWindowState
         Public ReadOnly Documents As New Documents(Me)
         Public ReadOnly Options As New Options
-        Public ReadOnly Dictionaries As New HashSet(Of String)(StringComparer.Ordinal)
-        Public ReadOnly CustomDictionary As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Microsoft", "UProof", "CUSTOM.DIC")
+        Friend ReadOnly Dictionaries As New HashSet(Of String)(StringComparer.Ordinal)
+        Friend ReadOnly CustomDictionary As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Microsoft", "UProof", "CUSTOM.DIC")
         Friend ActiveDocument As Document
 
         Public Sub New()
