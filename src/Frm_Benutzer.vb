@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 ''' <summary>
 ''' Edits one user of T_BENUTZER (TEMP_BEN.ID) or creates one (neue). With WSS.BEN.OwnUserOnly a
-''' user without the BV right edits the own row and may not change type or rights.
+''' user without the BV right edits the own row and may not change type, rights or automatic logon.
 ''' </summary>
 Public Class Frm_Benutzer
     Inherits System.Windows.Forms.Form
@@ -61,7 +61,7 @@ Public Class Frm_Benutzer
             Me.Text = "Benutzer bearbeiten"
             read_record("T_BENUTZER", TEMP_BEN.ID, fields)
         End If
-        For i As Integer = 2 To 8
+        For i As Integer = 2 To 9
             fields(i).Enabled = Not WSS.BEN.OwnUserOnly
         Next
     End Sub

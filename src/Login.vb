@@ -24,7 +24,7 @@ Public Class Login
     Private Sub Login_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             fill_ids(lst_benutzer, "select ID, KURZNAME, NAME from T_BENUTZER where aktiv = 1 order by KURZNAME")
-            lst_benutzer.SelectedIndex = Math.Max(CType(lst_benutzer.Tag, ArrayList).IndexOf(WSS.BEN.ID), 0)
+            If lst_benutzer.Items.Count > 0 Then lst_benutzer.SelectedIndex = Math.Max(CType(lst_benutzer.Tag, ArrayList).IndexOf(WSS.BEN.ID), 0)
         Catch ex As Exception
             MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Benutzer laden")
         End Try

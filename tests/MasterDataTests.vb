@@ -136,40 +136,65 @@ Public Class MasterDataTests
         MasterRecordRoundTrip("T_DOCTORS", "Empfänger löschen", "DOCTOR_ID")
     End Sub
 
+    ''' <summary>Fachbereiche are kept in the main window: tree node, then Neu, Bearbeiten, Löschen.</summary>
     <Fact>
-    Public Sub FachbereichIsCreatedAndDeleted()
-        Dim frm As New frm_fachbereich
-        frm.neu = True
+    Public Sub FachbereichIsCreatedEditedAndDeleted()
+        TestDb.NewFolder()
+        WSS.Mandant = Nothing
+        WSS.BEN = New BEN_info
+        Dim main As New FrmMain
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Cancel))
+            main.Show()
+        End Using
+        Dim show_node As Action(Of String) = Sub(text As String)
+                                                 For Each n As TreeNode In main.TreeView1.Nodes
+                                                     If n.Text = text Then main.TreeView1.SelectedNode = n
+                                                 Next
+                                             End Sub
+        show_node("Fachbereiche")
+        Assert.Equal(FrmMain.stat.fachbereich, main.status)
+
         Using d As New DialogDriver(Sub(f As Form)
                                         f.Controls("TITLE").Text = "Kardiologie"
                                         f.Controls("DESCRIPTION").Text = "Herz"
                                         Click(f, "cmd_ok")
                                     End Sub)
-            frm.ShowDialog()
+            main.tb1_btn_open.ToolItem.PerformClick()
         End Using
         Dim id As Integer = CInt(Sql("select ID from T_FACHBEREIT where TITLE = 'Kardiologie'"))
         Assert.True(id > 1)
+        ' The first entry of an empty list shows once the node is chosen again.
+        show_node("Patienten")
+        show_node("Fachbereiche")
 
-        frm = New frm_fachbereich
-        frm.id = id
         Dim loaded As String = ""
         Using d As New DialogDriver(Sub(f As Form)
                                         loaded = f.Controls("DESCRIPTION").Text
                                         f.Controls("DESCRIPTION").Text = "Herz und Kreislauf"
                                         Click(f, "cmd_ok")
                                     End Sub)
-            frm.ShowDialog()
+            SelectId(main.datagrid, id)
+            main.tb1_btn_edit.ToolItem.PerformClick()
         End Using
         Assert.Equal("Herz", loaded)
         Assert.Equal("Herz und Kreislauf", Sql("select DESCRIPTION from T_FACHBEREIT where ID = @p0", id))
 
-        Dim sel As frm_select = OpenList("T_FACHBEREIT")
-        Using d As New DialogDriver()
-            SelectId(sel.datagrid, id)
-            sel.delete_entry()
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Yes))
+            SelectId(main.datagrid, id)
+            main.tb1_btn_delete.ToolItem.PerformClick()
         End Using
         Assert.Null(Sql("select ID from T_FACHBEREIT where ID = @p0", id))
-        sel.Close()
+
+        ' Formular > Organisieren opens the form groups.
+        Dim organiser As Form = Nothing
+        Using d As New DialogDriver(Sub(f As Form)
+                                        organiser = f
+                                        f.Close()
+                                    End Sub)
+            main.mnu_formular_organisieren.PerformClick()
+        End Using
+        Assert.IsType(Of frm_groups)(organiser)
+        main.Dispose()
     End Sub
 
     <Fact>
