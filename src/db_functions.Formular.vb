@@ -106,19 +106,4 @@ Partial Module db_functions
         rpt.DataSource = ds
     End Sub
 
-    ''' <summary>Prints the form template WSS.WSF with the saved printer settings.</summary>
-    Public Sub Print_Formular(ByVal showPrintDialog As Boolean, ByVal showProgress As Boolean)
-        Try
-            Dim rpt As New ActiveReport
-            load_formular_from_DB(WSS.WSF.f_id, rpt)
-            set_extra_field(rpt)
-            patch_oledb(rpt)
-            rpt.Run(False)
-            CType(rpt.Document.Printer, System.Drawing.Printing.PrintDocument).PrinterSettings = WSS.stampante
-            rpt.Document.Print(showPrintDialog, showProgress)
-        Catch ex As Exception
-            MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Formular drucken")
-        End Try
-    End Sub
-
 End Module

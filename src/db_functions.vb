@@ -113,8 +113,11 @@ Partial Module db_functions
         AddNew_Generic_Record(table, row, False)
     End Sub
 
-    ''' <summary>Overwrites the columns after the key column (the first) of the row whose key is id.</summary>
-    Private Sub update_after_key(ByVal table As String, ByVal values As ArrayList, ByVal id As Integer)
+    ''' <summary>
+    ''' Saves the field values of report BID: UID, title, then the fields. The values overwrite the
+    ''' columns after the key column (the first).
+    ''' </summary>
+    Public Sub Update_Berichte(ByVal table As String, ByVal values As ArrayList, ByVal BID As Integer)
         Dim sql As String = "update " & table
         Try
             Dim cols As DataColumnCollection = table_columns(table)
@@ -124,7 +127,7 @@ Partial Module db_functions
                 sets.Add("[" & cols(i + 1).ColumnName & "] = ?")
                 cmd.Parameters.AddWithValue("?", column_value(cols(i + 1), values(i)))
             Next
-            cmd.Parameters.AddWithValue("?", id)
+            cmd.Parameters.AddWithValue("?", BID)
             sql &= " set " & String.Join(", ", sets) & " where [" & cols(0).ColumnName & "] = ?"
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
@@ -133,14 +136,9 @@ Partial Module db_functions
         End Try
     End Sub
 
-    ''' <summary>Saves the field values of report BID: UID, title, then the fields.</summary>
-    Public Sub Update_Berichte(ByVal table As String, ByVal values As ArrayList, ByVal BID As Integer)
-        update_after_key(table, values, BID)
-    End Sub
-
     ''' <summary>Saves the T_CROSS row id with the values in column order after ID.</summary>
     Public Sub Update_Report(ByVal table As String, ByVal values As ArrayList, ByVal id As Integer)
-        update_after_key(table, values, id)
+        Update_Berichte(table, values, id)
     End Sub
 
     ''' <summary>The row of table whose key column has the value id, Nothing when there is none.</summary>

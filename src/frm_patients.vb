@@ -3,48 +3,63 @@ Imports System.Data.OleDb
 ''' Edits one patient of T_PATIENTS; neu = True creates one.
 ''' </summary>
 Public Class frm_patients
+    Inherits stammdaten_form
+
+    Public Sub New()
+        MyBase.New("T_PATIENTS", "Patient", 2, True, New String() {"ANREDEKURZ|Anrede", "ANREDELANG|Anrede lang", "NAME|Name", "VORNAME|Vorname", _
+            "ZUSATZ|Zusatz", "DATUM|Geburtsdatum", "STRASSE|Straße", "PLZ|Plz", "ORT|Ort", "LAND|Land", "TEL|Telefon", _
+            "MOBIL|Mobil", "FAX|Fax", "EMAIL|E-Mail", "WEB|Web", "FIRMA|Firma", "MANDANT|Mandant"}, _
+            New DateTimePicker With {.Name = "DATUM", .Format = DateTimePickerFormat.Short, .ShowCheckBox = True, .Checked = False})
+    End Sub
+End Class
+
+''' <summary>
+''' The master-data dialogs: edits row id of table, or creates one when neu. fields(name_index) must
+''' not be empty; a new row gets WSS.Mandant in the field MANDANT.
+''' </summary>
+Public Class stammdaten_form
     Inherits System.Windows.Forms.Form
     Public id As Integer
     Public neu As Boolean
     Friend WithEvents cmd_ok As New Button
     Friend WithEvents cmd_cancel As New Button
     Friend fields As Control()
+    Private table, caption As String
+    Private name_index As Integer
+    Private with_aktiv As Boolean
 
-    Public Sub New()
+    Public Sub New(ByVal table As String, ByVal caption As String, ByVal name_index As Integer, ByVal with_aktiv As Boolean, ByVal defs As String(), ByVal ParamArray special As Control())
         MyBase.New()
-        Dim datum As New DateTimePicker
-        datum.Name = "DATUM"
-        datum.Format = DateTimePickerFormat.Short
-        datum.ShowCheckBox = True
-        datum.Checked = False
-        fields = layout_fields(Me, New String() {"ANREDEKURZ|Anrede", "ANREDELANG|Anrede lang", "NAME|Name", "VORNAME|Vorname", _
-            "ZUSATZ|Zusatz", "DATUM|Geburtsdatum", "STRASSE|Straße", "PLZ|Plz", "ORT|Ort", "LAND|Land", "TEL|Telefon", _
-            "MOBIL|Mobil", "FAX|Fax", "EMAIL|E-Mail", "WEB|Web", "FIRMA|Firma", "MANDANT|Mandant"}, datum)
+        Me.table = table
+        Me.caption = caption
+        Me.name_index = name_index
+        Me.with_aktiv = with_aktiv
+        fields = layout_fields(Me, defs, special)
         place_buttons(Me, cmd_ok, cmd_cancel, fields.Length)
     End Sub
 
-    Private Sub frm_patients_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub stammdaten_form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If neu Then
-            Me.Text = "Neuer Patient"
-            If WSS.Mandant <> "Alle" Then fields(16).Text = WSS.Mandant
+            Me.Text = "Neuer " & caption
+            If WSS.Mandant <> "Alle" And Controls.ContainsKey("MANDANT") Then Controls("MANDANT").Text = WSS.Mandant
         Else
-            Me.Text = "Patient bearbeiten"
-            read_record("T_PATIENTS", id, fields)
+            Me.Text = caption & " bearbeiten"
+            read_record(table, id, fields)
         End If
     End Sub
 
     Private Sub cmd_ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_ok.Click
-        If Trim(fields(2).Text) = "" Then
+        If Trim(fields(name_index).Text) = "" Then
             MsgBox("Bitte geben Sie einen Namen ein.", MsgBoxStyle.Exclamation, Me.Text)
             Exit Sub
         End If
         Try
-            id = save_record("T_PATIENTS", id, neu, fields)
+            id = save_record(table, id, neu, fields, with_aktiv)
             neu = False
             Me.DialogResult = DialogResult.OK
             Me.Close()
         Catch ex As Exception
-            MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Patient speichern")
+            MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: " & caption & " speichern")
         End Try
     End Sub
 End Class

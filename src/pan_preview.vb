@@ -34,31 +34,16 @@ Public Class pan_preview
     ''' <summary>Runs the editor's report with its field values and shows its pages.</summary>
     Public Sub show_berichte_from_editor()
         rpt2 = rpt
-        db_functions.patch_oledb(rpt2)
-        db_functions.set_rpt_query(WSS.WSC, rpt2)
-        db_functions.set_extra_field(rpt2)
-        set_watermark(rpt2, WSS.WSC.status)
-        rpt2.Run(False)
+        db_functions.run_report(rpt2, WSS.WSC)
         Viewer1.Document = rpt2.Document
     End Sub
 
     ''' <summary>FrmMain: True shows the report WSS.WSC, False the form template WSS.WSF.</summary>
     Public Sub show_preview(ByVal bericht As Boolean)
         Try
-            rpt2 = New ActiveReport
-            If bericht Then
-                If WSS.WSC.f_id = 0 Then Viewer1.Document = Nothing : Exit Sub
-                db_functions.load_formular_from_DB(WSS.WSC.f_id, rpt2)
-                db_functions.load_rpt_values_from_database("BERICHT_" & CStr(WSS.WSC.f_id), WSS.WSC, rpt2)
-                db_functions.set_rpt_query(WSS.WSC, rpt2)
-                set_watermark(rpt2, WSS.WSC.status)
-            Else
-                If WSS.WSF.f_id = 0 Then Viewer1.Document = Nothing : Exit Sub
-                db_functions.load_formular_from_DB(WSS.WSF.f_id, rpt2)
-            End If
-            db_functions.patch_oledb(rpt2)
-            db_functions.set_extra_field(rpt2)
-            rpt2.Run(False)
+            Dim f_id As Integer = If(bericht, WSS.WSC.f_id, WSS.WSF.f_id)
+            If f_id = 0 Then Viewer1.Document = Nothing : Exit Sub
+            rpt2 = db_functions.open_report(f_id, If(bericht, WSS.WSC, Nothing))
             Viewer1.Document = rpt2.Document
         Catch ex As Exception
             MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Vorschau")

@@ -1,9 +1,8 @@
 Imports System.IO
-Imports System.Linq
-Imports System.Text
 
 ''' <summary>Issue 4: the database behind the program's own callers, on a fresh database per test.</summary>
 Public Class DatabaseTests
+    Inherits FormTest
 
     <Fact>
     Public Sub FirstStartGivesTheDemoAndLogsOnTheAdministrator()
@@ -28,80 +27,6 @@ Public Class DatabaseTests
         Assert.Equal(3, WSS.BEN.Art)
         Assert.True(WSS.BEN.BV And WSS.BEN.BS And WSS.BEN.BF And WSS.BEN.FB And WSS.BEN.TB)
         Assert.Equal(2, WSS.BEN.BA)
-    End Sub
-
-    Private Function NewTextModuleFile(ByVal text As String) As String
-        Dim file As String = Path.Combine(WSS.AppPath, "txb.xml")
-        IO.File.WriteAllBytes(file, Encoding.Unicode.GetBytes(text))
-        WSS.TXB = New TXB_info With {.name = "Befund", .description = "Knie", .Author_ID = 1, .user_version = 1, .Status_ID = 1}
-        Return file
-    End Function
-
-    <Fact>
-    Public Sub TextModuleIsWrittenAndReadBack()
-        TestDb.Create()
-        db_functions.sql_cmd("insert into T_ZUORDNUNG values (0)", False)
-        Dim file As String = NewTextModuleFile("<textbaustein><knoten text=""Knie""/></textbaustein>")
-        db_file.Write_TXB_To_DB(file)
-        Assert.Equal(3000, WSS.TXB.ID)
-        Assert.Equal("Befund", db_functions.one_shot_query("select name from T_TXB where ID = 3000", False))
-        Assert.Equal("3000", db_functions.one_shot_query("select ID from T_ZUORDNUNG", False))
-
-        Dim back As String = Path.Combine(WSS.AppPath, "back.xml")
-        Assert.True(db_file.read_txb_from_DB(back, "3000"))
-        Assert.StartsWith("<textbaustein><knoten text=""Knie""/></textbaustein>", IO.File.ReadAllText(back, Encoding.Unicode))
-    End Sub
-
-    <Fact>
-    Public Sub TextModuleUpdateGoesThroughTheCommandBuilder()
-        TestDb.Create()
-        Dim file As String = NewTextModuleFile("<textbaustein/>")
-        db_file.Write_TXB_To_DB(file)
-        IO.File.WriteAllBytes(file, Encoding.Unicode.GetBytes("<textbaustein><knoten text=""Hüfte""/></textbaustein>"))
-        WSS.TXB.name = "Befund Hüfte"
-        WSS.TXB.user_version = 2
-        db_file.update_txb_to_DB(file)
-        Assert.Equal("Befund Hüfte", db_functions.one_shot_query("select name from T_TXB where ID = 3000", False))
-        Assert.Equal("2", db_functions.one_shot_query("select user_version from T_TXB where ID = 3000", False))
-        Assert.Contains("Hüfte", db_functions.one_shot_query("select bin from T_TXB where ID = 3000", False))
-        Assert.Equal("1", db_functions.one_shot_query("select count(*) from T_TXB", False))
-    End Sub
-
-    <Fact>
-    Public Sub ListOfTablesFillsItsLists()
-        TestDb.Create()
-        Dim lot As New list_of_tables
-        Dim tables As New ArrayList
-        lot.get_tables(WSS.access_connection, tables)
-        Assert.True(tables.Contains("T_BENUTZER") And tables.Contains("t_config"))
-        Dim lbox As New ListBox
-        lot.Fill_ListBox_With_Sql(WSS.access_connection, "select DESCRIPTION from T_ART order by ID", lbox)
-        Assert.Equal(New Object() {"Autor", "Mitarbeiter", "Administrator"}, lbox.Items.Cast(Of Object).ToArray())
-    End Sub
-
-    <Fact>
-    Public Sub AccessDialectRunsOnTheDatabase()
-        TestDb.Create()
-        ' #date#, a number given as text, then Format, left, Like '*' and count (x)
-        db_functions.sql_cmd("insert into T_PATIENTS (ID, NAME, VORNAME, DATUM, AKTIV) values (3000, 'Muster', 'Eva', #3/5/2001#, '1')", False)
-        Assert.Equal("05.03.2001", db_functions.one_shot_query("select Format(datum, 'dd.mm.yyyy') from T_PATIENTS where ID = 3000", False))
-        Assert.Equal("05.03.2001", db_functions.one_shot_query("select top 1 left(Datum, 10) as Datum from T_PATIENTS where ID = 3000", False))
-        Assert.Equal("Muster, Eva", db_functions.one_shot_query("select (name + ', ' + vorname) from T_PATIENTS where name Like 'Mu*'", False))
-        Assert.Equal("1", db_functions.one_shot_query("select count (ID) from T_PATIENTS where aktiv = 1", False))
-        Assert.Equal("(ohne IK)", db_functions.one_shot_query("select iif(isnull(mandant), '(ohne IK)', mandant) from T_PATIENTS where ID = 3000", False))
-        Assert.Equal("Mitarbeiter", db_functions.one_shot_query("select top 1 DESCRIPTION from T_ART where ID < 3 order by ID desc", False))
-
-        ' parenthesised joins, [names], True, Yes/No as Boolean
-        Dim rdr As Object = Nothing
-        rdr = db_functions.sql_query("SELECT T_BENUTZER.NAME as [Name, Benutzer], T_BENUTZER.BV as [Benutzer verwalten], T_BA.DESCRIPTION as [Berichte anzeigen] FROM (T_BENUTZER INNER JOIN T_ART ON T_BENUTZER.ART = T_ART.ID) INNER JOIN T_BA ON T_BENUTZER.BA = T_BA.ID WHERE T_BENUTZER.STAN_BEN = true", rdr)
-        Assert.True(rdr.Read())
-        Assert.Equal("Administrator", rdr("Name, Benutzer"))
-        Assert.Equal(True, rdr("Benutzer verwalten"))
-        Assert.Equal("Alle Berichte", rdr("Berichte anzeigen"))
-        rdr.Close()
-
-        db_functions.sql_cmd("delete * from T_PATIENTS where ID = 3000", False)
-        Assert.Null(db_functions.one_shot_query("select name from T_PATIENTS where ID = 3000", False))
     End Sub
 
     <Fact>

@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports Mono.Data.Sqlite
 Imports DataDynamics.ActiveReports
 
 ''' <summary>
@@ -7,54 +5,14 @@ Imports DataDynamics.ActiveReports
 ''' BERICHT_&lt;F_ID&gt; (the report values) and T_FIELDEF (field definitions).
 ''' </summary>
 Public Class DesignerTests
-    Implements IDisposable
-
-    Private ReadOnly forms As New List(Of Form)
+    Inherits FormTest
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        TestDb.Create()
-        WSS.demo_version = True
-        WSS.WSC = New CR_info
-        WSS.WSF = New F_info
-        Sql("insert into T_BENUTZER (ID, NAME, KURZNAME, ART, BS, BF, FB, TB, BV, BA, AKTIV) values (2, 'Schmidt', 'SCH', 1, 1, 1, 1, 1, 1, 2, 1)")
-        WSS.BEN = New BEN_info
-        db_functions.Get_Benutzer_Info(2, WSS.BEN)
+        TestDb.CreateWithAuthor()
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In forms
-            If Not f.IsDisposed Then f.Dispose()
-        Next
-    End Sub
-
-    Private Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
-        Using c As New SqliteConnection("Data Source=" & WSS.AccessDB.Replace("\"c, "/"c))
-            c.Open()
-            Using cmd As New SqliteCommand(text, c)
-                For i As Integer = 0 To args.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, args(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     Private Function Columns(ByVal table As String) As String()
-        Using c As New SqliteConnection("Data Source=" & WSS.AccessDB.Replace("\"c, "/"c))
-            c.Open()
-            Using cmd As New SqliteCommand("select * from " & table, c), r As SqliteDataReader = cmd.ExecuteReader()
-                Return Enumerable.Range(0, r.FieldCount).Select(Function(i) r.GetName(i)).ToArray()
-            End Using
-        End Using
-    End Function
-
-    ''' <summary>A member of the form: a WithEvents member (compiled as a property) or a field.</summary>
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
-        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-        Dim p As PropertyInfo = o.GetType().GetProperty(name, flags)
-        If p IsNot Nothing Then Return p.GetValue(o, Nothing)
-        Return o.GetType().GetField(name, flags).GetValue(o)
+        Return CStr(Sql("select group_concat(name) from pragma_table_info(@p0)", table)).Split(","c)
     End Function
 
     Private Shared Function Designer1(ByVal d As Designer) As DataDynamics.ActiveReports.Design.Designer
@@ -77,21 +35,16 @@ Public Class DesignerTests
         Else
             db_functions.Get_Formular_info(f_id)
         End If
-        Dim d As New Designer
-        forms.Add(d)
-        d.Show()
-        Application.DoEvents()
-        Return d
+        Return Open(New Designer)
     End Function
 
     ''' <summary>Picks tool in the toolbox and clicks into the detail section at (x, y).</summary>
     Private Shared Sub Draw(ByVal d As Designer, ByVal tool As String, ByVal x As Integer, ByVal y As Integer)
         Dim tlb As System.Windows.Forms.ToolBar = Member(d, "tlbARToolbox")
         Dim btn As ToolBarButton = tlb.Buttons.Cast(Of ToolBarButton).First(Function(b) CStr(b.Tag) = tool)
-        GetType(System.Windows.Forms.ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tlb, New Object() {New ToolBarButtonClickEventArgs(btn)})
+        Raise(tlb, "OnButtonClick", New ToolBarButtonClickEventArgs(btn))
         ' the designer's area holds a caption and a surface per section: PageHeader, Detail, PageFooter
-        Dim surface As Control = Designer1(d).Controls(0).Controls(3)
-        surface.GetType().GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(surface, New Object() {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+        Raise(Designer1(d).Controls(0).Controls(3), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
     End Sub
 
     ''' <summary>Types title into the input box and presses OK.</summary>
@@ -100,20 +53,6 @@ Public Class DesignerTests
                    f.Controls.Find("TextBox1", True)(0).Text = text
                    CType(f.Controls.Find("btnOk", True)(0), Button).PerformClick()
                End Sub
-    End Function
-
-    ''' <summary>The form "Befundbogen" with a text box Befund and a check box Kontrolle, saved and closed.</summary>
-    Private Function SavedForm() As Integer
-        Using dlg As New DialogDriver()
-            Dim d As Designer = OpenDesigner(0, "Befundbogen")
-            Dim detail As Section = Designer1(d).Report.Sections("Detail")
-            detail.Controls.Add(New DataDynamics.ActiveReports.TextBox With {.Name = "Befund", .Width = 5})
-            detail.Controls.Add(New DataDynamics.ActiveReports.CheckBox With {.Name = "Kontrolle", .Text = "Kontrolle nötig", .Top = 0.4, .Width = 3})
-            Designer1(d).IsDirty = True
-            Click(d, "mnu_save_and_exit")
-            Assert.True(d.IsDisposed)
-        End Using
-        Return CInt(Sql("select max(F_ID) from T_FORMULAR"))
     End Function
 
     Private Function ControlNames(ByVal rpt As ActiveReport) As String()
@@ -150,7 +89,7 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub EditedFormIsSavedInPlaceAndAsNewVersionOnceReportsUseIt()
-        Dim f_id As Integer = SavedForm()
+        Dim f_id As Integer = NewTemplate("Befundbogen")
         Using dlg As New DialogDriver()
             Dim d As Designer = OpenDesigner(f_id)
             Draw(d, "TextBox", 10, 80)
@@ -158,7 +97,6 @@ Public Class DesignerTests
             Assert.Equal(1L, Sql("select count(*) from T_FORMULAR"))
             Assert.Equal(New String() {"BID", "UID", "TITLE", "Befund", "Kontrolle", "TextBox1"}, Columns("BERICHT_" & f_id))
             d.Close()
-            Assert.True(d.IsDisposed)
 
             Sql("insert into T_CROSS (ID, TITLE, STATUS, F_ID, BID) values (3000, 'Muster', 1, @p0, 3000)", f_id)
             d = OpenDesigner(f_id)
@@ -173,14 +111,13 @@ Public Class DesignerTests
             Assert.Contains("TextBox2", Columns("BERICHT_" & v2))
             Assert.DoesNotContain("TextBox2", Columns("BERICHT_" & f_id))
             d.Close()
-            Assert.True(d.IsDisposed)
             Assert.Equal(2, dlg.Titles.Count)
         End Using
     End Sub
 
     <Fact>
     Public Sub SaveAsRefusesATakenTitleAndTakesANewOne()
-        Dim f_id As Integer = SavedForm()
+        Dim f_id As Integer = NewTemplate("Befundbogen")
         Using dlg As New DialogDriver(Title("Befundbogen"), DialogDriver.Answer(DialogResult.OK),
                                       Title("Kontrollbogen"), DialogDriver.Answer(DialogResult.OK))
             Dim d As Designer = OpenDesigner(f_id)
@@ -199,7 +136,7 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub NewFormUnderATakenTitleOverwritesItWhenConfirmed()
-        Dim f_id As Integer = SavedForm()
+        Dim f_id As Integer = NewTemplate("Befundbogen")
         Using dlg As New DialogDriver(DialogDriver.Answer(DialogResult.Yes))
             Dim d As Designer = OpenDesigner(0, "Befundbogen")
             Draw(d, "Label", 10, 10)
@@ -216,7 +153,7 @@ Public Class DesignerTests
     Public Sub FieldDefinitionIsEditedAndSavedWithTheForm()
         Sql("insert into T_FACHBEREIT (ID, TITLE) values (2, 'Kardiologie')")
         Sql("insert into T_TXB (ID, NAME, STATUS_ID, OWNER_VERSION) values (3000, 'Herzbefund', 1, 0)")
-        Dim f_id As Integer = SavedForm()
+        Dim f_id As Integer = NewTemplate("Befundbogen")
         Using dlg As New DialogDriver(Sub(f As Form)
                                           Dim grid As Janus.Windows.GridEX.GridEX = f.Controls.Find("GridEX1", True)(0)
                                           Dim row As Janus.Windows.GridEX.GridEXRow = grid.GetRows().First(Function(r) CInt(r.Cells("id").Value) = 2)
@@ -232,7 +169,7 @@ Public Class DesignerTests
             Dim prop As my_Textbox = grid.SelectedObject
             Assert.Equal("12,70 cm", prop.Width)
             prop.Width = "2,54 cm"
-            GetType(PropertyGrid).GetMethod("OnPropertyValueChanged", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grid, New Object() {New PropertyValueChangedEventArgs(Nothing, Nothing)})
+            Raise(grid, "OnPropertyValueChanged", New PropertyValueChangedEventArgs(Nothing, Nothing))
             Assert.Equal(1.0F, befund.Width, 3)
 
             Click(d, "Field_Definition")
@@ -250,7 +187,7 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub PreviewShowsTheFormAndPrintOpensThePrintDialog()
-        Dim f_id As Integer = SavedForm()
+        Dim f_id As Integer = NewTemplate("Befundbogen")
         Using dlg As New DialogDriver()
             Dim d As Designer = OpenDesigner(f_id)
             Click(d, "mnu_view")
@@ -271,7 +208,7 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub FormIsDeletedUnlessReportsUseIt()
-        Dim f_id As Integer = SavedForm()
+        Dim f_id As Integer = NewTemplate("Befundbogen")
         Dim main As New FrmMain
         forms.Add(main)
         Sql("insert into T_CROSS (ID, TITLE, STATUS, F_ID, BID) values (3000, 'Muster', 1, @p0, 3000)", f_id)

@@ -1,4 +1,3 @@
-Imports Janus.Windows.GridEX
 Imports Mono.Data.Sqlite
 
 ''' <summary>
@@ -6,10 +5,9 @@ Imports Mono.Data.Sqlite
 ''' through its tree, grid, toolbar and menus.
 ''' </summary>
 Public Class MainWindowTests
-    Implements IDisposable
+    Inherits FormTest
 
     Private main As FrmMain
-    Private ReadOnly shown As New List(Of Form)
 
     Public Sub New()
         TestDb.NewFolder()
@@ -20,42 +18,10 @@ Public Class MainWindowTests
         Lizenzierung.licensed = False
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If main IsNot Nothing Then main.Dispose()
-        For Each f As Form In shown
-            f.Dispose()
-        Next
-    End Sub
-
-    ''' <summary>A dialog step that keeps the dialog to dispose it with the test.</summary>
-    Private Function Keep(ByVal a As Action(Of Form)) As Action(Of Form)
-        Return Sub(f As Form)
-                   shown.Add(f)
-                   a(f)
-               End Sub
-    End Function
-
-    ''' <summary>Starts the main window; the splash screen is closed at once.</summary>
     Private Sub Start()
-        main = New FrmMain
-        Using d As New DialogDriver(Keep(DialogDriver.Answer(DialogResult.Cancel)))
-            main.Show()
-        End Using
+        main = StartMain()
+        forms.Add(main)
     End Sub
-
-    ''' <summary>Runs on the database, or before the first start on the template it is copied from.</summary>
-    Private Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
-        Dim db As String = If(IO.File.Exists(WSS.AccessDB), WSS.AccessDB, WSS.TemplateDB)
-        Using c As New SqliteConnection("Data Source=" & db.Replace("\"c, "/"c))
-            c.Open()
-            Using cmd As New SqliteCommand(text, c)
-                For i As Integer = 0 To args.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, args(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     ''' <summary>A form template 9001 with two reports on it (9101 status 1, 9102 status 2).</summary>
     Private Sub AddReports()
@@ -63,41 +29,12 @@ Public Class MainWindowTests
         Sql("insert into T_CROSS (ID, TITLE, STATUS, F_ID, BENUTZER_ID, AUTHOR_ID, DATUM) values (9101, 'Brief A', 1, 9001, 1, 1, '2024-01-02'), (9102, 'Brief B', 2, 9001, 1, 1, '2024-01-03')")
     End Sub
 
-    Private Function FindNode(ByVal nodes As TreeNodeCollection, ByVal path As String) As TreeNode
-        For Each n As TreeNode In nodes
-            If n.FullPath = path Then Return n
-            Dim found As TreeNode = FindNode(n.Nodes, path)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
     Private Sub SelectNode(ByVal path As String)
         main.TreeView1.SelectedNode = FindNode(main.TreeView1.Nodes, path)
     End Sub
 
-    Private Sub SelectId(ByVal id As Object)
-        Assert.True(main.datagrid.FindAll(New GridEXFilterCondition(main.datagrid.RootTable.Columns(0), ConditionOperator.Equal, id)) > 0)
-    End Sub
-
     Private Shared Sub MouseUp(ByVal c As Control, ByVal x As Integer, ByVal y As Integer)
-        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
-    End Sub
-
-    ''' <summary>Types the path into a file dialog and presses its Open/Save button.</summary>
-    Private Shared Sub ChooseFile(ByVal f As Form, ByVal path As String)
-        Dim all As New List(Of Control)
-        Dim walk As Action(Of Control) = Sub(c As Control)
-                                             all.Add(c)
-                                             For Each ch As Control In c.Controls
-                                                 walk(ch)
-                                             Next
-                                         End Sub
-        walk(f)
-        For Each c As Control In all
-            If c.GetType Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = path
-        Next
-        CType(f.AcceptButton, Button).PerformClick()
+        Raise(c, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
     End Sub
 
     <Fact>
@@ -108,7 +45,7 @@ Public Class MainWindowTests
         Sql("insert into T_PATIENTS (ID, NAME, AKTIV) values (5001, 'Vorher', 1)")
         Try
             Environment.SetEnvironmentVariable("COMPUTERNAME", "ANDERER-PC")
-            Using d As New DialogDriver(Keep(DialogDriver.Answer(DialogResult.OK)))
+            Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
                 main.mnu_db_backup.PerformClick()
                 Assert.Equal(1, d.Titles.Count)
             End Using
@@ -116,8 +53,8 @@ Public Class MainWindowTests
             Environment.SetEnvironmentVariable("COMPUTERNAME", pc)
         End Try
 
-        Using d As New DialogDriver(Keep(Sub(f As Form)
-                                         End Sub), Keep(Sub(f As Form) ChooseFile(f, zip)), Keep(DialogDriver.Answer(DialogResult.OK)))
+        Using d As New DialogDriver(Sub(f As Form)
+                                    End Sub, DialogDriver.ChooseFile(zip), DialogDriver.Answer(DialogResult.OK))
             main.mnu_db_backup.PerformClick()
             Assert.Equal("Sichern", d.Titles(2))
         End Using
@@ -129,12 +66,11 @@ Public Class MainWindowTests
         Dim frm As New backupstatus
         frm.isBackup = False
         frm.mainForm = main
-        Using d As New DialogDriver(Keep(Sub(f As Form)
-                                         End Sub), Keep(Sub(f As Form) ChooseFile(f, zip)), Keep(DialogDriver.Answer(DialogResult.OK)))
+        Using d As New DialogDriver(Sub(f As Form)
+                                    End Sub, DialogDriver.ChooseFile(zip), DialogDriver.Answer(DialogResult.OK))
             frm.ShowDialog()
             Assert.Equal("Wiederherstellen", d.Titles(2))
         End Using
-        frm.Dispose()
         Assert.True(main.dbIsRestored)
         Assert.Equal("Vorher", Sql("select NAME from T_PATIENTS where ID = 5001"))
     End Sub
@@ -166,7 +102,8 @@ Public Class MainWindowTests
             End Using
         End Using
         main = New FrmMain
-        Using d As New DialogDriver(Keep(DialogDriver.Answer(DialogResult.Cancel)), Keep(Sub(f As Form) CType(f.Controls("cmd_new"), Button).PerformClick()), Keep(DialogDriver.Answer(DialogResult.OK)))
+        forms.Add(main)
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Cancel), Sub(f As Form) CType(f.Controls("cmd_new"), Button).PerformClick(), DialogDriver.Answer(DialogResult.OK))
             main.Show()
             Assert.Equal(3, d.Titles.Count)
         End Using
@@ -196,7 +133,7 @@ Public Class MainWindowTests
         Start()
         SelectNode("Berichte")
         Assert.Equal(2, main.datagrid.RowCount)
-        SelectId(9101)
+        SelectId(main.datagrid, 9101)
         Assert.Equal(9101, WSS.WSC.CR_ID)
         main.cm_status_2.PerformClick()
         Assert.Equal(2L, Sql("select STATUS from T_CROSS where ID = 9101"))
@@ -204,12 +141,12 @@ Public Class MainWindowTests
         MouseUp(main.datagrid, 5, 5)
         SelectNode("Patienten")
         SelectNode("Berichte")
-        SelectId(9101)
+        SelectId(main.datagrid, 9101)
         main.cm_status_1.PerformClick()
         Assert.Equal("9101", main.datagrid.SelectedItems(0).GetRow.Cells(0).Text)
 
         WSS.BEN.BF = False
-        SelectId(9101)
+        SelectId(main.datagrid, 9101)
         Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
             main.mnu_status_3.PerformClick()
             Assert.Equal(1, d.Titles.Count)
@@ -222,7 +159,7 @@ Public Class MainWindowTests
         AddReports()
         Start()
         SelectNode("Berichte")
-        SelectId(9102)
+        SelectId(main.datagrid, 9102)
         Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Yes))
             main.tb1_btn_delete.ToolItem.PerformClick()
         End Using
@@ -291,7 +228,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub AWrongLicenceCodeIsRefused()
         Start()
-        Using d As New DialogDriver(Keep(Sub(f As Form)
+        Using d As New DialogDriver(Sub(f As Form)
                                         Dim lic As Frm_Lizenzierung = f
                                         lic.txt_name.Text = "Praxis Muster"
                                         lic.txt_IK.Text = "123456789"
@@ -301,7 +238,7 @@ Public Class MainWindowTests
                                                                               lic.cmd_ok.PerformClick()
                                                                               lic.cmd_cancel.PerformClick()
                                                                           End Sub))
-                                    End Sub), Keep(DialogDriver.Answer(DialogResult.OK)))
+                                    End Sub, DialogDriver.Answer(DialogResult.OK))
             main.mnu_lizenzierung.PerformClick()
             Assert.Equal(2, d.Titles.Count)
             Assert.Equal(d.Titles(0), d.Titles(1))

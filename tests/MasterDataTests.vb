@@ -1,46 +1,7 @@
-Imports Janus.Windows.GridEX
-Imports Mono.Data.Sqlite
-
-''' <summary>
-''' Answers the modal dialogs the program opens during a test, one step per dialog in order;
-''' dialogs beyond the steps are cancelled.
-''' </summary>
-Friend Class DialogDriver
-    Implements IDisposable
-    Private ReadOnly steps As New Queue(Of Action(Of Form))
-    Private ReadOnly seen As New List(Of Form)
-    Public ReadOnly Titles As New List(Of String)
-    Private WithEvents tmr As New Timer With {.Interval = 50}
-
-    Public Sub New(ByVal ParamArray actions() As Action(Of Form))
-        For Each a As Action(Of Form) In actions
-            steps.Enqueue(a)
-        Next
-        tmr.Start()
-    End Sub
-
-    Public Shared Function Answer(ByVal result As DialogResult) As Action(Of Form)
-        Return Sub(f As Form) f.DialogResult = result
-    End Function
-
-    Private Sub tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmr.Tick
-        For Each f As Form In New ArrayList(Application.OpenForms)
-            If f.Modal AndAlso f.Visible AndAlso Not seen.Contains(f) Then
-                seen.Add(f)
-                Titles.Add(f.Text)
-                If steps.Count > 0 Then steps.Dequeue()(f) Else f.DialogResult = DialogResult.Cancel
-                Exit For
-            End If
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        tmr.Stop()
-        tmr.Dispose()
-    End Sub
-End Class
-
+''' <summary>Master data: patients, recipients and users in frm_select, Fachbereiche in the main window, form groups.</summary>
 Public Class MasterDataTests
+    Inherits FormTest
+
     Public Sub New()
         TestDb.Create()
         WSS.Mandant = "Alle"
@@ -48,32 +9,12 @@ Public Class MasterDataTests
         WSS.BEN.OwnUserOnly = False
     End Sub
 
-    Private Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
-        Using c As New SqliteConnection("Data Source=" & WSS.AccessDB.Replace("\"c, "/"c))
-            c.Open()
-            Using cmd As New SqliteCommand(text, c)
-                For i As Integer = 0 To args.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, args(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     Private Shared Sub Click(ByVal f As Form, ByVal name As String)
         CType(f.Controls(name), Button).PerformClick()
     End Sub
 
-    Private Shared Sub SelectId(ByVal grid As GridEX, ByVal id As Object)
-        Assert.True(grid.FindAll(New GridEXFilterCondition(grid.RootTable.Columns(0), ConditionOperator.Equal, id)) > 0)
-    End Sub
-
     Private Function OpenList(ByVal table As String) As frm_select
-        Dim sel As New frm_select
-        sel.table = table
-        sel.show_select_button = False
-        sel.Show()
-        Return sel
+        Return Open(New frm_select With {.table = table, .show_select_button = False})
     End Function
 
     ''' <summary>Neu, Bearbeiten, Auswählen and Löschen in frm_select for patients or recipients.</summary>
@@ -136,21 +77,14 @@ Public Class MasterDataTests
         MasterRecordRoundTrip("T_DOCTORS", "Empfänger löschen", "DOCTOR_ID")
     End Sub
 
-    ''' <summary>Fachbereiche are kept in the main window: tree node, then Neu, Bearbeiten, Löschen.</summary>
     <Fact>
     Public Sub FachbereichIsCreatedEditedAndDeleted()
         TestDb.NewFolder()
         WSS.Mandant = Nothing
         WSS.BEN = New BEN_info
-        Dim main As New FrmMain
-        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Cancel))
-            main.Show()
-        End Using
-        Dim show_node As Action(Of String) = Sub(text As String)
-                                                 For Each n As TreeNode In main.TreeView1.Nodes
-                                                     If n.Text = text Then main.TreeView1.SelectedNode = n
-                                                 Next
-                                             End Sub
+        Dim main As FrmMain = StartMain()
+        forms.Add(main)
+        Dim show_node As Action(Of String) = Sub(text As String) main.TreeView1.SelectedNode = FindNode(main.TreeView1.Nodes, text)
         show_node("Fachbereiche")
         Assert.Equal(FrmMain.stat.fachbereich, main.status)
 
@@ -163,7 +97,6 @@ Public Class MasterDataTests
         End Using
         Dim id As Integer = CInt(Sql("select ID from T_FACHBEREIT where TITLE = 'Kardiologie'"))
         Assert.True(id > 1)
-        ' The first entry of an empty list shows once the node is chosen again.
         show_node("Patienten")
         show_node("Fachbereiche")
 
@@ -194,7 +127,6 @@ Public Class MasterDataTests
             main.mnu_formular_organisieren.PerformClick()
         End Using
         Assert.IsType(Of frm_groups)(organiser)
-        main.Dispose()
     End Sub
 
     <Fact>
@@ -254,8 +186,7 @@ Public Class MasterDataTests
 
     <Fact>
     Public Sub FormGroupIsAddedRenamedAndDeleted()
-        Dim frm As New frm_groups
-        frm.Show()
+        Dim frm As frm_groups = Open(New frm_groups)
         For Each name As String In New String() {"Befunde", "Briefe"}
             Using d As New DialogDriver(Sub(f As Form)
                                             f.Controls("TextBox1").Text = name

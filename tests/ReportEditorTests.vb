@@ -1,67 +1,24 @@
-Imports System.Reflection
-Imports Mono.Data.Sqlite
-
-
 ''' <summary>
 ''' The report editor B_Editor_2, opened as FrmMain.Call_Report_Editor opens it, on a form template saved
 ''' through db_functions.AddNew_Formular/create_bericht_table, with the report in T_CROSS and its values in
 ''' BERICHT_&lt;F_ID&gt;.
 ''' </summary>
 Public Class ReportEditorTests
-    Implements IDisposable
+    Inherits FormTest
 
     Private ReadOnly f_id As Integer
     Private Const pat_id As Integer = 3000
-    Private ReadOnly editors As New List(Of Form)
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        TestDb.Create()
-        IO.Directory.CreateDirectory(WSS.AppPath & "\TempXML")
+        TestDb.CreateWithAuthor()
         WSS.Mandant = "Alle"
-        WSS.demo_version = True
-        WSS.WSC = New CR_info
-        WSS.WSF = New F_info
-        db_functions.sql_cmd("insert into T_BENUTZER (ID, NAME, KURZNAME, ART, BS, BF, FB, TB, BV, BA, AKTIV) values (2, 'Schmidt', 'SCH', 1, true, true, true, true, true, 2, 1)", True)
         db_functions.sql_cmd("insert into T_PATIENTS (ID, ANREDEKURZ, NAME, VORNAME, DATUM, STRASSE, PLZ, ORT, LAND, AKTIV) values (3000, 'Frau', 'Muster', 'Erika', #03/07/1985#, 'Hauptstr. 1', '12345', 'Berlin', '', 1)", True)
         db_functions.sql_cmd("insert into T_DOCTORS (ID, ANREDEKURZ, NAME, VORNAME, STRASSE, PLZ, ORT, LAND, AKTIV) values (3000, 'Herr', 'Doktor', 'Hans', 'Praxisweg 2', '54321', 'Hamburg', '', 1)", True)
-        WSS.BEN = New BEN_info
-        db_functions.Get_Benutzer_Info(2, WSS.BEN)
-
-        Dim rpt As New DataDynamics.ActiveReports.ActiveReport
-        Dim detail As DataDynamics.ActiveReports.Section = rpt.Sections("Detail")
-        detail.Controls.Add(New DataDynamics.ActiveReports.TextBox With {.Name = "Befund", .Tag = "Befund", .Top = 0.2, .Left = 0.2, .Width = 5})
-        detail.Controls.Add(New DataDynamics.ActiveReports.CheckBox With {.Name = "Kontrolle", .Tag = "Kontrolle", .Text = "Kontrolle nötig", .Top = 0.6, .Left = 0.2, .Width = 3})
-        detail.Controls.Add(New DataDynamics.ActiveReports.TextBox With {.Name = "Patient", .DataField = "Name Patient", .Top = 1.0, .Left = 0.2, .Width = 3})
-        f_id = db_functions.AddNew_Formular(rpt, 2, "Arztbrief", 1, 1)
-        db_functions.create_bericht_table(f_id, rpt)
+        f_id = NewTemplate("Arztbrief")
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In editors
-            If Not f.IsDisposed Then f.Dispose()
-        Next
-    End Sub
-
-    Private Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
-        Using c As New SqliteConnection("Data Source=" & WSS.AccessDB.Replace("\"c, "/"c))
-            c.Open()
-            Using cmd As New SqliteCommand(text, c)
-                For i As Integer = 0 To args.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, args(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     Private Shared Function Ctl(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
         Return CType(parent.Controls.Find(name, True)(0), T)
-    End Function
-
-    ''' <summary>A WithEvents member of the form (compiled as a property).</summary>
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
-        Return o.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(o, Nothing)
     End Function
 
     ''' <summary>As FrmMain.Call_Report_Editor: a new report, or the one selected in the list (Get_Cross_info, Get_Formular_info).</summary>
@@ -79,12 +36,7 @@ Public Class ReportEditorTests
             WSS.WSC.BID = 0
             WSS.WSC.status = 1
         End If
-        Dim ed As New B_Editor_2
-        ed.als_vorlage = als_vorlage
-        editors.Add(ed)
-        ed.Show()
-        Application.DoEvents()
-        Return ed
+        Return Open(New B_Editor_2 With {.als_vorlage = als_vorlage})
     End Function
 
     Private Sub Header(ByVal ed As B_Editor_2)
@@ -128,39 +80,13 @@ Public Class ReportEditorTests
         Return CInt(Sql("select max(ID) from T_CROSS"))
     End Function
 
-    Private Shared Function MessageText(ByVal f As Form) As String
-        Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-        Return If(fi Is Nothing, f.Text, CStr(fi.GetValue(f)))
-    End Function
-
-    ''' <summary>
-    ''' Fills a file dialog with path and presses its Save/Open button, after a second in which the dialog
-    ''' lists its folder (Mono's file dialog lists it on a thread of its own).
-    ''' </summary>
-    Private Shared Function ChooseFile(ByVal path As String) As Action(Of Form)
-        Return Sub(f As Form)
-                   Dim wait As New Timer With {.Interval = 1000}
-                   AddHandler wait.Tick, Sub()
-                                             wait.Dispose()
-                                             For Each c As Control In f.Controls
-                                                 If c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = path
-                                             Next
-                                             For Each c As Control In f.Controls
-                                                 If TypeOf c Is Button AndAlso (c.Text = "Save" OrElse c.Text = "Open") Then CType(c, Button).PerformClick()
-                                             Next
-                                         End Sub
-                   wait.Start()
-               End Sub
-    End Function
-
     <Fact>
     Public Sub NewReportIsSavedWithItsFieldValues()
         Using d As New DialogDriver()
             Dim ed As B_Editor_2 = OpenEditor(0)
             Header(ed)
             Fill(ed, Vals("Keine Auffälligkeiten.", True))
-            Dim fertig As Object = GetType(B_Editor_2).GetField("pan_fertig", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(ed)
-            CType(Member(fertig, "opt_status3"), RadioButton).Checked = True
+            CType(Member(Member(ed, "pan_fertig"), "opt_status3"), RadioButton).Checked = True
             Finish(ed)
             Assert.True(ed.IsDisposed)
             Dim cr_id As Integer = CInt(Sql("select max(ID) from T_CROSS"))
@@ -238,7 +164,7 @@ Public Class ReportEditorTests
             CType(Member(ed, "mnu_vorschau"), MenuItem).PerformClick()
             Application.DoEvents()
             Dim rp As Report_Preview = Application.OpenForms.OfType(Of Report_Preview)().Single()
-            editors.Add(rp)
+            forms.Add(rp)
             Assert.True(rp.Viewer1.Document.Find("Blutdruck erhöht", page))
             rp.myprint()
             Assert.Equal(WSS.msg1, drucken_text)
@@ -250,8 +176,8 @@ Public Class ReportEditorTests
     <Fact>
     Public Sub ReportIsExportedAndImportedAgain()
         Dim sbb As String = IO.Path.Combine(WSS.AppPath, "Bericht.sbb")
-        Using d As New DialogDriver(ChooseFile(sbb), DialogDriver.Answer(DialogResult.No),
-                                    ChooseFile(sbb), DialogDriver.Answer(DialogResult.Yes))
+        Using d As New DialogDriver(DialogDriver.ChooseFile(sbb), DialogDriver.Answer(DialogResult.No),
+                                    DialogDriver.ChooseFile(sbb), DialogDriver.Answer(DialogResult.Yes))
             Dim ed As B_Editor_2 = OpenEditor(0)
             Header(ed)
             Fill(ed, Vals("Exportierter Befund", True))
@@ -301,7 +227,7 @@ Public Class ReportEditorTests
                                         change(0).Text = "Patient"
                                         f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Ändern").PerformClick()
                                     End Sub, Sub(f As Form)
-                                                 msg = MessageText(f)
+                                                 msg = DialogDriver.MessageText(f)
                                                  f.DialogResult = DialogResult.OK
                                              End Sub)
             Dim ed As B_Editor_2 = OpenEditor(0)
@@ -320,7 +246,7 @@ Public Class ReportEditorTests
         Sql("insert into T_FIELDEF values (@p0, 'Befund', 1, 0, 2)", "BERICHT_" & f_id)
         Dim msg As String = Nothing
         Using d As New DialogDriver(Sub(f As Form)
-                                        msg = MessageText(f)
+                                        msg = DialogDriver.MessageText(f)
                                         f.DialogResult = DialogResult.OK
                                     End Sub)
             Dim ed As B_Editor_2 = OpenEditor(0)
@@ -343,9 +269,9 @@ Public Class ReportEditorTests
         End Using
         Assert.Equal(50L, CLng(Sql("select BERICHTE from T_BCOUNTER")))
         Dim main As New FrmMain
-        editors.Add(main)
+        forms.Add(main)
         Using d As New DialogDriver(Sub(f As Form)
-                                        msg = MessageText(f)
+                                        msg = DialogDriver.MessageText(f)
                                         f.DialogResult = DialogResult.OK
                                     End Sub)
             main.neue_berichte()

@@ -1,42 +1,13 @@
-Imports System.Reflection
-Imports Mono.Data.Sqlite
-
 ''' <summary>The text module editor testxml, opened as FrmMain opens it, with its database records in T_TXB.</summary>
 Public Class TextModuleTests
-    Implements IDisposable
-
-    Private ReadOnly editors As New List(Of testxml)
+    Inherits FormTest
 
     Public Sub New()
         TestDb.Create()
-        IO.Directory.CreateDirectory(WSS.AppPath & "\TempXML")
         WSS.TXB = New TXB_info
         WSS.copy_ar.Clear()
         WSS.BEN.ID = 1
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each ed As testxml In editors
-            ed.Dispose()
-        Next
-    End Sub
-
-    Private Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
-        Using c As New SqliteConnection("Data Source=" & WSS.AccessDB.Replace("\"c, "/"c))
-            c.Open()
-            Using cmd As New SqliteCommand(text, c)
-                For i As Integer = 0 To args.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, args(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
-    ''' <summary>Calls a private member of the form, as its events do.</summary>
-    Private Shared Function CallPrivate(ByVal o As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return o.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(o, args)
-    End Function
 
     ''' <summary>FrmMain "Neu": the properties dialog txb_choice first, then the editor.</summary>
     Private Function NewModule(ByVal name As String) As testxml
@@ -66,13 +37,6 @@ Public Class TextModuleTests
         Return Open(ed)
     End Function
 
-    Private Function Open(ByVal ed As testxml) As testxml
-        editors.Add(ed)
-        ed.Show()
-        Application.DoEvents()
-        Return ed
-    End Function
-
     Private Shared Sub SelectNode(ByVal ed As testxml, ByVal n As TreeNode)
         ed.TreeView1.SelectedNode = n
     End Sub
@@ -81,7 +45,7 @@ Public Class TextModuleTests
     Private Shared Function AddNode(ByVal ed As testxml, ByVal text As String) As TreeNode
         ed.mnu_new_item.PerformClick()
         ed.node_text.Text = text
-        CallPrivate(ed, "node_text_KeyDown", ed.node_text, New KeyEventArgs(Keys.Enter))
+        Raise(ed, "node_text_KeyDown", ed.node_text, New KeyEventArgs(Keys.Enter))
         Return ed.TreeView1.SelectedNode
     End Function
 
@@ -100,15 +64,6 @@ Public Class TextModuleTests
         db_functions.save_code_to_hashtable(herz, "HZ", ed.ht)
         db_functions.save_code_to_hashtable(lunge, "LU", ed.ht)
     End Sub
-
-    Private Shared Function Find(ByVal nodes As TreeNodeCollection, ByVal text As String) As TreeNode
-        For Each n As TreeNode In nodes
-            If n.Text = text Then Return n
-            Dim f As TreeNode = Find(n.Nodes, text)
-            If f IsNot Nothing Then Return f
-        Next
-        Return Nothing
-    End Function
 
     Private Shared Function Code(ByVal ed As testxml, ByVal n As TreeNode) As String
         Return CType(ed.ht(n), db_functions.s_attrib).codice
@@ -132,34 +87,19 @@ Public Class TextModuleTests
         End Using
     End Sub
 
-    ''' <summary>Answers a file dialog with the given path.</summary>
-    Private Shared Function FileAnswer(ByVal path As String) As Action(Of Form)
-        Return Sub(f As Form)
-                   FileNameBox(f).Text = path
-                   f.AcceptButton.PerformClick()
-               End Sub
-    End Function
-
-    Private Shared Function FileNameBox(ByVal c As Control) As ComboBox
-        For Each x As Control In c.Controls
-            If x.GetType() Is GetType(ComboBox) AndAlso CType(x, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then Return x
-            Dim r As ComboBox = FileNameBox(x)
-            If r IsNot Nothing Then Return r
-        Next
-        Return Nothing
-    End Function
-
     <Fact>
     Public Sub NewModuleWithNestedNodesIsSavedAndLoadedBack()
         Dim ed As testxml = NewModule("Befund Thorax")
         BuildTree(ed)
         SelectNode(ed, ed.TreeView1.Nodes(0))
         ed.txt_code.Text = "BF"
+        Sql("insert into T_ZUORDNUNG values (0)")
         Save(ed)
         Dim id As Integer = WSS.TXB.ID
         Assert.True(id > 0)
         Assert.Equal(id, CInt(Sql("select ID from T_TXB where NAME = 'Befund Thorax' and STATUS_ID = 1")))
         Assert.Equal("Befunde", Sql("select DESCRIPTION from T_TXB where ID = @p0", id))
+        Assert.Equal(id.ToString, CStr(Sql("select ID from T_ZUORDNUNG")))
         CloseEditor(ed)
 
         Dim ed2 As testxml = EditModule(id)
@@ -241,23 +181,28 @@ Public Class TextModuleTests
     End Sub
 
     <Fact>
-    Public Sub UndoThenRedo()
+    Public Sub UndoAndRedoFromMenuAndContextMenu()
         Dim ed As testxml = NewModule("Undo")
-        Dim root As TreeNode = AddNode(ed, "Befund")
-        Assert.False(ed.mnu_undo.Enabled)
+        AddNode(ed, "Befund")
+        Raise(ed.Cmenu, "OnPopup", EventArgs.Empty)
+        Assert.False(ed.mnu_undo.Enabled Or ed.c_mnu_undo.Enabled)
         AddNode(ed, "Herz")
-        Assert.True(ed.mnu_undo.Enabled)
-        Assert.False(ed.mnu_redo.Enabled)
+        Raise(ed.Cmenu, "OnPopup", EventArgs.Empty)
+        Assert.True(ed.mnu_undo.Enabled And ed.c_mnu_undo.Enabled)
+        Assert.False(ed.mnu_redo.Enabled Or ed.c_mnu_redo.Enabled)
 
-        ed.mnu_undo.PerformClick()
+        ed.c_mnu_undo.PerformClick()
         Assert.Equal(0, ed.TreeView1.Nodes(0).Nodes.Count)
-        Assert.False(ed.mnu_undo.Enabled)
-        Assert.True(ed.mnu_redo.Enabled)
+        Raise(ed.Cmenu, "OnPopup", EventArgs.Empty)
+        Assert.False(ed.mnu_undo.Enabled Or ed.c_mnu_undo.Enabled)
+        Assert.True(ed.mnu_redo.Enabled And ed.c_mnu_redo.Enabled)
 
         ed.mnu_redo.PerformClick()
         Assert.Equal(1, ed.TreeView1.Nodes(0).Nodes.Count)
         Assert.True(ed.mnu_undo.Enabled)
         Assert.False(ed.mnu_redo.Enabled)
+        ed.mnu_undo.PerformClick()
+        Assert.Equal(0, ed.TreeView1.Nodes(0).Nodes.Count)
         Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
             ed.Close()
         End Using
@@ -307,16 +252,16 @@ Public Class TextModuleTests
     Public Sub ExportedToAFileAndImportedBack()
         Dim ed As testxml = NewModule("Datei")
         BuildTree(ed)
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "txb_" & Guid.NewGuid.ToString("N") & ".xml")
-        Using d As New DialogDriver(FileAnswer(file))
+        Dim file As String = IO.Path.Combine(WSS.AppPath, "txb.xml")
+        Using d As New DialogDriver(DialogDriver.ChooseFile(file))
             ed.mnu_ExportToFile.PerformClick()
             Assert.Equal(1, d.Titles.Count)
         End Using
         Assert.True(IO.File.Exists(file))
 
-        Dim lunge As TreeNode = Find(ed.TreeView1.Nodes, "Lunge frei")
+        Dim lunge As TreeNode = FindNode(ed.TreeView1.Nodes, "Lunge frei")
         SelectNode(ed, lunge)
-        Using d As New DialogDriver(FileAnswer(file))
+        Using d As New DialogDriver(DialogDriver.ChooseFile(file))
             ed.mnu_ImportFromFile.PerformClick()
             Assert.Equal(1, d.Titles.Count)
         End Using
@@ -332,8 +277,7 @@ Public Class TextModuleTests
         Assert.Equal("LU", Code(ed, copy.Nodes(1)))
 
         ed.mnu_undo.PerformClick()
-        Assert.Equal(0, Find(ed.TreeView1.Nodes, "Lunge frei").Nodes.Count)
-        IO.File.Delete(file)
+        Assert.Equal(0, FindNode(ed.TreeView1.Nodes, "Lunge frei").Nodes.Count)
         Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
             ed.Close()
         End Using
@@ -345,7 +289,7 @@ Public Class TextModuleTests
         BuildTree(ed)
         Save(ed)
         Dim id As Integer = WSS.TXB.ID
-        SelectNode(ed, Find(ed.TreeView1.Nodes, "Herz"))
+        SelectNode(ed, FindNode(ed.TreeView1.Nodes, "Herz"))
         ed.mnu_ExportToDatabase.PerformClick()
         Assert.Equal(id, WSS.TXB.ID)
         Assert.Equal("Thorax", WSS.TXB.name)
@@ -361,34 +305,6 @@ Public Class TextModuleTests
         Assert.Equal("HZ", Code(ed2, herz))
         AssertStatus(2, herz)
         CloseEditor(ed2)
-    End Sub
-
-    <Fact>
-    Public Sub ContextMenuUndoFollowsMnuUndo()
-        Dim ed As testxml = NewModule("Kontext")
-        AddNode(ed, "Befund")
-        Dim popup As MethodInfo = GetType(ContextMenu).GetMethod("OnPopup", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
-
-        popup.Invoke(ed.Cmenu, {EventArgs.Empty})
-        Assert.False(ed.c_mnu_undo.Enabled)
-        Assert.False(ed.c_mnu_redo.Enabled)
-
-        AddNode(ed, "Herz")
-        popup.Invoke(ed.Cmenu, {EventArgs.Empty})
-        Assert.True(ed.c_mnu_undo.Enabled)
-        Assert.False(ed.c_mnu_redo.Enabled)
-
-        ed.c_mnu_undo.PerformClick()
-        Assert.Equal(0, ed.TreeView1.Nodes(0).Nodes.Count)
-        popup.Invoke(ed.Cmenu, {EventArgs.Empty})
-        Assert.False(ed.c_mnu_undo.Enabled)
-        Assert.True(ed.c_mnu_redo.Enabled)
-
-        ed.c_mnu_redo.PerformClick()
-        Assert.Equal(1, ed.TreeView1.Nodes(0).Nodes.Count)
-        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
-            ed.Close()
-        End Using
     End Sub
 
 End Class

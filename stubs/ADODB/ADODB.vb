@@ -18,11 +18,8 @@ Namespace Global.ADODB
             db.Open()
         End Sub
 
-        ''' <summary>
-        ''' The Jet user roster: one row per machine that holds the database open (COMPUTER_NAME,
-        ''' LOGIN_NAME, CONNECTED, SUSPECT_STATE). The SQLite file is held open by this process only.
-        ''' </summary>
-        Public Function OpenSchema(ByVal Schema As SchemaEnum, Optional ByVal Restrictions As Object = Nothing, Optional ByVal SchemaID As Object = Nothing) As Recordset
+        ''' <summary>The Jet user roster (COMPUTER_NAME, LOGIN_NAME, CONNECTED, SUSPECT_STATE): only this machine holds the file open.</summary>
+        Public Function OpenSchema(ByVal Schema As SchemaEnum, ByVal Restrictions As Object, ByVal SchemaID As Object) As Recordset
             If db Is Nothing OrElse db.State <> Global.System.Data.ConnectionState.Open Then Throw New InvalidOperationException("Die Verbindung ist geschlossen.")
             If Schema <> SchemaEnum.adSchemaProviderSpecific OrElse Not String.Equals(CStr(SchemaID), UserRoster, StringComparison.OrdinalIgnoreCase) Then Throw New NotSupportedException(CStr(SchemaID))
             Dim rs As New Recordset

@@ -5,7 +5,6 @@ Imports System.Drawing.Printing
 Namespace Global.DataDynamics.ActiveReports.Design
 
     Public Enum MeasurementUnits
-        Inches
         Centimeters
     End Enum
 
@@ -268,7 +267,7 @@ Namespace Global.DataDynamics.ActiveReports.Design
         Private _drawGrid As Boolean = True
         Public ReadOnly Property Report As New ActiveReport
         Public ReadOnly Property Selection As Selection
-        Public Property DesignUnits As MeasurementUnits = MeasurementUnits.Centimeters
+        Public Property DesignUnits As MeasurementUnits
         Public Property GridX As Integer = 5
         Public Property GridY As Integer = 5
         Public Property SnapGrid As Boolean = True
@@ -313,7 +312,7 @@ Namespace Global.DataDynamics.ActiveReports.Design
 
         Friend ReadOnly Property GridStep As Single
             Get
-                Return If(DesignUnits = MeasurementUnits.Centimeters, 1 / 2.54F, 1.0F) / Math.Max(1, GridX)
+                Return 1 / 2.54F / Math.Max(1, GridX)
             End Get
         End Property
 

@@ -32,10 +32,6 @@ Namespace Global.DataDynamics.ActiveReports.Document
         End Sub
     End Class
 
-    Public Class PageCollection
-        Inherits System.Collections.ObjectModel.Collection(Of Page)
-    End Class
-
     ''' <summary>The report's printer: a PrintDocument that prints the document's pages.</summary>
     Public Class Printer
         Inherits PrintDocument
@@ -73,7 +69,7 @@ Namespace Global.DataDynamics.ActiveReports.Document
 
     Public Class Document
         Public Property Name As String = ""
-        Public ReadOnly Property Pages As New PageCollection
+        Public ReadOnly Property Pages As New System.Collections.ObjectModel.Collection(Of Page)
         Public ReadOnly Property Bookmarks As New System.Collections.ObjectModel.Collection(Of Bookmark)
         Public ReadOnly Property Printer As Printer
         Friend Landscape As Boolean
@@ -132,12 +128,12 @@ Namespace Global.DataDynamics.ActiveReports.Document
                     footer = s
                 Else
                     Dim grown As New List(Of KeyValuePair(Of Single, Single))
-                    For Each c As ARControl In s.Controls.Where(Function(x) x.Visible).OrderBy(Function(x) x.Top)
+                    For Each c As ARControl In s.Controls.OrderBy(Function(x) x.Top)
                         Dim cl As ARControl = c.Clone()
                         Dim top As Single = c.Top
                         cl.Top = y + c.Top + grown.Where(Function(kv) kv.Key <= top + 0.001F).Sum(Function(kv) kv.Value)
                         Dim tb As TextBox = TryCast(c, TextBox)
-                        If tb IsNot Nothing AndAlso tb.CanGrow AndAlso s.CanGrow Then
+                        If tb IsNot Nothing AndAlso s.CanGrow Then
                             Dim h As Single = tb.TextHeight()
                             If h > c.Height Then
                                 cl.Height = h
@@ -193,7 +189,7 @@ Namespace Global.DataDynamics.ActiveReports.Document
             For Each s As Section In {header, footer}
                 If s Is Nothing Then Continue For
                 Dim top As Single = If(s Is header, mt, ph - mb - s.Height)
-                For Each c As ARControl In s.Controls.Where(Function(x) x.Visible)
+                For Each c As ARControl In s.Controls
                     Dim cl As ARControl = c.Clone()
                     cl.Left += ml
                     cl.Top += top

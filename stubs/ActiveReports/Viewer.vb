@@ -41,14 +41,10 @@ Namespace Global.DataDynamics.ActiveReports.Toolbar
         End Sub
     End Class
 
-    Public Class ToolsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of Tool)
-    End Class
-
     ''' <summary>The viewer's tool strip; each tool is one button.</summary>
     Public Class ViewerToolbar
         Inherits ToolStrip
-        Public ReadOnly Property Tools As New ToolsCollection
+        Public ReadOnly Property Tools As New System.Collections.ObjectModel.Collection(Of Tool)
         Friend Event ToolClicked(ByVal tool As Tool)
 
         Public Sub New()
@@ -70,7 +66,6 @@ End Namespace
 Namespace Global.DataDynamics.ActiveReports.Viewer
 
     Public Enum DisplayUnits
-        Classic
         Metric
     End Enum
 
@@ -83,13 +78,6 @@ Namespace Global.DataDynamics.ActiveReports.Viewer
     Public Class TableOfContents
         Friend ReadOnly Tree As New TreeView With {.Dock = DockStyle.Left, .Width = 200, .Visible = False}
         Public Property Text As String
-            Get
-                Return Tree.Tag
-            End Get
-            Set(ByVal value As String)
-                Tree.Tag = value
-            End Set
-        End Property
         Public Property Width As Integer
             Get
                 Return Tree.Width

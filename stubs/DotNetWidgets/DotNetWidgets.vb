@@ -4,16 +4,13 @@ Imports System.Windows.Forms
 
 Namespace Global.DotNetWidgets
 
-    ''' <summary>Keeps which menu items are drawn specially; the menus themselves are drawn as plain menus.</summary>
+    ''' <summary>The menus are drawn as plain menus, so no item is drawn specially.</summary>
     Public Class DotNetMenuProvider
         Inherits Component
-
-        Private ReadOnly special As New Dictionary(Of MenuItem, Boolean)
 
         Public Property OwnerForm As Form
 
         Public Sub SetDrawSpecial(ByVal item As MenuItem, ByVal value As Boolean)
-            special(item) = value
         End Sub
     End Class
 
@@ -29,13 +26,11 @@ Namespace Global.DotNetWidgets
     ''' <summary>An item of the toolbar; a separator before it shows when BeginGroup is set.</summary>
     Public MustInherit Class DotNetToolbarItem
         Friend ReadOnly ToolItem As ToolStripItem
-        Friend ReadOnly Separator As New ToolStripSeparator
-        Private _visible As Boolean = True
+        Friend ReadOnly Separator As New ToolStripSeparator With {.Available = False}
         Private _beginGroup As Boolean
 
         Protected Sub New(ByVal toolItem As ToolStripItem)
             Me.ToolItem = toolItem
-            Separator.Available = False
         End Sub
 
         Public Overridable Property Text As String
@@ -56,33 +51,23 @@ Namespace Global.DotNetWidgets
             End Set
         End Property
 
-        Public Property Enabled As Boolean
-            Get
-                Return ToolItem.Enabled
-            End Get
+        Public WriteOnly Property Enabled As Boolean
             Set(ByVal value As Boolean)
                 ToolItem.Enabled = value
             End Set
         End Property
 
-        Public Property Visible As Boolean
-            Get
-                Return _visible
-            End Get
+        Public WriteOnly Property Visible As Boolean
             Set(ByVal value As Boolean)
-                _visible = value
                 ToolItem.Available = value
                 Separator.Available = value AndAlso _beginGroup
             End Set
         End Property
 
-        Public Property BeginGroup As Boolean
-            Get
-                Return _beginGroup
-            End Get
+        Public WriteOnly Property BeginGroup As Boolean
             Set(ByVal value As Boolean)
                 _beginGroup = value
-                Separator.Available = value AndAlso _visible
+                Separator.Available = value AndAlso ToolItem.Available
             End Set
         End Property
     End Class
@@ -90,13 +75,13 @@ Namespace Global.DotNetWidgets
     Public Class DotNetToolbarButtonItem
         Inherits DotNetToolbarItem
 
+        Private _imageIndex As Integer = -1
+
         Public Property MenuInvoke As MenuItem
 
         Public Sub New()
             MyBase.New(New ToolStripButton With {.DisplayStyle = ToolStripItemDisplayStyle.ImageAndText, .TextImageRelation = TextImageRelation.ImageBeforeText})
         End Sub
-
-        Private _imageIndex As Integer = -1
 
         ''' <summary>Kept as set, whatever the size of the toolbar's image list.</summary>
         Public Property ImageIndex As Integer
@@ -109,10 +94,7 @@ Namespace Global.DotNetWidgets
             End Set
         End Property
 
-        Public Property Pushed As Boolean
-            Get
-                Return CType(ToolItem, ToolStripButton).Checked
-            End Get
+        Public WriteOnly Property Pushed As Boolean
             Set(ByVal value As Boolean)
                 CType(ToolItem, ToolStripButton).Checked = value
             End Set
@@ -149,19 +131,13 @@ Namespace Global.DotNetWidgets
             End Get
         End Property
 
-        Public Property ControlWidth As Integer
-            Get
-                Return Combo.Width
-            End Get
+        Public WriteOnly Property ControlWidth As Integer
             Set(ByVal value As Integer)
                 Combo.Width = value
             End Set
         End Property
 
-        Public Property DropDownStyle As ComboBoxStyle
-            Get
-                Return Combo.DropDownStyle
-            End Get
+        Public WriteOnly Property DropDownStyle As ComboBoxStyle
             Set(ByVal value As ComboBoxStyle)
                 Combo.DropDownStyle = value
             End Set
@@ -200,7 +176,7 @@ Namespace Global.DotNetWidgets
     Public Class DotNetToolbar
         Inherits System.Windows.Forms.Control
 
-        Friend ReadOnly Strip As New ToolStrip
+        Friend ReadOnly Strip As New ToolStrip With {.Dock = DockStyle.Fill, .GripStyle = ToolStripGripStyle.Hidden}
         Public ReadOnly Property Buttons As DotNetToolbarItemCollection
         Public Property MenuProvider As DotNetMenuProvider
 
@@ -208,16 +184,11 @@ Namespace Global.DotNetWidgets
 
         Public Sub New()
             Buttons = New DotNetToolbarItemCollection(Me)
-            Strip.Dock = DockStyle.Fill
-            Strip.GripStyle = ToolStripGripStyle.Hidden
             Controls.Add(Strip)
             Dock = DockStyle.Top
         End Sub
 
-        Public Property ImageList As ImageList
-            Get
-                Return Strip.ImageList
-            End Get
+        Public WriteOnly Property ImageList As ImageList
             Set(ByVal value As ImageList)
                 Strip.ImageList = value
             End Set

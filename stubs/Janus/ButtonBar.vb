@@ -6,7 +6,6 @@ Imports System.Drawing
 Namespace Global.Janus.Windows.ButtonBar
 
     Public Enum SelectionArea
-        Items
         Groups
     End Enum
 

@@ -5,21 +5,19 @@ Namespace Global.Janus.Windows.CalendarCombo
 
     Public Enum DateFormat
         [Short]
-        [Long]
         Custom
     End Enum
 
-    ''' <summary>Today and None ("Kein") are offered in the context menu; Delete also empties the date.</summary>
+    ''' <summary>Today and None ("Kein") are offered in the context menu.</summary>
     Public Class CalendarCombo
         Inherits DateTimePicker
 
         Private _isNullDate As Boolean
         Private _customFormat As String
         Private _dateFormat As DateFormat
-        Private _showNullButton As Boolean
         Private nulling As Boolean
         Private ReadOnly todayItem As New MenuItem("Heute")
-        Private ReadOnly noneItem As New MenuItem("Keine")
+        Private ReadOnly noneItem As New MenuItem("Keine") With {.Visible = False}
 
         Public Event TodayButtonClick(ByVal sender As Object, ByVal e As EventArgs)
         Public Event NoneButtonClick(ByVal sender As Object, ByVal e As EventArgs)
@@ -28,13 +26,18 @@ Namespace Global.Janus.Windows.CalendarCombo
         Public ReadOnly Property DropDownCalendar As New MonthCalendar
 
         Public Sub New()
-            noneItem.Visible = False
             ContextMenu = New ContextMenu(New MenuItem() {todayItem, noneItem})
             AddHandler todayItem.Click, Sub(s, e)
                                             Value = Today
                                             RaiseEvent TodayButtonClick(Me, e)
                                         End Sub
-            AddHandler noneItem.Click, Sub(s, e) SetNull(e)
+            AddHandler noneItem.Click, Sub(s, e)
+                                           IsNullDate = True
+                                           nulling = True
+                                           OnValueChanged(e)
+                                           nulling = False
+                                           RaiseEvent NoneButtonClick(Me, e)
+                                       End Sub
         End Sub
 
         ''' <summary>A date chosen by the user ends the empty state.</summary>
@@ -43,47 +46,20 @@ Namespace Global.Janus.Windows.CalendarCombo
             MyBase.OnValueChanged(e)
         End Sub
 
-        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
-            If e.KeyCode = Keys.Delete AndAlso Nullable Then
-                SetNull(e)
-                e.Handled = True
-            Else
-                MyBase.OnKeyDown(e)
-            End If
-        End Sub
-
-        Private Sub SetNull(ByVal e As EventArgs)
-            IsNullDate = True
-            nulling = True
-            OnValueChanged(e)
-            nulling = False
-            RaiseEvent NoneButtonClick(Me, e)
-        End Sub
-
-        Public Property TodayButtonText As String
-            Get
-                Return todayItem.Text
-            End Get
+        Public WriteOnly Property TodayButtonText As String
             Set(ByVal value As String)
                 todayItem.Text = value
             End Set
         End Property
 
-        Public Property NullButtonText As String
-            Get
-                Return noneItem.Text
-            End Get
+        Public WriteOnly Property NullButtonText As String
             Set(ByVal value As String)
                 noneItem.Text = value
             End Set
         End Property
 
-        Public Property ShowNullButton As Boolean
-            Get
-                Return _showNullButton
-            End Get
+        Public WriteOnly Property ShowNullButton As Boolean
             Set(ByVal value As Boolean)
-                _showNullButton = value
                 noneItem.Visible = value
             End Set
         End Property
@@ -98,10 +74,7 @@ Namespace Global.Janus.Windows.CalendarCombo
             End Set
         End Property
 
-        Public Shadows Property CustomFormat As String
-            Get
-                Return _customFormat
-            End Get
+        Public Shadows WriteOnly Property CustomFormat As String
             Set(ByVal value As String)
                 _customFormat = value
                 ShowFormat()
@@ -126,7 +99,7 @@ Namespace Global.Janus.Windows.CalendarCombo
                 Format = DateTimePickerFormat.Custom
                 MyBase.CustomFormat = _customFormat
             Else
-                Format = If(_dateFormat = DateFormat.Long, DateTimePickerFormat.Long, DateTimePickerFormat.Short)
+                Format = DateTimePickerFormat.Short
             End If
         End Sub
 
@@ -140,12 +113,8 @@ Namespace Global.Janus.Windows.CalendarCombo
             End Set
         End Property
 
-        ''' <summary>The date, or DBNull when empty.</summary>
-        Public Property BindableValue As Object
-            Get
-                If IsNullDate Then Return DBNull.Value
-                Return MyBase.Value
-            End Get
+        ''' <summary>The date, or empty for Nothing or DBNull.</summary>
+        Public WriteOnly Property BindableValue As Object
             Set(ByVal value As Object)
                 If value Is Nothing OrElse value Is DBNull.Value Then
                     IsNullDate = True
@@ -159,7 +128,7 @@ Namespace Global.Janus.Windows.CalendarCombo
             Get
                 If IsNullDate Then Return ""
                 If _dateFormat = DateFormat.Custom Then Return MyBase.Value.ToString(_customFormat)
-                Return If(_dateFormat = DateFormat.Long, MyBase.Value.ToLongDateString(), MyBase.Value.ToShortDateString())
+                Return MyBase.Value.ToShortDateString()
             End Get
             Set(ByVal value As String)
                 Dim d As Date

@@ -16,18 +16,15 @@ Namespace Global.Janus.Windows.GridEX
         RecordNavigator
     End Enum
     Public Enum FilterMode
-        None
         Automatic
     End Enum
     Public Enum SelectionMode
-        SingleSelection
         MultipleSelection
     End Enum
     Public Enum ButtonAppearance
         Regular
     End Enum
     Public Enum EditMode
-        EditOff
         EditOn
     End Enum
     Public Enum RowType
@@ -39,7 +36,6 @@ Namespace Global.Janus.Windows.GridEX
     Public Enum EditType
         [Default]
         NoEdit
-        TextBox
         CheckBox
         Combo
     End Enum
@@ -48,7 +44,6 @@ Namespace Global.Janus.Windows.GridEX
         CheckBox
     End Enum
     Public Enum CellButtonDisplayMode
-        [Default]
         ShowAlways
     End Enum
     Public Enum ButtonStyle
@@ -58,7 +53,6 @@ Namespace Global.Janus.Windows.GridEX
     Public Enum TextAlignment
         Near
         Center
-        Far
     End Enum
     Public Enum ComboStyle
         DropDown
@@ -76,26 +70,13 @@ Namespace Global.Janus.Windows.GridEX
     End Class
 
     Public Class GridEXFormatStyleCollection
-        Implements IEnumerable
-        Private ReadOnly list As New List(Of GridEXFormatStyle)
+        Inherits List(Of GridEXFormatStyle)
 
-        Default Public ReadOnly Property Item(ByVal key As String) As GridEXFormatStyle
+        Default Public Overloads ReadOnly Property Item(ByVal key As String) As GridEXFormatStyle
             Get
-                Return list.Find(Function(s) String.Equals(s.Key, key, StringComparison.OrdinalIgnoreCase))
+                Return Find(Function(s) String.Equals(s.Key, key, StringComparison.OrdinalIgnoreCase))
             End Get
         End Property
-
-        Public Sub Add(ByVal style As GridEXFormatStyle)
-            list.Add(style)
-        End Sub
-
-        Public Sub Clear()
-            list.Clear()
-        End Sub
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return list.GetEnumerator()
-        End Function
     End Class
 
     Public Class GridEXValueListItem
@@ -103,21 +84,18 @@ Namespace Global.Janus.Windows.GridEX
         Public Property Value As Object
     End Class
 
-    Public Class GridEXValueListItemCollection
-        Inherits System.Collections.ObjectModel.Collection(Of GridEXValueListItem)
-    End Class
-
     Public Class GridEXColumn
         Friend Table As GridEXTable
-        Private _key, _caption, _dataMember As String
+        Private _caption, _dataMember As String
         Private _visible As Boolean = True
         Private _width As Integer = 100
         Private _editType As EditType
         Private _columnType As ColumnType
 
+        Public Property Key As String
         Public Property Position As Integer = -1
         Public ReadOnly Property CellStyle As New GridEXFormatStyle
-        Public ReadOnly Property ValueList As New GridEXValueListItemCollection
+        Public ReadOnly Property ValueList As New List(Of GridEXValueListItem)
         Public Property HasValueList As Boolean
         Public Property EditButtonDisplayMode As CellButtonDisplayMode
         Public Property ButtonStyle As ButtonStyle
@@ -125,20 +103,9 @@ Namespace Global.Janus.Windows.GridEX
         Public Property HeaderAlignment As TextAlignment
         Public Property TextAlignment As TextAlignment
 
-        Public Property Key As String
-            Get
-                Return _key
-            End Get
-            Set(ByVal value As String)
-                _key = value
-                Changed()
-            End Set
-        End Property
-
         Public Property Caption As String
             Get
-                If _caption Is Nothing Then Return _key
-                Return _caption
+                Return If(_caption, Key)
             End Get
             Set(ByVal value As String)
                 _caption = value
@@ -148,7 +115,7 @@ Namespace Global.Janus.Windows.GridEX
 
         Public Property DataMember As String
             Get
-                If String.IsNullOrEmpty(_dataMember) Then Return _key
+                If String.IsNullOrEmpty(_dataMember) Then Return Key
                 Return _dataMember
             End Get
             Set(ByVal value As String)
@@ -236,7 +203,7 @@ Namespace Global.Janus.Windows.GridEX
             End Get
         End Property
 
-        Public Function IndexOf(ByVal column As GridEXColumn) As Integer
+        Friend Function IndexOf(ByVal column As GridEXColumn) As Integer
             Return list.IndexOf(column)
         End Function
 
@@ -268,11 +235,9 @@ Namespace Global.Janus.Windows.GridEX
     Public Class GridEXColumnSetCollection
         Inherits System.Collections.ObjectModel.Collection(Of GridEXColumnSet)
 
-        Public Overloads Function Add() As GridEXColumnSet
-            Dim s As New GridEXColumnSet
-            MyBase.Add(s)
-            Return s
-        End Function
+        Public Overloads Sub Add()
+            MyBase.Add(New GridEXColumnSet)
+        End Sub
     End Class
 
     Public Class GridEXTable
@@ -323,9 +288,8 @@ Namespace Global.Janus.Windows.GridEX
                 Dim v As Object = Value
                 If v Is Nothing OrElse v Is DBNull.Value Then Return ""
                 If col.HasValueList Then
-                    For Each item As GridEXValueListItem In col.ValueList
-                        If Convert.ToString(item.Value) = Convert.ToString(v) Then Return item.Text
-                    Next
+                    Dim item As GridEXValueListItem = col.ValueList.Find(Function(i) Convert.ToString(i.Value) = Convert.ToString(v))
+                    If item IsNot Nothing Then Return item.Text
                 End If
                 Return Convert.ToString(v)
             End Get
@@ -334,18 +298,12 @@ Namespace Global.Janus.Windows.GridEX
 
     Public Class GridEXRow
         Friend ReadOnly Grid As GridEX
-        Private ReadOnly _position As Integer
+        Public ReadOnly Property Position As Integer
 
         Friend Sub New(ByVal grid As GridEX, ByVal position As Integer)
             Me.Grid = grid
-            _position = position
+            Me.Position = position
         End Sub
-
-        Public ReadOnly Property Position As Integer
-            Get
-                Return _position
-            End Get
-        End Property
 
         Public ReadOnly Property RowType As RowType
             Get
@@ -355,7 +313,7 @@ Namespace Global.Janus.Windows.GridEX
 
         Friend ReadOnly Property DataRow As DataRowView
             Get
-                Return TryCast(Grid.View.Rows(_position).DataBoundItem, DataRowView)
+                Return TryCast(Grid.View.Rows(Position).DataBoundItem, DataRowView)
             End Get
         End Property
 
@@ -375,28 +333,22 @@ Namespace Global.Janus.Windows.GridEX
 
         Public WriteOnly Property RowStyle As GridEXFormatStyle
             Set(ByVal value As GridEXFormatStyle)
-                Grid.View.Rows(_position).DefaultCellStyle.BackColor = If(value Is Nothing, Color.Empty, value.BackColor)
+                Grid.View.Rows(Position).DefaultCellStyle.BackColor = If(value Is Nothing, Color.Empty, value.BackColor)
             End Set
         End Property
     End Class
 
     Public Class GridEXSelectedItem
         Private ReadOnly grid As GridEX
-        Private ReadOnly _position As Integer
+        Public ReadOnly Property Position As Integer
 
         Friend Sub New(ByVal grid As GridEX, ByVal position As Integer)
             Me.grid = grid
-            _position = position
+            Me.Position = position
         End Sub
 
-        Public ReadOnly Property Position As Integer
-            Get
-                Return _position
-            End Get
-        End Property
-
         Public Function GetRow() As GridEXRow
-            Return grid.GetRow(_position)
+            Return grid.GetRow(Position)
         End Function
     End Class
 
@@ -436,12 +388,10 @@ Namespace Global.Janus.Windows.GridEX
 
     Public Class GridEXFilterCondition
         Friend ReadOnly Column As GridEXColumn
-        Friend ReadOnly ConditionOperator As ConditionOperator
         Friend ReadOnly Value As Object
 
         Public Sub New(ByVal column As GridEXColumn, ByVal conditionOperator As ConditionOperator, ByVal value As Object)
             Me.Column = column
-            Me.ConditionOperator = conditionOperator
             Me.Value = value
         End Sub
     End Class
@@ -464,7 +414,7 @@ Namespace Global.Janus.Windows.GridEX
         End Sub
     End Class
 
-    ''' <summary>A grid layout: columns (order, width, visibility, caption, cell colour) and format styles as XML.</summary>
+    ''' <summary>A grid layout as XML: columns (order, width, visibility, caption, cell colour) and format styles.</summary>
     Public Class GridEXLayout
         Public Property LayoutString As String
 
@@ -476,32 +426,20 @@ Namespace Global.Janus.Windows.GridEX
             Return New GridEXLayout With {.LayoutString = xml}
         End Function
 
-        Friend Shared Function Write(ByVal table As GridEXTable, ByVal styles As GridEXFormatStyleCollection) As GridEXLayout
+        Friend Shared Function Write(ByVal table As GridEXTable) As GridEXLayout
             Dim doc As New XmlDocument
             Dim root As XmlElement = doc.AppendChild(doc.CreateElement("GridEXLayoutData"))
             Dim cols As XmlElement = root.AppendChild(doc.CreateElement("RootTable")).AppendChild(doc.CreateElement("Columns"))
-            cols.SetAttribute("Collection", "true")
             For i As Integer = 0 To table.Columns.Count - 1
                 Dim c As GridEXColumn = table.Columns(i)
                 Dim e As XmlElement = cols.AppendChild(doc.CreateElement("Column" & i))
-                e.SetAttribute("ID", c.Key)
                 AddValue(e, "Caption", c.Caption)
                 AddValue(e, "DataMember", c.DataMember)
                 AddValue(e, "Key", c.Key)
                 AddValue(e, "Position", If(c.Position < 0, i, c.Position).ToString)
                 AddValue(e, "Width", c.Width.ToString)
                 AddValue(e, "Visible", c.Visible.ToString)
-                If Not c.CellStyle.BackColor.IsEmpty Then AddValue(e.AppendChild(doc.CreateElement("CellStyle")), "BackColor", ColorText(c.CellStyle.BackColor))
-            Next
-            Dim st As XmlElement = root.AppendChild(doc.CreateElement("FormatStyles"))
-            st.SetAttribute("Collection", "true")
-            Dim n As Integer = 0
-            For Each s As GridEXFormatStyle In styles
-                Dim e As XmlElement = st.AppendChild(doc.CreateElement("Style" & n))
-                e.SetAttribute("ID", s.Key)
-                If Not s.BackColor.IsEmpty Then AddValue(e, "BackColor", ColorText(s.BackColor))
-                AddValue(e, "Key", s.Key)
-                n += 1
+                If Not c.CellStyle.BackColor.IsEmpty Then AddValue(e.AppendChild(doc.CreateElement("CellStyle")), "BackColor", New ColorConverter().ConvertToInvariantString(c.CellStyle.BackColor))
             Next
             Return New GridEXLayout With {.LayoutString = doc.OuterXml}
         End Function
@@ -551,10 +489,6 @@ Namespace Global.Janus.Windows.GridEX
             Return n.InnerText
         End Function
 
-        Private Shared Function ColorText(ByVal c As Color) As String
-            Return New ColorConverter().ConvertToInvariantString(c)
-        End Function
-
         Private Shared Function ParseColor(ByVal text As String) As Color
             Return CType(New ColorConverter().ConvertFromInvariantString(text), Color)
         End Function
@@ -570,10 +504,6 @@ Namespace Global.Janus.Windows.GridEX
         Private _rootTable As GridEXTable
         Private _dataSource As Object
         Private _allowEdit As InheritableBoolean
-        Private _rowHeaders As InheritableBoolean
-        Private _selectionMode As SelectionMode
-        Private _columnAutoResize As Boolean
-        Private _recordNavigator As Boolean
         Private syncing As Boolean
         Private ReadOnly texts As New Dictionary(Of GridEXBuiltInText, String)
 
@@ -585,7 +515,12 @@ Namespace Global.Janus.Windows.GridEX
         Public ReadOnly Property FormatStyles As New GridEXFormatStyleCollection
         Public ReadOnly Property RowFormatStyle As New GridEXFormatStyle
         Public ReadOnly Property EditorsControlStyle As New GridEXControlStyle
-        Public Property BuiltInTextsData As String
+        Public WriteOnly Property BuiltInTextsData As String
+            Set(ByVal value As String)
+                Dim m = Global.System.Text.RegularExpressions.Regex.Match(value, "<RecordNavigator>(.*?)</RecordNavigator>")
+                If m.Success Then BuiltInTexts(GridEXBuiltInText.RecordNavigator) = m.Groups(1).Value
+            End Set
+        End Property
         Public Property ContinuousScroll As Boolean
         Public Property DynamicFiltering As Boolean
         Public Property FilterMode As FilterMode
@@ -665,42 +600,27 @@ Namespace Global.Janus.Windows.GridEX
             End Set
         End Property
 
-        Public Property AllowEdit As InheritableBoolean
-            Get
-                Return _allowEdit
-            End Get
+        Public WriteOnly Property AllowEdit As InheritableBoolean
             Set(ByVal value As InheritableBoolean)
                 _allowEdit = value
                 SyncColumns()
             End Set
         End Property
 
-        Public Property RowHeaders As InheritableBoolean
-            Get
-                Return _rowHeaders
-            End Get
+        Public WriteOnly Property RowHeaders As InheritableBoolean
             Set(ByVal value As InheritableBoolean)
-                _rowHeaders = value
                 View.RowHeadersVisible = value <> InheritableBoolean.False
             End Set
         End Property
 
-        Public Property SelectionMode As SelectionMode
-            Get
-                Return _selectionMode
-            End Get
+        Public WriteOnly Property SelectionMode As SelectionMode
             Set(ByVal value As SelectionMode)
-                _selectionMode = value
-                View.MultiSelect = value = SelectionMode.MultipleSelection
+                View.MultiSelect = value = Global.Janus.Windows.GridEX.SelectionMode.MultipleSelection
             End Set
         End Property
 
-        Public Property ColumnAutoResize As Boolean
-            Get
-                Return _columnAutoResize
-            End Get
+        Public WriteOnly Property ColumnAutoResize As Boolean
             Set(ByVal value As Boolean)
-                _columnAutoResize = value
                 View.AutoSizeColumnsMode = If(value, DataGridViewAutoSizeColumnsMode.Fill, DataGridViewAutoSizeColumnsMode.None)
             End Set
         End Property
@@ -713,12 +633,8 @@ Namespace Global.Janus.Windows.GridEX
         End Property
 
         ''' <summary>A line below the grid: "Datensatz: 3 von 8" from the RecordNavigator text "Datensatz:| von".</summary>
-        Public Property RecordNavigator As Boolean
-            Get
-                Return _recordNavigator
-            End Get
+        Public WriteOnly Property RecordNavigator As Boolean
             Set(ByVal value As Boolean)
-                _recordNavigator = value
                 navigator.Visible = value
                 ShowNavigator()
             End Set
@@ -732,10 +648,7 @@ Namespace Global.Janus.Windows.GridEX
             navigator.Text = parts(0) & " " & current & If(parts.Length > 1, parts(1), " /") & " " & RecordCount
         End Sub
 
-        Public Property DesignTimeLayout As GridEXLayout
-            Get
-                Return GetLayout()
-            End Get
+        Public WriteOnly Property DesignTimeLayout As GridEXLayout
             Set(ByVal value As GridEXLayout)
                 LoadLayout(value)
             End Set
@@ -743,8 +656,8 @@ Namespace Global.Janus.Windows.GridEX
 
         ''' <summary>Builds the columns from the data source, keyed and captioned by its column names.</summary>
         Public Sub RetrieveStructure()
-            Dim table As DataTable = BoundTable()
             Dim t As New GridEXTable
+            Dim table As DataTable = TryCast(_dataSource, DataTable)
             If table IsNot Nothing Then
                 For Each dc As DataColumn In table.Columns
                     t.Columns.Add(dc.ColumnName).ColumnType = If(dc.DataType Is GetType(Boolean), ColumnType.CheckBox, ColumnType.Text)
@@ -777,7 +690,7 @@ Namespace Global.Janus.Windows.GridEX
                     If vc.Visible Then c.Width = vc.Width
                 End If
             Next
-            Return GridEXLayout.Write(_rootTable, FormatStyles)
+            Return GridEXLayout.Write(_rootTable)
         End Function
 
         Public ReadOnly Property RowCount As Integer
@@ -834,11 +747,15 @@ Namespace Global.Janus.Windows.GridEX
             End Set
         End Property
 
+        ''' <summary>Makes the row the current and only selected one; the current cell is in its leftmost visible column.</summary>
         Public Sub MoveTo(ByVal position As Object)
             Dim p As Integer = CInt(position)
             If p < 0 OrElse p >= View.Rows.Count Then Exit Sub
-            Dim vc As DataGridViewColumn = View.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
-            If vc IsNot Nothing Then View.CurrentCell = View.Rows(p).Cells(vc.Index)
+            Dim first As DataGridViewColumn = Nothing
+            For Each vc As DataGridViewColumn In View.Columns
+                If vc.Visible AndAlso (first Is Nothing OrElse vc.DisplayIndex < first.DisplayIndex) Then first = vc
+            Next
+            If first IsNot Nothing Then View.CurrentCell = View.Rows(p).Cells(first.Index)
             View.ClearSelection()
             View.Rows(p).Selected = True
         End Sub
@@ -859,8 +776,7 @@ Namespace Global.Janus.Windows.GridEX
         Public Function FindAll(ByVal condition As GridEXFilterCondition) As Integer
             Dim found As New List(Of Integer)
             For Each r As GridEXRow In GetRows()
-                Dim v As Object = r.Cells(condition.Column.Index).Value
-                If Convert.ToString(v) = Convert.ToString(condition.Value) Then found.Add(r.Position)
+                If Convert.ToString(r.Cells(condition.Column.Index).Value) = Convert.ToString(condition.Value) Then found.Add(r.Position)
             Next
             If found.Count > 0 Then
                 MoveTo(found(0))
@@ -878,12 +794,6 @@ Namespace Global.Janus.Windows.GridEX
             Return Nothing
         End Function
 
-        Private Function BoundTable() As DataTable
-            If TypeOf _dataSource Is DataTable Then Return CType(_dataSource, DataTable)
-            If TypeOf _dataSource Is DataView Then Return CType(_dataSource, DataView).Table
-            Return Nothing
-        End Function
-
         ''' <summary>Rebuilds the DataGridView columns from RootTable.</summary>
         Friend Sub SyncColumns()
             If syncing OrElse _rootTable Is Nothing Then Exit Sub
@@ -896,7 +806,7 @@ Namespace Global.Janus.Windows.GridEX
                     Dim vc As DataGridViewColumn
                     If c.HasValueList OrElse c.EditType = EditType.Combo Then
                         Dim cc As New DataGridViewComboBoxColumn
-                        cc.DataSource = New List(Of GridEXValueListItem)(c.ValueList)
+                        cc.DataSource = c.ValueList
                         cc.DisplayMember = "Text"
                         cc.ValueMember = "Value"
                         vc = cc
@@ -906,7 +816,6 @@ Namespace Global.Janus.Windows.GridEX
                         vc = New DataGridViewTextBoxColumn
                     End If
                     vc.Tag = c
-                    vc.Name = c.Key
                     vc.DataPropertyName = c.DataMember
                     vc.HeaderText = c.Caption
                     vc.Visible = c.Visible

@@ -42,8 +42,6 @@ Namespace Global.Janus.Windows.GridEX.EditControls
         Inherits EditBase
 
         Private ReadOnly box As New ComboBox
-        Private _dataSource As Object
-        Private _comboStyle As ComboStyle
         Private layoutColumns As New List(Of String)
 
         Public Event ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -65,22 +63,16 @@ Namespace Global.Janus.Windows.GridEX.EditControls
             AddHandler box.SelectedIndexChanged, Sub(s, e) RaiseEvent ValueChanged(Me, e)
             AddHandler box.Click, Sub(s, e) OnClick(e)
             AddHandler box.KeyPress, Sub(s, e) OnKeyPress(e)
-            AddHandler box.TextChanged, Sub(s, e) OnTextChanged(e)
             AddHandler box.DrawItem, AddressOf DrawListItem
         End Sub
 
-        Public Property DataSource As Object
-            Get
-                Return _dataSource
-            End Get
+        ''' <summary>A DataSet (its DataMember table) or a DataTable; the list shows the layout's columns, else all.</summary>
+        Public WriteOnly Property DataSource As Object
             Set(ByVal value As Object)
-                _dataSource = value
-                Dim table As DataTable = Nothing
+                Dim table As DataTable = TryCast(value, DataTable)
                 If TypeOf value Is DataSet Then
                     Dim ds As DataSet = CType(value, DataSet)
                     table = If(String.IsNullOrEmpty(DataMember), ds.Tables(0), ds.Tables(DataMember))
-                ElseIf TypeOf value Is DataTable Then
-                    table = CType(value, DataTable)
                 End If
                 box.Items.Clear()
                 Dim names As New List(Of String)(layoutColumns)
@@ -110,19 +102,13 @@ Namespace Global.Janus.Windows.GridEX.EditControls
             Set(ByVal value As Object)
                 Dim index As Integer = -1
                 If value IsNot Nothing AndAlso Not String.IsNullOrEmpty(ValueMember) Then
-                    For i As Integer = 0 To DropDownList.Rows.Count - 1
-                        If Convert.ToString(DropDownList.Rows(i)(ValueMember)) = Convert.ToString(value) Then index = i : Exit For
-                    Next
+                    index = DropDownList.Rows.FindIndex(Function(r) Convert.ToString(r(ValueMember)) = Convert.ToString(value))
                 End If
                 box.SelectedIndex = index
             End Set
         End Property
 
-        Public Property SelectedItem As Object
-            Get
-                If box.SelectedIndex < 0 Then Return Nothing
-                Return CType(box.SelectedItem, ListEntry).Row
-            End Get
+        Public WriteOnly Property SelectedItem As Object
             Set(ByVal value As Object)
                 box.SelectedIndex = DropDownList.Rows.IndexOf(TryCast(value, DataRowView))
             End Set
@@ -137,14 +123,10 @@ Namespace Global.Janus.Windows.GridEX.EditControls
             End Set
         End Property
 
-        Public Property ComboStyle As ComboStyle
+        Public ReadOnly Property ComboStyle As ComboStyle
             Get
-                Return _comboStyle
+                Return If(box.DropDownStyle = ComboBoxStyle.DropDownList, ComboStyle.DropDownList, ComboStyle.DropDown)
             End Get
-            Set(ByVal value As ComboStyle)
-                _comboStyle = value
-                box.DropDownStyle = If(value = ComboStyle.DropDownList, ComboBoxStyle.DropDownList, ComboBoxStyle.DropDown)
-            End Set
         End Property
 
         Public Property DroppedDown As Boolean

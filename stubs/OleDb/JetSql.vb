@@ -26,13 +26,11 @@ Namespace Global.System.Data.OleDb
             ' string literals and [names] are left alone; German dates in literals become ISO dates
             Dim s As String = Regex.Replace(sql, "'(?:[^']|'')*'|\[[^\]]*\]", Function(m) Hold(lits, GermanDate(m.Value)))
             s = Regex.Replace(s, "#([^#]+)#", Function(m) Hold(lits, "'" & ToDb(Date.Parse(m.Groups(1).Value, Inv)) & "'"))
-            s = Regex.Replace(s, "(\blike\s+)\x01(\d+)\x01", Function(m) m.Groups(1).Value & Hold(lits, Held(lits, m, 2).Replace("*", "%").Replace("?", "_")), IC)
             s = Regex.Replace(s, "\bdelete\s+\*\s+from\b", "DELETE FROM", IC)
             s = Regex.Replace(s, "\btrue\b", "1", IC)
             s = Regex.Replace(s, "\bfalse\b", "0", IC)
             s = Regex.Replace(s, "\bisnull\s*\(([^()]*)\)", "($1 IS NULL)", IC)
             s = Regex.Replace(s, "\s*\+\s*(?=\x01)|(?<=\x01)\s*\+\s*", " || ")
-            s = Regex.Replace(s, "\b(count|max|min|sum)\s+\(", "$1(", IC)
             Dim top As New Regex("\bselect\s+(distinct\s+)?top\s+(\d+)\s+", IC)
             Dim t As Match = top.Match(s)
             While t.Success
@@ -64,23 +62,14 @@ Namespace Global.System.Data.OleDb
             Return literal
         End Function
 
-        ''' <summary>Access Format codes (yyyy, dd, mm, hh, nn, ss; mm after hours = minutes) to strftime.</summary>
+        ''' <summary>Access Format codes (yyyy, dd, hh; mm after hh = minutes, else month) to strftime.</summary>
         Private Shared Function StrfTime(ByVal literal As String) As String
             Dim afterHour As Boolean = False
-            Return Regex.Replace(literal.Trim("'"c), "yyyy|yy|dd|hh|nn|ss|mm", Function(m)
-                                                                           Dim code As String = m.Value.ToLowerInvariant()
-                                                                           Dim wasHour As Boolean = afterHour
-                                                                           afterHour = (code = "hh")
-                                                                           Select Case code
-                                                                               Case "yyyy" : Return "%Y"
-                                                                               Case "yy" : Return "%y"
-                                                                               Case "dd" : Return "%d"
-                                                                               Case "hh" : Return "%H"
-                                                                               Case "nn" : Return "%M"
-                                                                               Case "ss" : Return "%S"
-                                                                               Case Else : Return If(wasHour, "%M", "%m")
-                                                                           End Select
-                                                                       End Function, IC)
+            Return Regex.Replace(literal.Trim("'"c), "yyyy|dd|hh|mm", Function(m)
+                                                                  Dim code As String = m.Value.ToLowerInvariant(), minutes As Boolean = afterHour
+                                                                  afterHour = code = "hh"
+                                                                  Return If(code = "yyyy", "%Y", If(code = "dd", "%d", If(code = "hh", "%H", If(minutes, "%M", "%m"))))
+                                                              End Function, IC)
         End Function
 
         ''' <summary>A .NET value as SQLite stores it: Yes/No as 1/0, dates as ISO text.</summary>

@@ -18,7 +18,6 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbConnection
-        Implements IDisposable
         Public Property ConnectionString As String = ""
         Friend Db As SqliteConnection
 
@@ -34,17 +33,10 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
-        ''' <summary>The Jet Data Source as a path the native library can open.</summary>
-        Public ReadOnly Property DataSource As String
-            Get
-                Dim m = Global.System.Text.RegularExpressions.Regex.Match(ConnectionString, "Data Source\s*=\s*([^;]*)", Global.System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                Return m.Groups(1).Value.Trim().Replace("\"c, "/"c)
-            End Get
-        End Property
-
+        ''' <summary>Opens the Jet Data Source, with / for \, as an SQLite file.</summary>
         Public Sub Open()
             If Db IsNot Nothing Then Throw New InvalidOperationException("Die Verbindung ist bereits geöffnet.")
-            Dim file As String = DataSource
+            Dim file As String = Global.System.Text.RegularExpressions.Regex.Match(ConnectionString, "Data Source\s*=\s*([^;]*)", Global.System.Text.RegularExpressions.RegexOptions.IgnoreCase).Groups(1).Value.Trim().Replace("\"c, "/"c)
             If Not Global.System.IO.File.Exists(file) Then Throw New OleDbException("Die Datei '" & file & "' konnte nicht gefunden werden.", Nothing)
             Dim c As New SqliteConnection("Data Source=" & file & ";Version=3")
             Try
@@ -65,10 +57,6 @@ Namespace Global.System.Data.OleDb
             If Db Is Nothing Then Exit Sub
             Db.Dispose()
             Db = Nothing
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
         End Sub
 
         ''' <summary>Only the Tables schema: TABLE_NAME in column 2, TABLE_TYPE "TABLE" or "VIEW".</summary>
@@ -92,35 +80,20 @@ Namespace Global.System.Data.OleDb
         End Function
     End Class
 
-    Public Class OleDbParameter
-        Public Property ParameterName As String
-        Public Property Value As Object
-        Public Sub New(ByVal name As String, ByVal value As Object)
-            ParameterName = name
-            Me.Value = value
+    ''' <summary>The parameters' values, bound by position to the ? placeholders; their names have no effect.</summary>
+    Public Class OleDbParameterCollection
+        Inherits Global.System.Collections.Generic.List(Of Object)
+        Public Sub AddWithValue(ByVal parameterName As String, ByVal value As Object)
+            Add(value)
         End Sub
     End Class
 
-    ''' <summary>Parameters bind by position to the ? placeholders; their names have no effect.</summary>
-    Public Class OleDbParameterCollection
-        Inherits Global.System.Collections.Generic.List(Of OleDbParameter)
-        Public Function AddWithValue(ByVal parameterName As String, ByVal value As Object) As OleDbParameter
-            Dim p As New OleDbParameter(parameterName, value)
-            Add(p)
-            Return p
-        End Function
-    End Class
-
     Public Class OleDbCommand
-        Implements IDisposable
         Public Property CommandText As String
         Public Property Connection As OleDbConnection
         Public ReadOnly Property Parameters As New OleDbParameterCollection
 
         Public Sub New()
-        End Sub
-        Public Sub New(ByVal cmdText As String)
-            CommandText = cmdText
         End Sub
         Public Sub New(ByVal cmdText As String, ByVal connection As OleDbConnection)
             CommandText = cmdText
@@ -131,7 +104,7 @@ Namespace Global.System.Data.OleDb
             If Connection Is Nothing OrElse Connection.Db Is Nothing Then Throw New InvalidOperationException("Die Verbindung ist nicht geöffnet.")
             Dim cmd As New SqliteCommand(JetSql.Translate(CommandText), Connection.Db)
             For i As Integer = 0 To Parameters.Count - 1
-                cmd.Parameters.Add(New SqliteParameter("@p" & (i + 1), JetSql.ToDb(Parameters(i).Value)))
+                cmd.Parameters.Add(New SqliteParameter("@p" & (i + 1), JetSql.ToDb(Parameters(i))))
             Next
             Return cmd
         End Function
@@ -165,13 +138,12 @@ Namespace Global.System.Data.OleDb
             Return Nothing
         End Function
 
-        Public Sub Dispose() Implements IDisposable.Dispose
+        Public Sub Dispose()
         End Sub
     End Class
 
     ''' <summary>The rows are read in full when the command runs, so no lock stays on the file.</summary>
     Public Class OleDbDataReader
-        Implements IDisposable
         Private ReadOnly names As New Global.System.Collections.Generic.List(Of String)
         Private ReadOnly declared As New Global.System.Collections.Generic.List(Of Type)
         Friend ReadOnly Rows As New Global.System.Collections.Generic.List(Of Object())
@@ -202,11 +174,6 @@ Namespace Global.System.Data.OleDb
                 Return Rows.Count > 0
             End Get
         End Property
-        Public ReadOnly Property IsClosed As Boolean
-            Get
-                Return closed
-            End Get
-        End Property
 
         Public Function Read() As Boolean
             If closed Then Throw New InvalidOperationException("Der DataReader ist geschlossen.")
@@ -218,29 +185,16 @@ Namespace Global.System.Data.OleDb
             Return names(i)
         End Function
 
-        Public Function GetOrdinal(ByVal name As String) As Integer
-            Dim i As Integer = names.FindIndex(Function(n) String.Equals(n, name, StringComparison.OrdinalIgnoreCase))
-            If i < 0 Then Throw New IndexOutOfRangeException(name)
-            Return i
-        End Function
-
         Public Function GetValue(ByVal i As Integer) As Object
             If closed OrElse pos < 0 OrElse pos >= Rows.Count Then Throw New InvalidOperationException("Es ist kein Datensatz vorhanden.")
             Return Rows(pos)(i)
         End Function
 
-        Public Function IsDBNull(ByVal i As Integer) As Boolean
-            Return TypeOf GetValue(i) Is DBNull
-        End Function
-
-        Default Public ReadOnly Property Item(ByVal i As Integer) As Object
-            Get
-                Return GetValue(i)
-            End Get
-        End Property
         Default Public ReadOnly Property Item(ByVal name As String) As Object
             Get
-                Return GetValue(GetOrdinal(name))
+                Dim i As Integer = names.FindIndex(Function(n) String.Equals(n, name, StringComparison.OrdinalIgnoreCase))
+                If i < 0 Then Throw New IndexOutOfRangeException(name)
+                Return GetValue(i)
             End Get
         End Property
 
@@ -262,13 +216,9 @@ Namespace Global.System.Data.OleDb
         Public Sub Close()
             closed = True
         End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
-        End Sub
     End Class
 
     Public Class OleDbDataAdapter
-        Implements IDisposable
         Public Property SelectCommand As OleDbCommand
         Friend Builder As OleDbCommandBuilder
 
@@ -329,9 +279,6 @@ Namespace Global.System.Data.OleDb
             Return r.Rows.Count
         End Function
 
-        Public Function Update(ByVal ds As DataSet) As Integer
-            Return Update(ds.Tables("Table"))
-        End Function
         Public Function Update(ByVal ds As DataSet, ByVal srcTable As String) As Integer
             Return Update(ds.Tables(srcTable))
         End Function
@@ -340,30 +287,18 @@ Namespace Global.System.Data.OleDb
             Return Opened(Function() Builder.Apply(dt))
         End Function
 
-        Public Sub Dispose() Implements IDisposable.Dispose
+        Public Sub Dispose()
         End Sub
     End Class
 
     ''' <summary>Writes the added, changed and deleted rows of the adapter's table, keyed by its primary key.</summary>
     Public Class OleDbCommandBuilder
-        Implements IDisposable
-        Private adapter As OleDbDataAdapter
+        Private ReadOnly adapter As OleDbDataAdapter
 
-        Public Sub New()
-        End Sub
         Public Sub New(ByVal adapter As OleDbDataAdapter)
-            DataAdapter = adapter
+            Me.adapter = adapter
+            adapter.Builder = Me
         End Sub
-
-        Public Property DataAdapter As OleDbDataAdapter
-            Get
-                Return adapter
-            End Get
-            Set(ByVal value As OleDbDataAdapter)
-                adapter = value
-                If value IsNot Nothing Then value.Builder = Me
-            End Set
-        End Property
 
         Friend Function Apply(ByVal dt As DataTable) As Integer
             Dim conn = adapter.SelectCommand.Connection
@@ -404,9 +339,6 @@ Namespace Global.System.Data.OleDb
             Next
             Return n
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
 End Namespace

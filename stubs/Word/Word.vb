@@ -33,11 +33,7 @@ Namespace Global.Microsoft.Office.Interop.Word
             Next
         End Sub
 
-        Public ReadOnly Property Version() As String
-            Get
-                Return "12.0"
-            End Get
-        End Property
+        Public ReadOnly Version As String = "12.0"
 
         Public Function Dialogs() As Dialogs
             Return New Dialogs(Me)
@@ -88,20 +84,16 @@ Namespace Global.Microsoft.Office.Interop.Word
         Public Function Words() As Words
             Return New Words(Me)
         End Function
-        Public Function SpellingErrors() As ErrorList
-            Dim l As New ErrorList
+        Public Function SpellingErrors() As List(Of Match)
+            Dim l As New List(Of Match)
             For Each m As Match In Regex.Matches(Text, "\p{L}+")
                 If Not app.IsKnown(m.Value) Then l.Add(m)
             Next
             Return l
         End Function
         ' Word's grammar check flags a word written twice in a row.
-        Public Function GrammaticalErrors() As ErrorList
-            Dim l As New ErrorList
-            For Each m As Match In Regex.Matches(Text, "\b(\w+)\s+\1\b", RegexOptions.IgnoreCase)
-                l.Add(m)
-            Next
-            Return l
+        Public Function GrammaticalErrors() As List(Of Match)
+            Return Regex.Matches(Text, "\b(\w+)\s+\1\b", RegexOptions.IgnoreCase).Cast(Of Match).ToList()
         End Function
         Public Sub [Select]()
             app.ActiveDocument = Me
@@ -112,10 +104,6 @@ Namespace Global.Microsoft.Office.Interop.Word
         Public Sub Close(Optional ByVal SaveChanges As Object = Nothing)
             app.Documents.Remove(Me)
         End Sub
-    End Class
-
-    Public Class ErrorList
-        Inherits List(Of Match)
     End Class
 
     Public Class Words
