@@ -21,11 +21,12 @@ Namespace Global.Microsoft.Office.Interop.Word
     Public Class Application
         Public Visible As Boolean
         Public WindowState As WdWindowState
+        Public Top As Integer
         Public ReadOnly Documents As New Documents(Me)
         Public ReadOnly Options As New Options
         Friend ReadOnly Dictionaries As New HashSet(Of String)(StringComparer.Ordinal)
         Friend ReadOnly CustomDictionary As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Microsoft", "UProof", "CUSTOM.DIC")
-        Friend ActiveDocument As Document
+        Public ActiveDocument As Document
 
         Public Sub New()
             For Each f As String In New String() {"/usr/share/dict/ngerman", CustomDictionary}
@@ -78,9 +79,18 @@ Namespace Global.Microsoft.Office.Interop.Word
     Public Class Document
         Friend ReadOnly app As Application
         Friend Text As String = ""
+        Public Saved As Boolean
         Friend Sub New(ByVal app As Application)
             Me.app = app
         End Sub
+        Public Property Content As Object
+            Get
+                Return New Range(Me)
+            End Get
+            Set(ByVal value As Object)
+                Text = CStr(value)
+            End Set
+        End Property
         Public Function Words() As Words
             Return New Words(Me)
         End Function
@@ -121,6 +131,11 @@ Namespace Global.Microsoft.Office.Interop.Word
         Friend Sub New(ByVal doc As Document)
             Me.doc = doc
         End Sub
+        Public ReadOnly Property Text As String
+            Get
+                Return doc.Text
+            End Get
+        End Property
         Public Sub InsertBefore(ByVal Text As String)
             doc.Text = Text & doc.Text
         End Sub
