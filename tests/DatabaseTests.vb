@@ -39,4 +39,28 @@ Public Class DatabaseTests
         Assert.True(DB_Connection.Quit)
     End Sub
 
+    <Fact>
+    Public Sub AccessDialectRunsOnTheDatabase()
+        TestDb.Create()
+        ' #date#, a number given as text, then Format, left, + and count (x)
+        db_functions.sql_cmd("insert into T_PATIENTS (ID, NAME, VORNAME, DATUM, AKTIV) values (3000, 'Muster', 'Eva', #3/5/2001#, '1')", False)
+        Assert.Equal("05.03.2001", db_functions.one_shot_query("select Format(datum, 'dd.mm.yyyy') from T_PATIENTS where ID = 3000", False))
+        Assert.Equal("05.03.2001", db_functions.one_shot_query("select top 1 left(Datum, 10) as Datum from T_PATIENTS where ID = 3000", False))
+        Assert.Equal("Muster, Eva", db_functions.one_shot_query("select (name + ', ' + vorname) from T_PATIENTS where name = 'Muster'", False))
+        Assert.Equal("1", db_functions.one_shot_query("select count (ID) from T_PATIENTS where aktiv = 1", False))
+        Assert.Equal("(ohne IK)", db_functions.one_shot_query("select iif(isnull(mandant), '(ohne IK)', mandant) from T_PATIENTS where ID = 3000", False))
+        Assert.Equal("Mitarbeiter", db_functions.one_shot_query("select top 1 DESCRIPTION from T_ART where ID < 3 order by ID desc", False))
+
+        ' parenthesised joins, [names], True, Yes/No as Boolean
+        Dim rdr As Object = Nothing
+        rdr = db_functions.sql_query("SELECT T_BENUTZER.NAME as [Name, Benutzer], T_BENUTZER.BV as [Benutzer verwalten], T_BA.DESCRIPTION as [Berichte anzeigen] FROM (T_BENUTZER INNER JOIN T_ART ON T_BENUTZER.ART = T_ART.ID) INNER JOIN T_BA ON T_BENUTZER.BA = T_BA.ID WHERE T_BENUTZER.STAN_BEN = true", rdr)
+        Assert.True(rdr.Read())
+        Assert.Equal("Administrator", rdr("Name, Benutzer"))
+        Assert.Equal(True, rdr("Benutzer verwalten"))
+        Assert.Equal("Alle Berichte", rdr("Berichte anzeigen"))
+        rdr.Close()
+
+        db_functions.sql_cmd("delete * from T_PATIENTS where ID = 3000", False)
+        Assert.Null(db_functions.one_shot_query("select name from T_PATIENTS where ID = 3000", False))
+    End Sub
 End Class
