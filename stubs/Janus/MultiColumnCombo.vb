@@ -96,8 +96,10 @@ Namespace Global.Janus.Windows.GridEX.EditControls
         ''' <summary>The ValueMember of the selected row; setting it selects the row with that value.</summary>
         Public Property Value As Object
             Get
-                If box.SelectedIndex < 0 OrElse String.IsNullOrEmpty(ValueMember) Then Return Nothing
-                Return CType(box.SelectedItem, ListEntry).Row(ValueMember)
+                ' Text that names an entry selects it, as when typed.
+                Dim i As Integer = If(box.SelectedIndex < 0, box.FindStringExact(box.Text), box.SelectedIndex)
+                If i < 0 OrElse String.IsNullOrEmpty(ValueMember) Then Return Nothing
+                Return CType(box.Items(i), ListEntry).Row(ValueMember)
             End Get
             Set(ByVal value As Object)
                 Dim index As Integer = -1
