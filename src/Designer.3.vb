@@ -214,7 +214,7 @@ Partial Public Class Designer
                 zip = New FastZip
                 ' The non-recursive filter "Brief.rpx*" picks up both Brief.rpx and Brief.rpxtxb
                 ' in the target folder, but not the zip itself.
-                zip.CreateZip(Path.GetFileName(pfad_zip), Path.GetDirectoryName(pfad_zip), False, Path.GetFileNameWithoutExtension(rpx_File) & ".rpx*")
+                zip.CreateZip(pfad_zip, Path.GetDirectoryName(pfad_zip), False, Path.GetFileNameWithoutExtension(rpx_File) & ".rpx*")
                 File.Delete(rpx_File)
                 File.Delete(txb_file)
             End If

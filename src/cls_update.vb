@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Brings in the form templates that UPDATE.MDB beside the database holds in a newer version,
-''' asking for each with frm_update_question unless all were accepted at once.
+''' asking for each with frm_update_question; once its box is ticked, the answer given holds for the rest.
 ''' </summary>
 Public Class cls_update
     Public Shared formular_name As String
@@ -25,8 +25,8 @@ Public Class cls_update
                 Dim own As Object = cmd.ExecuteScalar()
                 If Not IsDBNull(own) AndAlso Not own Is Nothing AndAlso CInt(own) >= CInt(row("VERSION")) Then Continue For
                 formular_name = row("TITLE")
-                install_formular = alle_formular_flag
                 If Not alle_formular_flag Then
+                    install_formular = False
                     Dim frm As New frm_update_question
                     frm.ShowDialog()
                 End If

@@ -158,7 +158,11 @@ Public Class DesignerTests
                                           Dim grid As Janus.Windows.GridEX.GridEX = f.Controls.Find("GridEX1", True)(0)
                                           Dim row As Janus.Windows.GridEX.GridEXRow = grid.GetRows().First(Function(r) CInt(r.Cells("id").Value) = 2)
                                           row.Cells("check").Value = True
-                                          row.Cells("TXB").Value = "3000"
+                                          ' the text module is picked by its name in the cell's list
+                                          grid.View.CurrentCell = grid.View.Rows(row.Position).Cells(grid.RootTable.Columns("TXB").Index)
+                                          grid.View.BeginEdit(True)
+                                          CType(grid.View.EditingControl, ComboBox).SelectedIndex = 0
+                                          grid.View.EndEdit()
                                           f.Controls.OfType(Of ComboBox).Single().SelectedIndex = 2
                                           f.Controls.OfType(Of Button).Single().PerformClick()
                                       End Sub)
@@ -183,6 +187,21 @@ Public Class DesignerTests
         db_functions.load_formular_from_DB(f_id, rpt)
         Assert.Equal("2;", rpt.UserData)
         Assert.Equal(1.0F, rpt.Sections("Detail").Controls(0).Width, 3)
+    End Sub
+
+    <Fact>
+    Public Sub TemplateIsExportedToTheChosenFileAndImportedIntoAnotherForm()
+        Dim zip As String = WSS.AppPath & "\Vorlage.zip"
+        Using dlg As New DialogDriver(DialogDriver.ChooseFile(zip))
+            Click(OpenDesigner(NewTemplate("Befundbogen")), "mnu_export_templates")
+        End Using
+        Assert.True(IO.File.Exists(zip))
+        Dim f_id As Integer = db_functions.AddNew_Formular(New ActiveReport, 2, "Leer", 1, 1)
+        Using dlg As New DialogDriver(DialogDriver.ChooseFile(zip), DialogDriver.Answer(DialogResult.Yes))
+            Dim d As Designer = OpenDesigner(f_id)
+            Click(d, "mnu_import_template")
+            Assert.Equal(New String() {"Befund", "Kontrolle", "Patient"}, ControlNames(Designer1(d).Report))
+        End Using
     End Sub
 
     <Fact>

@@ -81,7 +81,7 @@ Public Class MainWindowTests
         Assert.True(IO.File.Exists(WSS.AccessDB))
         Assert.True(main.Visible)
         Assert.Equal(1, WSS.BEN.ID)
-        Assert.Equal("Benutzer: Admin (Administrator)", main.StatusBar1.Text)
+        Assert.Equal("Benutzer: Administrator (Administrator)", main.StatusBar1.Text)
         Assert.Equal("Starke Berichte 4   -   Demoversion", main.Text)
         Assert.True(WSS.demo_version)
         Assert.Equal("Berichte", main.TreeView1.SelectedNode.Text)
@@ -96,17 +96,23 @@ Public Class MainWindowTests
         rpt.SaveLayout(m)
         Using c As New SqliteConnection("Data Source=" & WSS.UpdateDB.Replace("\"c, "/"c))
             c.Open()
-            Using cmd As New SqliteCommand("insert into T_FORMULAR (F_ID, TITLE, AUTHOR_ID, VERSION, GROUP_ID, AKTIV, LAYOUT) values (7, 'Befund', 1, 2, 1, 1, @p0)", c)
+            Using cmd As New SqliteCommand("insert into T_FORMULAR (F_ID, TITLE, AUTHOR_ID, VERSION, GROUP_ID, AKTIV, LAYOUT) values (7, 'Befund', 1, 2, 1, 1, @p0), (8, 'Brief', 1, 2, 1, 1, @p0), (9, 'Bogen', 1, 2, 1, 1, @p0)", c)
                 cmd.Parameters.AddWithValue("@p0", Text.Encoding.UTF8.GetString(m.ToArray()))
                 cmd.ExecuteNonQuery()
             End Using
         End Using
         main = New FrmMain
         forms.Add(main)
-        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Cancel), Sub(f As Form) CType(f.Controls("cmd_new"), Button).PerformClick(), DialogDriver.Answer(DialogResult.OK))
+        ' The second form is kept out with "all forms" ticked, so the third is kept out without a question.
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Cancel), Sub(f As Form) CType(f.Controls("cmd_new"), Button).PerformClick(),
+                                    Sub(f As Form)
+                                        CType(f.Controls("check_all"), CheckBox).Checked = True
+                                        CType(f.Controls("cmd_old"), Button).PerformClick()
+                                    End Sub, DialogDriver.Answer(DialogResult.OK))
             main.Show()
-            Assert.Equal(3, d.Titles.Count)
+            Assert.Equal(4, d.Titles.Count)
         End Using
+        Assert.Null(Sql("select F_ID from T_FORMULAR where TITLE = 'Bogen'"))
         Dim f_id As Object = Sql("select F_ID from T_FORMULAR where TITLE = 'Befund' and VERSION = 2 and AKTIV = 1")
         Assert.NotNull(f_id)
         Assert.NotNull(Sql("select name from sqlite_master where name = 'BERICHT_' || @p0", f_id))
@@ -124,7 +130,12 @@ Public Class MainWindowTests
         Assert.Equal("Muster", main.datagrid.GetRow(0).Cells("Name").Text)
         Assert.Equal("Neuer Patient", main.tb1_btn_open.Text)
         SelectNode("Mitarbeiter")
-        Assert.Equal("Admin", main.datagrid.GetRow(0).Cells("Kurzname").Text)
+        Assert.Equal("Administrator", main.datagrid.GetRow(0).Cells("Kurzname").Text)
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
+            main.tb1_btn_delete.ToolItem.PerformClick()
+            Assert.Equal("Benutzer löschen", d.Titles(0))
+        End Using
+        Assert.Equal(1L, Sql("select AKTIV from T_BENUTZER where ID = 1"))
     End Sub
 
     <Fact>
@@ -204,11 +215,13 @@ Public Class MainWindowTests
         Start()
         SelectNode("Patienten")
         main.datagrid.RootTable.Columns("Ort").Visible = False
+        main.datagrid.ViewColumn(main.datagrid.RootTable.Columns("Name")).Width = 180
         MouseUp(main.datagrid, 5, 5)
         Assert.NotNull(Sql("select GRIDLAYOUT from T_GRIDLAYOUTS where USER_ID = 1 and GRIDNAME = 'patient'"))
         SelectNode("Empfänger")
         SelectNode("Patienten")
         Assert.False(main.datagrid.RootTable.Columns("Ort").Visible)
+        Assert.Equal(180, main.datagrid.ViewColumn(main.datagrid.RootTable.Columns("Name")).Width)
         Assert.True(main.datagrid.RootTable.Columns("Plz").Visible)
     End Sub
 

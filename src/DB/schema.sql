@@ -52,7 +52,7 @@ INSERT INTO T_DESCSTATUS VALUES (1, 'In Bearbeitung'), (2, 'Fertig zur Korrektur
 INSERT INTO T_DESCTYP VALUES (1, 'Arzt'), (2, 'Klinik'), (3, 'Sonstige');
 INSERT INTO T_DESCGROUP VALUES (1, 'Allgemein');
 INSERT INTO T_BENUTZER (ID, NAME, KURZNAME, ART, BS, BF, FB, TB, BV, BA, STAN_BEN, AKTIV)
-  VALUES (1, 'Administrator', 'Admin', 3, 1, 1, 1, 1, 1, 2, 1, 1);
+  VALUES (1, 'Administrator', 'Administrator', 3, 1, 1, 1, 1, 1, 2, 1, 1);
 INSERT INTO T_FACHBEREIT VALUES (1, 'Alle Fachbereiche', 'Gilt für alle Fachbereiche');
 INSERT INTO T_PATIENTS (ID, NAME, VORNAME, AKTIV) VALUES (0, '', '', 0), (1, '', '', 0);
 INSERT INTO T_DOCTORS (ID, NAME, VORNAME, AKTIV) VALUES (0, '', '', 0), (1, '', '', 0);

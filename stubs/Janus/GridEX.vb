@@ -494,6 +494,27 @@ Namespace Global.Janus.Windows.GridEX
         End Function
     End Class
 
+    ''' <summary>A value-list cell: holds its item's Value and shows the item's Text (Mono's combo cell would keep the text).</summary>
+    Friend Class ValueListCell
+        Inherits DataGridViewComboBoxCell
+
+        Private Function Items() As List(Of GridEXValueListItem)
+            Return CType(OwningColumn.Tag, GridEXColumn).ValueList
+        End Function
+
+        Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As TypeConverter, ByVal formattedValueTypeConverter As TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
+            Dim item As GridEXValueListItem = Items().Find(Function(i) Convert.ToString(i.Value) = Convert.ToString(value))
+            If item IsNot Nothing Then Return item.Text
+            Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
+        End Function
+
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
+            Dim item As GridEXValueListItem = Items().Find(Function(i) i.Text = Convert.ToString(formattedValue))
+            If item IsNot Nothing Then Return item.Value
+            Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+        End Function
+    End Class
+
     ''' <summary>The grid: a DataGridView whose columns follow RootTable.</summary>
     Public Class GridEX
         Inherits System.Windows.Forms.Control
@@ -682,7 +703,9 @@ Namespace Global.Janus.Windows.GridEX
             LoadLayout(GridEXLayout.FromXMLString(New System.IO.StreamReader(stream).ReadToEnd()))
         End Sub
 
+        ''' <summary>Takes the user's widths and order from the view into RootTable, without rebuilding the view.</summary>
         Public Function GetLayout() As GridEXLayout
+            syncing = True
             For Each c As GridEXColumn In _rootTable.Columns
                 Dim vc As DataGridViewColumn = ViewColumn(c)
                 If vc IsNot Nothing Then
@@ -690,6 +713,7 @@ Namespace Global.Janus.Windows.GridEX
                     If vc.Visible Then c.Width = vc.Width
                 End If
             Next
+            syncing = False
             Return GridEXLayout.Write(_rootTable)
         End Function
 
@@ -805,7 +829,7 @@ Namespace Global.Janus.Windows.GridEX
                 For Each c As GridEXColumn In _rootTable.Columns
                     Dim vc As DataGridViewColumn
                     If c.HasValueList OrElse c.EditType = EditType.Combo Then
-                        Dim cc As New DataGridViewComboBoxColumn
+                        Dim cc As New DataGridViewComboBoxColumn With {.CellTemplate = New ValueListCell}
                         cc.DataSource = c.ValueList
                         cc.DisplayMember = "Text"
                         cc.ValueMember = "Value"
