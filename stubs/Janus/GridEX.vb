@@ -414,7 +414,7 @@ Namespace Global.Janus.Windows.GridEX
         End Sub
     End Class
 
-    ''' <summary>A grid layout as XML: columns (order, width, visibility, caption, cell colour) and format styles.</summary>
+    ''' <summary>A grid layout as XML: columns (order, width, visibility, caption, type, cell colour) and format styles.</summary>
     Public Class GridEXLayout
         Public Property LayoutString As String
 
@@ -439,6 +439,7 @@ Namespace Global.Janus.Windows.GridEX
                 AddValue(e, "Position", If(c.Position < 0, i, c.Position).ToString)
                 AddValue(e, "Width", c.Width.ToString)
                 AddValue(e, "Visible", c.Visible.ToString)
+                AddValue(e, "ColumnType", c.ColumnType.ToString)
                 If Not c.CellStyle.BackColor.IsEmpty Then AddValue(e.AppendChild(doc.CreateElement("CellStyle")), "BackColor", New ColorConverter().ConvertToInvariantString(c.CellStyle.BackColor))
             Next
             Return New GridEXLayout With {.LayoutString = doc.OuterXml}
@@ -458,6 +459,7 @@ Namespace Global.Janus.Windows.GridEX
                     c.Position = CInt(Value(e, "Position", list.Count.ToString))
                     c.Width = CInt(Value(e, "Width", "100"))
                     c.Visible = CBool(Value(e, "Visible", "True"))
+                    c.ColumnType = CType([Enum].Parse(GetType(ColumnType), Value(e, "ColumnType", "Text")), ColumnType)
                     Dim back As String = Value(e, "CellStyle/BackColor", Nothing)
                     If back IsNot Nothing Then c.CellStyle.BackColor = ParseColor(back)
                     list.Add(c)
