@@ -202,8 +202,6 @@ Public Class MyPrintPreview
     End Sub
 
     Public Function Print() As Boolean
-        ' StandardPrintController prints without the status dialog.
-        PPC1.Document.PrintController = New StandardPrintController
         Return (Me.ShowDialog() = System.Windows.Forms.DialogResult.OK)
     End Function
 
@@ -224,6 +222,8 @@ Public Class MyPrintPreview
             ' The preview pass has already moved the word position to the end, so it is reset
             ' before printing.
             Initialize()
+            ' StandardPrintController prints without the status dialog; the preview has put its own in its place.
+            PPC1.Document.PrintController = New StandardPrintController
             PPC1.Document.Print()
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()

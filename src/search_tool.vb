@@ -21,10 +21,10 @@ Public Class search_tool
         txt_replace.SetBounds(90, 30, 240, 20)
         chk_match.Text = "Groß-/Kleinschreibung" : chk_match.SetBounds(4, 60, 160, 20)
         chk_whole.Text = "Nur ganzer Text" : chk_whole.SetBounds(170, 60, 160, 20)
-        btn_find.Text = "Suchen" : btn_find.SetBounds(338, 4, 92, 20)
-        btn_replace.Text = "Ersetzen" : btn_replace.SetBounds(338, 26, 92, 20)
-        btn_replace_all.Text = "Alle ersetzen" : btn_replace_all.SetBounds(338, 48, 92, 20)
-        btn_cancel.Text = "Abbrechen" : btn_cancel.SetBounds(338, 70, 92, 20)
+        btn_find.Text = "Suchen" : btn_find.SetBounds(338, 1, 92, 22)
+        btn_replace.Text = "Ersetzen" : btn_replace.SetBounds(338, 23, 92, 22)
+        btn_replace_all.Text = "Alle ersetzen" : btn_replace_all.SetBounds(338, 45, 92, 22)
+        btn_cancel.Text = "Abbrechen" : btn_cancel.SetBounds(338, 67, 92, 22)
         Controls.AddRange(New Control() {lbl_search, lbl_replace, CB, txt_replace, chk_match, chk_whole, btn_find, btn_replace, btn_replace_all, btn_cancel})
     End Sub
 

@@ -556,6 +556,7 @@ Add:
                         End If
                     End If
                 End If
+                node_text.Text = TreeView1.SelectedNode.Text
                 ' A replaced node may no longer match, so the match position steps back by one to
                 ' keep the next FIND on the following match; it never goes below zero.
                 conta -= 1

@@ -67,6 +67,10 @@ Partial Public Class testxml
     End Sub
 
     Public Sub handle_selection(ByVal node As TreeNode)
+        ' Mono raises AfterSelect again on the button's release for the node the press selected;
+        ' that repeat changes nothing. TreeView1_MouseDown clears oldnode before each press selects.
+        If node Is oldnode Then Exit Sub
+        oldnode = node
         Select Case status
             Case 1 '-----------------------------------------NORMAL CLICK
                 Call reset_selection()
@@ -123,7 +127,6 @@ Partial Public Class testxml
         Next
         TreeView1.EndUpdate()
         sel_ar.Clear()
-        Application.DoEvents()
     End Sub
 
     Private Sub scan_node(ByVal node As TreeNode, ByVal action As String)

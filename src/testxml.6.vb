@@ -279,12 +279,14 @@ Partial Public Class testxml
         Dim node1 As TreeNode = TreeView1.GetNodeAt(x)
 
         If Not IsNothing(node1) Then
+            oldnode = Nothing
             TreeView1.SelectedNode = node1
         End If
     End Sub
 
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
         Dim node As TreeNode = TreeView1.SelectedNode
+        If node Is Nothing Then Exit Sub
         node_text.Text = node.Text
         ' Requires NodeFont to be set on every node. TreeNode.NodeFont is Nothing by default, and
         ' set_node_style sets it.

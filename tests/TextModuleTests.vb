@@ -41,6 +41,17 @@ Public Class TextModuleTests
         ed.TreeView1.SelectedNode = n
     End Sub
 
+    ''' <summary>A mouse click on the node as Mono's TreeView takes it, key held; menu is chosen before the release.</summary>
+    Private Shared Sub ClickNode(ByVal ed As testxml, ByVal n As TreeNode, ByVal key As Keys, Optional ByVal button As MouseButtons = MouseButtons.Left, Optional ByVal menu As MenuItem = Nothing)
+        Dim e As New MouseEventArgs(button, 1, n.Bounds.X + 2, n.Bounds.Y + 2, 0)
+        ed.TreeView1.Focus()
+        Raise(ed, "OnKeyDown", New KeyEventArgs(key))
+        Raise(ed.TreeView1, "OnMouseDown", e)
+        If menu IsNot Nothing Then menu.PerformClick()
+        Raise(ed.TreeView1, "OnMouseUp", e)
+        Raise(ed, "OnKeyUp", New KeyEventArgs(key))
+    End Sub
+
     ''' <summary>"Neuer Knoten" below the selected node, named by typing and Enter.</summary>
     Private Shared Function AddNode(ByVal ed As testxml, ByVal text As String) As TreeNode
         ed.mnu_new_item.PerformClick()
@@ -59,7 +70,8 @@ Public Class TextModuleTests
         SelectNode(ed, herz)
         ed.mnu_struktur.PerformClick()
         ed.mnu_Bearbeitet_Zweig.PerformClick()
-        SelectNode(ed, lunge)
+        ClickNode(ed, lunge, Keys.None)
+        ClickNode(ed, herz.Nodes(0), Keys.ControlKey)
         ed.mnu_Freigegeben_Knoten.PerformClick()
         db_functions.save_code_to_hashtable(herz, "HZ", ed.ht)
         db_functions.save_code_to_hashtable(lunge, "LU", ed.ht)
@@ -115,7 +127,7 @@ Public Class TextModuleTests
         Assert.False(root.NodeFont.Bold)
         AssertStatus(0, root)
         AssertStatus(2, herz)
-        AssertStatus(2, herz.Nodes(0))
+        AssertStatus(1, herz.Nodes(0))
         AssertStatus(1, lunge)
         Assert.Equal("BF", Code(ed2, root))
         Assert.Equal("HZ", Code(ed2, herz))
@@ -191,7 +203,7 @@ Public Class TextModuleTests
         Assert.True(ed.mnu_undo.Enabled And ed.c_mnu_undo.Enabled)
         Assert.False(ed.mnu_redo.Enabled Or ed.c_mnu_redo.Enabled)
 
-        ed.c_mnu_undo.PerformClick()
+        ClickNode(ed, ed.TreeView1.Nodes(0), Keys.None, MouseButtons.Right, ed.c_mnu_undo)
         Assert.Equal(0, ed.TreeView1.Nodes(0).Nodes.Count)
         Raise(ed.Cmenu, "OnPopup", EventArgs.Empty)
         Assert.False(ed.mnu_undo.Enabled Or ed.c_mnu_undo.Enabled)
@@ -230,7 +242,9 @@ Public Class TextModuleTests
         ed.tool2.CB_text = "unauffällig"
         ed.tool2.replace_text = "o.B."
         ed.tool2.btn_replace.PerformClick()
+        Save(ed)
         Assert.Equal("Lunge o.B.", lunge.Text)
+        Assert.Same(lunge, root.Nodes(1))
         Assert.Equal("Herz unauffällig", herz.Text)
         ed.tool2.btn_replace_all.PerformClick()
         Assert.Equal("Herz o.B.", herz.Text)
