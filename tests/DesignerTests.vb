@@ -95,6 +95,7 @@ Public Class DesignerTests
             Draw(d, "TextBox", 10, 80)
             Click(d, "mnuSave")
             Assert.Equal(1L, Sql("select count(*) from T_FORMULAR"))
+            Assert.Equal(False, Sql("select HAS_DOCTOR from T_FORMULAR where F_ID = @p0", f_id))
             Assert.Equal(New String() {"BID", "UID", "TITLE", "Befund", "Kontrolle", "TextBox1"}, Columns("BERICHT_" & f_id))
             d.Close()
 
@@ -161,6 +162,10 @@ Public Class DesignerTests
                                           row.Cells("TXB").Value = "3000"
                                           f.Controls.OfType(Of ComboBox).Single().SelectedIndex = 2
                                           f.Controls.OfType(Of Button).Single().PerformClick()
+                                      End Sub,
+                                      Sub(f As Form)
+                                          CType(f.Controls.Find("radio_landscape", True)(0), RadioButton).Checked = True
+                                          f.AcceptButton.PerformClick()
                                       End Sub)
             Dim d As Designer = OpenDesigner(f_id)
             Dim befund As ARControl = Designer1(d).Report.Sections("Detail").Controls(0)
@@ -175,6 +180,7 @@ Public Class DesignerTests
             Click(d, "Field_Definition")
             Assert.Equal(New String() {"Feldbeschreibung Befund"}, dlg.Titles.ToArray())
             Assert.Equal(2L, Sql("select BEH from T_FIELDEF where REP_TABLE = 'BERICHT_0' and FIELD_NAME = 'Befund' and FACH_ID = 2 and TXB_ID = 3000"))
+            Click(d, "mnuPageSetup")
             Click(d, "mnuSave")
             d.Close()
         End Using
@@ -183,6 +189,7 @@ Public Class DesignerTests
         db_functions.load_formular_from_DB(f_id, rpt)
         Assert.Equal("2;", rpt.UserData)
         Assert.Equal(1.0F, rpt.Sections("Detail").Controls(0).Width, 3)
+        Assert.InRange(rpt.PrintWidth, 9.6F, 9.8F)
     End Sub
 
     <Fact>

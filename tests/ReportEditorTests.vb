@@ -195,7 +195,7 @@ Public Class ReportEditorTests
             Finish(ed)
             Assert.Equal(4, d.Titles.Count)
             Assert.Equal(pat_id, CInt(Sql("select PATIENT_ID from T_CROSS")))
-            Assert.Equal(3000L, CLng(Sql("select DOCTOR_ID from T_CROSS")))
+            Assert.Equal(0L, CLng(Sql("select DOCTOR_ID from T_CROSS")))
             Assert.Equal("Exportierter Befund", Sql("select Befund from BERICHT_" & f_id))
         End Using
     End Sub

@@ -163,7 +163,7 @@ Namespace Global.DataDynamics.ActiveReports.Design
             Focus()
             Dim pt As PointF = Inch(e.Location)
             If _d.ToolBoxItem IsNot Nothing AndAlso CStr(_d.ToolBoxItem) <> "Pointer" Then
-                _d.AddControl(Section, CStr(_d.ToolBoxItem), pt, "")
+                _d.AddControl(Section, CStr(_d.ToolBoxItem), pt, Nothing)
                 _d.ToolBoxItem = Nothing
                 Exit Sub
             End If
@@ -497,8 +497,9 @@ Namespace Global.DataDynamics.ActiveReports.Design
             Snapshot()
             Report.Margins = ps.Margins
             Report.Landscape = ps.Landscape
-            Report.PaperSize = ps.PaperSize
-            Dim pw As Single = If(ps.Landscape, ps.PaperSize.Height, ps.PaperSize.Width) / 100.0F
+            ' Mono's dialog hands back its printer's 0x0 "Custom" paper for a size it has no name for: the report keeps its own.
+            If ps.PaperSize.Width > 0 Then Report.PaperSize = ps.PaperSize
+            Dim pw As Single = If(ps.Landscape, Report.PaperSize.Height, Report.PaperSize.Width) / 100.0F
             Report.PrintWidth = pw - (ps.Margins.Left + ps.Margins.Right) / 100.0F
             Changed()
         End Sub

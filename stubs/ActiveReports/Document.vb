@@ -61,7 +61,9 @@ Namespace Global.DataDynamics.ActiveReports.Document
             MyBase.OnPrintPage(e)
             Dim last As Integer = _doc.Pages.Count - 1
             If PrinterSettings.PrintRange = PrintRange.SomePages Then last = Math.Min(last, PrinterSettings.ToPage - 1)
-            If _next <= last Then _doc.Pages(_next).Draw(e.Graphics, -e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY, 100)
+            ' In points: Mono's print surface misplaces text drawn in the default unit.
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            If _next <= last Then _doc.Pages(_next).Draw(e.Graphics, -e.PageSettings.HardMarginX * 0.72F, -e.PageSettings.HardMarginY * 0.72F, 72)
             _next += 1
             e.HasMorePages = _next <= last
         End Sub
