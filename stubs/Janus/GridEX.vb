@@ -500,18 +500,18 @@ Namespace Global.Janus.Windows.GridEX
     Friend Class ValueListCell
         Inherits DataGridViewComboBoxCell
 
-        Private Function Items() As List(Of GridEXValueListItem)
+        Private Function ValueList() As List(Of GridEXValueListItem)
             Return CType(OwningColumn.Tag, GridEXColumn).ValueList
         End Function
 
         Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As TypeConverter, ByVal formattedValueTypeConverter As TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
-            Dim item As GridEXValueListItem = Items().Find(Function(i) Convert.ToString(i.Value) = Convert.ToString(value))
+            Dim item As GridEXValueListItem = ValueList().Find(Function(i) Convert.ToString(i.Value) = Convert.ToString(value))
             If item IsNot Nothing Then Return item.Text
             Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
         End Function
 
         Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
-            Dim item As GridEXValueListItem = Items().Find(Function(i) i.Text = Convert.ToString(formattedValue))
+            Dim item As GridEXValueListItem = ValueList().Find(Function(i) i.Text = Convert.ToString(formattedValue))
             If item IsNot Nothing Then Return item.Value
             Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
         End Function
