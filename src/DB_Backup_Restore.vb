@@ -104,44 +104,45 @@ Public Class DB_Backup_Restore
     End Function
 
     ''' <summary>
-    '''  Thread zum Sichern der Datenbank in einer Zip-datei.
+    '''  Thread zum Sichern der Datenbank in einer Zip-datei. The forms belong to the UI thread, so
+    ''' this thread and restoreThread change the status form and show messages only through Invoke.
     ''' </summary>
     Sub backupThread()
 
         System.Threading.Thread.Sleep(1000)
         Dim z As New ICSharpCode.SharpZipLib.Zip.FastZip
         Try
-            backupform.Visible = True
-            backupform.Cursor = Cursors.WaitCursor
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Visible = True))
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Cursor = Cursors.WaitCursor))
             Application.DoEvents()
 
             ' The database is copied under the fixed name database.mdb. The zip therefore
             ' always holds one entry of that name, whatever AccessDB is called. Restore reads
             ' only the first entry.
-            If File.Exists(AppPath & ".\database.mdb") Then File.Delete(AppPath & ".\database.mdb")
+            If File.Exists(AppPath & "\database.mdb") Then File.Delete(AppPath & "\database.mdb")
             File.Copy(AccessDB, AppPath & "\database.mdb")
 
             ' The filter is a name pattern and recursion is off, so only the copy at the top
             ' of AppPath is packed.
             z.CreateZip(fd.FileName, AppPath, False, "database.mdb")
-            File.Delete(AppPath & ".\database.mdb")
-            backupform.pbar.Value = backupform.pbar.Maximum
+            File.Delete(AppPath & "\database.mdb")
+            backupform.Invoke(New MethodInvoker(Sub() backupform.pbar.Value = backupform.pbar.Maximum))
 
-            backupform.Timer1.Enabled = False
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Timer1.Enabled = False))
             Application.DoEvents()
-            backupform.Timer1.Enabled = False
-            System.Windows.Forms.MessageBox.Show("Die Sicherung wurde erfolgreich durchgeführt.", "Sichern", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Timer1.Enabled = False))
+            backupform.Invoke(New MethodInvoker(Sub() System.Windows.Forms.MessageBox.Show("Die Sicherung wurde erfolgreich durchgeführt.", "Sichern", MessageBoxButtons.OK, MessageBoxIcon.Information)))
             Exit Sub
 
 
         Catch ex As Exception
-            MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Fehler: Backup Datenbank sichern")
+            backupform.Invoke(New MethodInvoker(Sub() MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Fehler: Backup Datenbank sichern")))
         Finally
-            backupform.Cursor = Cursors.Default
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Cursor = Cursors.Default))
             Application.DoEvents()
 
-            backupform.Timer1.Enabled = False
-            backupform.Close()
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Timer1.Enabled = False))
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Close()))
         End Try
     End Sub
     ''' <summary>
@@ -151,7 +152,7 @@ Public Class DB_Backup_Restore
     Sub restoreThread()
         Try
 
-            backupform.Visible = True
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Visible = True))
             access_connection.Close()
             System.Threading.Thread.Sleep(1000)
             Dim outfile As FileStream
@@ -178,13 +179,13 @@ Public Class DB_Backup_Restore
             End If
             ze.Close()
 
-            backupform.Timer1.Enabled = False
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Timer1.Enabled = False))
             If Not File.Exists(AccessDB) Then
-                System.Windows.Forms.MessageBox.Show("Die entpackte Datei " & AccessDB & " konnte nicht gefunden werden.", "Wiederherstellen", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                backupform.Invoke(New MethodInvoker(Sub() System.Windows.Forms.MessageBox.Show("Die entpackte Datei " & AccessDB & " konnte nicht gefunden werden.", "Wiederherstellen", MessageBoxButtons.OK, MessageBoxIcon.Information)))
                 Exit Sub
             End If
 
-            System.Windows.Forms.MessageBox.Show("Die Wiederherstellung wurde erfolgreich durchgeführt. Die Anwendung wird jetzt beendet.", "Wiederherstellen", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            backupform.Invoke(New MethodInvoker(Sub() System.Windows.Forms.MessageBox.Show("Die Wiederherstellung wurde erfolgreich durchgeführt. Die Anwendung wird jetzt beendet.", "Wiederherstellen", MessageBoxButtons.OK, MessageBoxIcon.Information)))
             ' The connection is closed at this point, so the main form is flagged to quit
             ' instead of continuing.
             backupform.mainForm.dbIsRestored = True
@@ -192,11 +193,11 @@ Public Class DB_Backup_Restore
 
 
         Catch ex As Exception
-            MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Fehler: Datenbank Wiederherstellen")
+            backupform.Invoke(New MethodInvoker(Sub() MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Fehler: Datenbank Wiederherstellen")))
         Finally
-            backupform.Cursor = Cursors.Default
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Cursor = Cursors.Default))
             Application.DoEvents()
-            backupform.Close()
+            backupform.Invoke(New MethodInvoker(Sub() backupform.Close()))
         End Try
 
     End Sub

@@ -42,6 +42,8 @@ Public Class MainWindowTests
         Dim zip As String = WSS.AppPath & "\DB\sicherung.zip"
         Dim pc As String = Environment.GetEnvironmentVariable("COMPUTERNAME")
         Start()
+        ' The backup and restore threads may touch the forms only through Invoke.
+        Control.CheckForIllegalCrossThreadCalls = True
         Sql("insert into T_PATIENTS (ID, NAME, AKTIV) values (5001, 'Vorher', 1)")
         Try
             Environment.SetEnvironmentVariable("COMPUTERNAME", "ANDERER-PC")
@@ -61,6 +63,7 @@ Public Class MainWindowTests
         Using z As New ICSharpCode.SharpZipLib.Zip.ZipFile(zip.Replace("\"c, "/"c))
             Assert.Equal("database.mdb", z(0).Name)
         End Using
+        Assert.False(IO.File.Exists(WSS.AppPath & "\database.mdb"))
 
         Sql("update T_PATIENTS set NAME = 'Nachher' where ID = 5001")
         Dim frm As New backupstatus
@@ -71,6 +74,7 @@ Public Class MainWindowTests
             frm.ShowDialog()
             Assert.Equal("Wiederherstellen", d.Titles(2))
         End Using
+        Control.CheckForIllegalCrossThreadCalls = False
         Assert.True(main.dbIsRestored)
         Assert.Equal("Vorher", Sql("select NAME from T_PATIENTS where ID = 5001"))
     End Sub
