@@ -1,4 +1,4 @@
-Imports System.Data.SqlTypes
+﻿Imports System.Data.SqlTypes
 Imports System.Data.SqlClient
 Imports ADODB
 Imports Janus.Windows.GridEX
@@ -384,9 +384,8 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub call_mitarbeiter_editor(ByVal modo As mode)
             If WSS.BEN.BV = False Then
-                ' Without the BV right a user may only open their own row. The check uses the
-                ' selected row in both modes.
-                If WSS.BEN.ID = Me.datagrid.SelectedItems(0).GetRow.Cells(0).Value Then
+                ' Without the BV right a user may only edit their own row and create no user.
+                If modo = mode.do_edit AndAlso WSS.BEN.ID = Me.datagrid.SelectedItems(0).GetRow.Cells(0).Value Then
                     WSS.BEN.OwnUserOnly = True
                 Else
                     Dim message As String

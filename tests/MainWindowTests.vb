@@ -140,6 +140,13 @@ Public Class MainWindowTests
             Assert.Equal("Benutzer löschen", d.Titles(0))
         End Using
         Assert.Equal(1L, Sql("select AKTIV from T_BENUTZER where ID = 1"))
+        ' Without the BV right a user may edit the own row but create no user.
+        WSS.BEN.BV = False
+        SelectId(main.datagrid, 1)
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
+            main.tb1_btn_open.ToolItem.PerformClick()
+            Assert.Equal("Benutzer bearbeiten", d.Titles(0))
+        End Using
     End Sub
 
     <Fact>
