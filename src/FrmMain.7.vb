@@ -291,8 +291,8 @@ Partial Public Class FrmMain
             End If
 
             ' The first selected ID and the row count are taken before any update, so
-            ' extra_refresh can restore the position afterwards.
-            act_row = datagrid.SelectedItems(0).GetRow.Cells(0).Value
+            ' extra_refresh can restore the position afterwards; without a selection it stays 0.
+            If datagrid.SelectedItems.Count > 0 Then act_row = datagrid.SelectedItems(0).GetRow.Cells(0).Value
             del_row = datagrid.RowCount
             If datagrid.Visible = True Then
                 If datagrid.SelectedItems.Count > 0 Then

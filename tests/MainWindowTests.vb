@@ -174,6 +174,17 @@ Public Class MainWindowTests
             Assert.Equal(1, d.Titles.Count)
         End Using
         Assert.Equal(1L, Sql("select STATUS from T_CROSS where ID = 9101"))
+
+        ' With no row selected a report is asked for.
+        main.datagrid.View.CurrentCell = Nothing
+        Dim text As String = ""
+        Using d As New DialogDriver(Sub(f As Form)
+                                        text = DialogDriver.MessageText(f)
+                                        f.DialogResult = DialogResult.OK
+                                    End Sub)
+            main.cm_status_2.PerformClick()
+        End Using
+        Assert.Equal("Bitte wahlen Sie einen Bericht", text)
     End Sub
 
     <Fact>
