@@ -61,7 +61,7 @@ Public Class frm_select
             Case "T_BENUTZER"
                 Me.Text = "Benutzer"
                 sql = "SELECT T_BENUTZER.ID, T_BENUTZER.KURZNAME as [Kurzname], T_BENUTZER.NAME as [Name], T_ART.DESCRIPTION as [Art], T_BENUTZER.BS as [Berichte schreiben], T_BENUTZER.BF as [Berichte freigeben], T_BENUTZER.FB as [Formulare bearbeiten], T_BENUTZER.TB as [Textbausteine bearbeiten], T_BENUTZER.BV as [Benutzer verwalten], T_BA.DESCRIPTION as [Berichte anzeigen] " & _
-                      "FROM (T_BENUTZER INNER JOIN T_ART ON T_BENUTZER.ART = T_ART.ID) INNER JOIN T_BA ON T_BENUTZER.BA = T_BA.ID"
+                      "FROM (T_BENUTZER INNER JOIN T_ART ON T_BENUTZER.ART = T_ART.ID) INNER JOIN T_BA ON T_BENUTZER.BA = T_BA.ID WHERE T_BENUTZER.aktiv = 1"
                 cmd_new.Visible = True
                 cmd_update.Visible = True
                 cmd_delete.Visible = True

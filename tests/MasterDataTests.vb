@@ -182,6 +182,15 @@ Public Class MasterDataTests
             frm.ShowDialog()
         End Using
         Assert.Equal(id, WSS.BEN.ID)
+
+        sel = OpenList("T_BENUTZER")
+        Dim rows As Integer = sel.datagrid.RowCount
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Yes))
+            SelectId(sel.datagrid, id)
+            Click(sel, "cmd_delete")
+        End Using
+        Assert.Equal(0L, Sql("select AKTIV from T_BENUTZER where ID = @p0", id))
+        Assert.Equal(rows - 1, sel.datagrid.RowCount)
     End Sub
 
     <Fact>
