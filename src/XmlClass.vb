@@ -650,9 +650,11 @@ Public Class XmlClass
             db_functions.sql_cmd(comm, False)
         Else
             If STA.lanr <> "" Then
+                ' A lanr that no row of the mandant holds yet goes to the row with the same nummer.
                 comm += ", aktiv = 1" + " WHERE id = (select max(id) from T_DOCTORS "
                 comm += "WHERE mandant = '" + adjustQuotes(STA.mandant) + "' AND "
-                comm += "lanr = '" + adjustQuotes(STA.lanr) + "')"
+                comm += "(lanr = '" + adjustQuotes(STA.lanr) + "' OR nummer = '" + adjustQuotes(STA.nummer) + "' AND NOT EXISTS "
+                comm += "(select id from T_DOCTORS WHERE mandant = '" + adjustQuotes(STA.mandant) + "' AND lanr = '" + adjustQuotes(STA.lanr) + "')))"
             Else
                 If STA.nummer <> "" Then
                     comm += ", aktiv = 1" + " WHERE id = (select max(id) from T_DOCTORS "

@@ -1,4 +1,4 @@
-''' <summary>Master data: patients, recipients and users in frm_select, Fachbereiche in the main window, form groups.</summary>
+''' <summary>Master data: patients, recipients and users in frm_select, Fachbereiche in the main window, form groups, the update of imported doctors.</summary>
 Public Class MasterDataTests
     Inherits FormTest
 
@@ -191,6 +191,16 @@ Public Class MasterDataTests
         End Using
         Assert.Equal(0L, Sql("select AKTIV from T_BENUTZER where ID = @p0", id))
         Assert.Equal(rows - 1, sel.datagrid.RowCount)
+    End Sub
+
+    ''' <summary>An imported doctor with a new lanr whose nummer is known updates that doctor (STA as Get_Data fills it).</summary>
+    <Fact>
+    Public Sub ImportedDoctorWithANewLanrUpdatesTheDoctorWithHisNummer()
+        Sql("insert into T_DOCTORS (ID, NAME, NUMMER, LANR, MANDANT, AKTIV) values (5001, 'Alt', '17', '', '111111111', 1)")
+        WSS.STA = New stammdaten_Info With {.name = "Neu", .nummer = "17", .lanr = "123456789", .mandant = "111111111"}
+        XmlClass.updateDocRecords()
+        Assert.Equal("Neu", Sql("select NAME from T_DOCTORS where ID = 5001"))
+        Assert.Equal("123456789", Sql("select LANR from T_DOCTORS where ID = 5001"))
     End Sub
 
     <Fact>
