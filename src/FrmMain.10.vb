@@ -85,15 +85,16 @@ Partial Public Class FrmMain
 
             While Not objRecordset.EOF
 
-                Value = Trim(CStr(objRecordset.Fields(0).Value))
+                ' Jet ends the name with a null character, which is dropped before the comparison
+                ' and the key.
+                Value = Trim(Replace(CStr(objRecordset.Fields(0).Value), vbNullChar, ""))
                 ' Compare mode 1 is a text comparison, so the local machine matches regardless of
                 ' case.
                 If StrComp(Value.ToString, CompName, 1) = 0 Then
 
                 ElseIf db_users.ContainsKey(Value.ToString) Then
                 Else
-                    ' The stored key drops the last character of the trimmed value.
-                    db_users.Add(Value.Substring(0, Len(Value) - 1), Nothing)
+                    db_users.Add(Value.ToString, Nothing)
                 End If
                 objRecordset.MoveNext()
             End While
