@@ -291,6 +291,7 @@ Partial Public Class FrmMain
 
             report_preview.SetReport(f_neu)
             report_preview.ShowDialog()
+            f_neu.Dispose()
 
         Catch ex As Exception
             MsgBox(WSS.WSC.f_id.ToString & Chr(13) & ex.Message & Chr(13) & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Bericht Vorschau")

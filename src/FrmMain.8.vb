@@ -29,6 +29,8 @@ Partial Public Class FrmMain
 
         ' Everything is first disabled and hidden; each status case below then enables only what
         ' applies. Resetting first keeps flags from a previous view from leaking into the new one.
+        Me.tb1_btn_vorschau.Enabled = False
+        Me.tb1_btn_print.Enabled = False
         Me.mnu_formular_bearbeiten.Enabled = False
         Me.mnu_formular_delete.Enabled = False
         Me.mnu_formular_vorschau.Enabled = False

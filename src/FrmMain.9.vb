@@ -511,8 +511,7 @@ Partial Public Class FrmMain : Inherits System.Windows.Forms.Form
     Private Sub tb1_ButtonClick(ByVal sender As Object, ByVal e As DotNetWidgets.DotNetToolbarItemClickEventArgs) Handles tb1.ButtonClick
         Try
             ' Only plain button items trigger actions; combo box items such as the client
-            ' selector fall through. Any exception from an action is swallowed here without a
-            ' message.
+            ' selector fall through.
             If e.Button.GetType Is GetType(DotNetToolbarButtonItem) Then
                 Dim button As DotNetToolbarButtonItem
                 button = CType(e.Button, DotNetToolbarButtonItem)
@@ -523,7 +522,7 @@ Partial Public Class FrmMain : Inherits System.Windows.Forms.Form
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Symbolleiste")
         End Try
     End Sub
 
