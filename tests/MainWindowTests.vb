@@ -42,6 +42,8 @@ Public Class MainWindowTests
         Dim zip As String = WSS.AppPath & "\DB\sicherung.zip"
         Dim pc As String = Environment.GetEnvironmentVariable("COMPUTERNAME")
         Start()
+        ' The backup and restore threads may touch the forms only through Invoke.
+        Control.CheckForIllegalCrossThreadCalls = True
         Sql("insert into T_PATIENTS (ID, NAME, AKTIV) values (5001, 'Vorher', 1)")
         Try
             Environment.SetEnvironmentVariable("COMPUTERNAME", "ANDERER-PC")
@@ -61,6 +63,7 @@ Public Class MainWindowTests
         Using z As New ICSharpCode.SharpZipLib.Zip.ZipFile(zip.Replace("\"c, "/"c))
             Assert.Equal("database.mdb", z(0).Name)
         End Using
+        Assert.False(IO.File.Exists(WSS.AppPath & "\database.mdb"))
 
         Sql("update T_PATIENTS set NAME = 'Nachher' where ID = 5001")
         Dim frm As New backupstatus
@@ -71,6 +74,7 @@ Public Class MainWindowTests
             frm.ShowDialog()
             Assert.Equal("Wiederherstellen", d.Titles(2))
         End Using
+        Control.CheckForIllegalCrossThreadCalls = False
         Assert.True(main.dbIsRestored)
         Assert.Equal("Vorher", Sql("select NAME from T_PATIENTS where ID = 5001"))
     End Sub
@@ -136,6 +140,13 @@ Public Class MainWindowTests
             Assert.Equal("Benutzer löschen", d.Titles(0))
         End Using
         Assert.Equal(1L, Sql("select AKTIV from T_BENUTZER where ID = 1"))
+        ' Without the BV right a user may edit the own row but create no user.
+        WSS.BEN.BV = False
+        SelectId(main.datagrid, 1)
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
+            main.tb1_btn_open.ToolItem.PerformClick()
+            Assert.Equal("Benutzer bearbeiten", d.Titles(0))
+        End Using
     End Sub
 
     <Fact>
@@ -163,6 +174,17 @@ Public Class MainWindowTests
             Assert.Equal(1, d.Titles.Count)
         End Using
         Assert.Equal(1L, Sql("select STATUS from T_CROSS where ID = 9101"))
+
+        ' With no row selected a report is asked for.
+        main.datagrid.View.CurrentCell = Nothing
+        Dim text As String = ""
+        Using d As New DialogDriver(Sub(f As Form)
+                                        text = DialogDriver.MessageText(f)
+                                        f.DialogResult = DialogResult.OK
+                                    End Sub)
+            main.cm_status_2.PerformClick()
+        End Using
+        Assert.Equal("Bitte wahlen Sie einen Bericht", text)
     End Sub
 
     <Fact>
