@@ -140,18 +140,22 @@ Partial Public Class Designer
 
 
                 If bericht_da > 0 Then
-                    ' The old record is set to Aktiv = 0 before the new one is created, so the
-                    ' title lookup on aktiv = 1 then finds only the new version. The incremented
-                    ' version stays in WSS.WSF.version even if create_new_formular returns False.
+                    ' The old record is set to Aktiv = 0 only once the new version exists. If
+                    ' create_new_formular returns False, the old record stays active and its id
+                    ' and version are restored.
+                    Dim old_id As Integer = WSS.WSF.f_id
                     WSS.WSF.version = WSS.WSF.version + 1
-                    temp = "update t_formular set Aktiv = 0 where f_id = " & WSS.WSF.f_id
-                    sql_cmd(temp, False)
                     If create_new_formular(WSS.WSF.version) Then
+                        temp = "update t_formular set Aktiv = 0 where f_id = " & old_id
+                        sql_cmd(temp, False)
                         ' create_new_formular has already replaced WSS.WSF.f_id, so the
                         ' definitions go to the new version's BERICHT_ table.
                         copy_fieldef(0, WSS.WSF.f_id)
                         MsgBox("Formular " + WSS.WSF.title + " gespeichert als Version " & WSS.WSF.version, MsgBoxStyle.Information)
                         Designer1.Report.IsDirty = False
+                    Else
+                        WSS.WSF.f_id = old_id
+                        WSS.WSF.version = WSS.WSF.version - 1
                     End If
                 Else
                     Update_Formular(WSS.WSF.f_id, Designer1.Report)
@@ -365,9 +369,11 @@ Partial Public Class Designer
             section.CanGrow = True
         Next
 
+        ' save_layout clears the dirty flag only once the layout is stored, so after an error
+        ' or a cancelled save-as the designer stays open with its changes.
         If WSS.WSF.f_id > 0 Then
             save_layout()
-            Close()
+            If Not Designer1.Report.IsDirty Then Close()
         Else
             sql_stat = "select f_id from t_formular where aktiv = 1 and title = '" & Replace(WSS.WSF.title, "'", "''") & "'"
             id_to_update = one_shot_query(sql_stat, False)
@@ -378,7 +384,7 @@ Partial Public Class Designer
                     If IsNumeric(id_to_update) Then
                         WSS.WSF.f_id = CInt(id_to_update)
                         save_layout()
-                        Close()
+                        If Not Designer1.Report.IsDirty Then Close()
                     End If
                 Else
                     save_layout_as()
@@ -386,8 +392,8 @@ Partial Public Class Designer
             Else
                 save_layout_as(False)
             End If
-            ' After a save-as the window closes only if a title was set.
-            If WSS.WSF.title <> "" Then
+            ' After a save-as the window closes only if the layout was stored.
+            If Not Designer1.Report.IsDirty Then
                 Close()
             End If
         End If

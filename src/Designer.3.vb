@@ -303,6 +303,11 @@ Partial Public Class Designer
             MsgBoxStyle.YesNoCancel, "Formular Designer")
                 Case MsgBoxResult.Yes
                     save_report()
+                    ' A save that failed or was cancelled keeps the form open, as Cancel does.
+                    If Designer1.Report.IsDirty Then
+                        e.Cancel = True
+                        Exit Sub
+                    End If
                 Case MsgBoxResult.No
 
                 Case MsgBoxResult.Cancel

@@ -151,6 +151,48 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub NewFormUnderATakenTitleStaysOpenWhenNotSaved()
+        NewTemplate("Befundbogen")
+        Dim d As Designer = OpenDesigner(0, "Befundbogen")
+        Draw(d, "Label", 10, 10)
+        ' No to overwriting, the new title's prompt cancelled; a close would ask to save (No)
+        Using dlg As New DialogDriver(DialogDriver.Answer(DialogResult.No), DialogDriver.Answer(DialogResult.Cancel), DialogDriver.Answer(DialogResult.No))
+            Click(d, "mnu_save_and_exit")
+            Assert.False(d.IsDisposed)
+        End Using
+        ' the same from closing the window with Yes to saving
+        Using dlg As New DialogDriver(DialogDriver.Answer(DialogResult.Yes), DialogDriver.Answer(DialogResult.No))
+            d.Close()
+            Assert.False(d.IsDisposed)
+        End Using
+        Assert.Equal(1L, Sql("select count(*) from T_FORMULAR"))
+    End Sub
+
+    <Fact>
+    Public Sub AFailedSaveKeepsTheFormAndTheDesignerOpen()
+        Dim f_id As Integer = NewTemplate("Befundbogen")
+        Sql("insert into T_CROSS (ID, TITLE, STATUS, F_ID, BID) values (3000, 'Muster', 1, @p0, 3000)", f_id)
+        Sql("create trigger voll before insert on T_FORMULAR begin select raise(abort, 'voll'); end")
+        Dim d As Designer = OpenDesigner(f_id)
+        Draw(d, "TextBox", 10, 80)
+        Using dlg As New DialogDriver()
+            ' a report uses the form, so a new version is due, and it cannot be stored
+            Click(d, "mnuSave")
+            Assert.Equal(1, dlg.Titles.Count)
+        End Using
+        Assert.Equal(1L, Sql("select AKTIV from T_FORMULAR where F_ID = @p0", f_id))
+        Assert.Equal(f_id, WSS.WSF.f_id)
+        Assert.Equal(1, WSS.WSF.version)
+        ' without reports the form is stored in place, and that fails too
+        Sql("delete from T_CROSS")
+        Sql("create trigger voll2 before update on T_FORMULAR begin select raise(abort, 'voll'); end")
+        Using dlg As New DialogDriver(DialogDriver.Answer(DialogResult.OK), DialogDriver.Answer(DialogResult.No))
+            Click(d, "mnu_save_and_exit")
+            Assert.False(d.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FieldDefinitionIsEditedAndSavedWithTheForm()
         Sql("insert into T_FACHBEREIT (ID, TITLE) values (2, 'Kardiologie')")
         Sql("insert into T_TXB (ID, NAME, STATUS_ID, OWNER_VERSION) values (3000, 'Herzbefund', 1, 0)")
