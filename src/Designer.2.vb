@@ -87,10 +87,9 @@ Partial Public Class Designer
             If create_new_formular(1) Then
                 MsgBox("Formular " + WSS.WSF.title + " gespeichert", MsgBoxStyle.Information)
                 WSS.WSF.version = 1
+                copy_fieldef(0, WSS.WSF.f_id)
+                update_formular_flags(WSS.WSF.f_id)
             End If
-
-            copy_fieldef(0, WSS.WSF.f_id)
-            update_formular_flags(WSS.WSF.f_id)
         Catch ex As Exception
             MsgBox(rep_path & rep_file & "" & vbCr & ex.Message & "" & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Designer - Formular speicher unter")
         End Try
@@ -238,6 +237,7 @@ Partial Public Class Designer
             End While
             dr.Close()
         Catch ex As Exception
+            If Not dr Is Nothing Then dr.Close()
             MsgBox(rep_path & rep_file & "" & vbCr & ex.Message & "" & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Designer - Formular clone")
         End Try
     End Function

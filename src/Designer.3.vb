@@ -209,6 +209,7 @@ Partial Public Class Designer
                     einfügen_template = rep_table & "##" & field_name & "##" & txb_name & "##" & fach_name & vbCrLf
                     fs.Write(einfügen_template)
                 End While
+                rs.Close()
                 fs.Close()
 
                 zip = New FastZip
