@@ -16,6 +16,7 @@ Public Class F_DEF_2
         'Dieser Aufruf ist für den Windows Form-Designer erforderlich.
         InitializeComponent()
         'Hier Initialisierungen hinzufügen
+        ctrl = control
         My_Initialize()
 
     End Sub

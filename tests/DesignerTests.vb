@@ -239,6 +239,18 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub FieldDefinitionMadeForAControlShowsItsLinks()
+        Sql("insert into T_FACHBEREIT (ID, TITLE) values (2, 'Kardiologie')")
+        Sql("insert into T_TXB (ID, NAME, STATUS_ID, OWNER_VERSION) values (3000, 'Herzbefund', 1, 0)")
+        Sql("insert into T_FIELDEF values ('BERICHT_0', 'Befund', 2, 3000, 1)")
+        Using def As New F_DEF_2(New DataDynamics.ActiveReports.TextBox With {.Name = "Befund"}, Nothing)
+            Dim row As DataRow = CType(def.GridEX1.DataSource, DataTable).Select("id = 2")(0)
+            Assert.Equal(True, row("check"))
+            Assert.Equal("3000", row("TXB"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TemplateIsExportedToTheChosenFileAndImportedIntoAnotherForm()
         Dim zip As String = WSS.AppPath & "\Vorlage.zip"
         Using dlg As New DialogDriver(DialogDriver.ChooseFile(zip))
