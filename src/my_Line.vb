@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 
 ''' <summary>
-''' Property-grid model for a line; the weight is edited as a whole number.
+''' Property-grid model for a line.
 ''' </summary>
 <DefaultPropertyAttribute("Title")> Public Class my_Line
 
@@ -23,13 +23,11 @@ Public Property LineStyle As DataDynamics.ActiveReports.LineStyle
         <DescriptionAttribute("Linie Art")> _
         <DesignOnlyAttribute(False)> _
         <ReadOnlyAttribute(False)> _
-Public Property LineWeight As Long
+Public Property LineWeight As Single
         Get
-            ' The Single field only receives whole numbers; values up to 16,777,216 come back
-            ' exactly, larger ones may be rounded.
-            Return CLng(_LineWeight)
+            Return _LineWeight
         End Get
-        Set(ByVal Value As Long)
+        Set(ByVal Value As Single)
             _LineWeight = Value
         End Set
     End Property

@@ -57,11 +57,11 @@ Public Class my_properties
     System.ComponentModel.CategoryAttribute("Grafik"), _
     System.ComponentModel.DefaultValueAttribute(""), _
     System.ComponentModel.BindableAttribute(False)> _
-    Public Property LineWeight() As Long
+    Public Property LineWeight() As Single
         Get
             Return _LineWeight
         End Get
-        Set(ByVal Value As Long)
+        Set(ByVal Value As Single)
             _LineWeight = Value
         End Set
     End Property

@@ -251,6 +251,18 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub ALineTakesAFractionalWeightFromThePropertyGrid()
+        Dim d As Designer = OpenDesigner(NewTemplate("Befundbogen"))
+        Draw(d, "Line", 10, 150)
+        Dim grid As PropertyGrid = Member(d, "PropertyGrid1")
+        Dim weight As ComponentModel.PropertyDescriptor = ComponentModel.TypeDescriptor.GetProperties(grid.SelectedObject)("LineWeight")
+        ' the text typed into the grid, converted as the grid does
+        weight.SetValue(grid.SelectedObject, weight.Converter.ConvertFromString("0,5"))
+        Raise(grid, "OnPropertyValueChanged", New PropertyValueChangedEventArgs(Nothing, Nothing))
+        Assert.Equal(0.5F, Designer1(d).Report.Sections("Detail").Controls.OfType(Of Line).Single().LineWeight)
+    End Sub
+
+    <Fact>
     Public Sub TemplateIsExportedToTheChosenFileAndImportedIntoAnotherForm()
         Dim zip As String = WSS.AppPath & "\Vorlage.zip"
         Using dlg As New DialogDriver(DialogDriver.ChooseFile(zip))
