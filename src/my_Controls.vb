@@ -132,7 +132,7 @@ Public Property WidthAsSingle() As Single
   ''' <summary>
   ''' Shown in the grid because no Browsable attribute is given; it starts as Color.Empty.
   ''' </summary>
-  <System.ComponentModel.Category("Beschrifftung Eigenschaften"), System.ComponentModel.DefaultValue(""), _
+  <System.ComponentModel.Category("Beschrifftung Eigenschaften"), System.ComponentModel.DefaultValue(GetType(System.Drawing.Color), "Black"), _
   System.ComponentModel.Description("Text farbe")> _
   Public Property ForeColor() As System.Drawing.Color
     Get
@@ -144,7 +144,7 @@ Public Property WidthAsSingle() As Single
   End Property
   Private _ForeColor As System.Drawing.Color
 
-  <System.ComponentModel.Category("Beschrifftung Eigenschaften"), System.ComponentModel.DefaultValue(""), _
+  <System.ComponentModel.Category("Beschrifftung Eigenschaften"), System.ComponentModel.DefaultValue(GetType(System.Drawing.Color), "Transparent"), _
  System.ComponentModel.Description("Objekte farbe")> _
  Public Property BackColor() As System.Drawing.Color
     Get
@@ -268,7 +268,7 @@ Public Property WidthAsSingle() As Single
   End Property
   Private _Font As System.Drawing.Font
 
-  <System.ComponentModel.Category("Datafeld Eigenschaften"), System.ComponentModel.DefaultValue(""), _
+  <System.ComponentModel.Category("Datafeld Eigenschaften"), System.ComponentModel.DefaultValue(GetType(System.Drawing.Color), "Black"), _
   System.ComponentModel.Description("Text farbe")> _
   Public Property ForeColor() As System.Drawing.Color
     Get
@@ -280,7 +280,7 @@ Public Property WidthAsSingle() As Single
   End Property
   Private _ForeColor As System.Drawing.Color
 
-  <System.ComponentModel.Category("Datafeld Eigenschaften"), System.ComponentModel.DefaultValue(""), _
+  <System.ComponentModel.Category("Datafeld Eigenschaften"), System.ComponentModel.DefaultValue(GetType(System.Drawing.Color), "Transparent"), _
  System.ComponentModel.Description("Background farbe")> _
  Public Property BackColor() As System.Drawing.Color
     Get
@@ -416,7 +416,7 @@ Public Property WidthAsSingle() As Single
   End Property
   Private _Font As System.Drawing.Font
 
-  <System.ComponentModel.Category("Kontrolkästchen Eigenschaften"), System.ComponentModel.DefaultValue(""), _
+  <System.ComponentModel.Category("Kontrolkästchen Eigenschaften"), System.ComponentModel.DefaultValue(GetType(System.Drawing.Color), "Black"), _
  System.ComponentModel.Description("Text farbe")> _
   Public Property ForeColor() As System.Drawing.Color
     Get
@@ -428,7 +428,7 @@ Public Property WidthAsSingle() As Single
   End Property
   Private _ForeColor As System.Drawing.Color
 
-  <System.ComponentModel.Category("Kontrolkästchen Eigenschaften"), System.ComponentModel.DefaultValue(""), _
+  <System.ComponentModel.Category("Kontrolkästchen Eigenschaften"), System.ComponentModel.DefaultValue(GetType(System.Drawing.Color), "Transparent"), _
  System.ComponentModel.Description("Objekte farbe")> _
  Public Property BackColor() As System.Drawing.Color
     Get
