@@ -209,6 +209,7 @@ Partial Public Class Designer
                     einfügen_template = rep_table & "##" & field_name & "##" & txb_name & "##" & fach_name & vbCrLf
                     fs.Write(einfügen_template)
                 End While
+                rs.Close()
                 fs.Close()
 
                 zip = New FastZip
@@ -303,6 +304,11 @@ Partial Public Class Designer
             MsgBoxStyle.YesNoCancel, "Formular Designer")
                 Case MsgBoxResult.Yes
                     save_report()
+                    ' A save that failed or was cancelled keeps the form open, as Cancel does.
+                    If Designer1.Report.IsDirty Then
+                        e.Cancel = True
+                        Exit Sub
+                    End If
                 Case MsgBoxResult.No
 
                 Case MsgBoxResult.Cancel
