@@ -32,11 +32,16 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 	End Sub
 
 	''' <summary>
-	''' If anything in the Try fails, the assignments of _Text and Prev.Document below are skipped
-	''' too.
+	''' _Text and Prev.Document are set before the Try, so a failure there only leaves the
+	''' dialog's own texts.
 	''' </summary>
 	Public Sub New(ByVal Text As String)        ' Konstruktor mit Text
 
+		_Text = Text
+		' Preview True makes the first BeginPrint skip the print dialog.
+		Preview = True
+		Prev.Document = PD
+		Prev.Document.PrintController = PrintC
 		Try
 			' The toolbar and button are taken by position inside PrintPreviewDialog; a different
 			' layout throws here.
@@ -58,12 +63,6 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 				Dim l As Windows.Forms.Label = .Controls(0)
 				l.Text = "Seite"
 			End With
-
-			_Text = Text
-			' Preview True makes the first BeginPrint skip the print dialog.
-			Preview = True
-			Prev.Document = PD
-			Prev.Document.PrintController = PrintC
 		Catch Excep As Exception
 			MsgBox(Excep.Message & vbCr & Excep.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Preview laden")
 		End Try
@@ -140,9 +139,7 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 		PrintD.AllowSomePages = False
 		PrintD.ShowNetwork = True
 		If PrintD.ShowDialog() = DialogResult.OK Then
-			For i As Integer = 0 To PrintD.PrinterSettings.MaximumCopies - 1
-				PD.Print()
-			Next
+			PD.Print()
 		End If
 	End Sub
 
@@ -157,7 +154,7 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 			e.Cancel = True
 			Exit Sub
 		End If
-		' Any exception ends this page silently and HasMorePages keeps its current value.
+		' Any exception is reported and ends this page; HasMorePages keeps its current value.
 		Try
 			e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias ' hohe Rendergebnisse
 
@@ -220,6 +217,8 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 						Loop Until Me.AktBuchstabe >= ColNext.Length  ' raus wenn zeichenanf >= max zeichenzahl
 
 						e.Graphics.DrawString(ColText, Me._Font, Me.FColor, CType(LeftMargin, Single), CType(TopMargin + ColLine, Single))
+						ColLine += e.Graphics.MeasureString(ColText, Me._Font).Height
+						ColText = ""
 						Me.AktBuchstabe = 0
 						Me.AktWort += 1
 
@@ -260,6 +259,7 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 			End If
 
 		Catch Excep As Exception
+			MsgBox(Excep.Message & vbCr & Excep.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Drucken")
 		End Try
 	End Sub
 
@@ -279,7 +279,7 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 			Me.PrintD.ShowNetwork = True
 			If (Me.PrintD.ShowDialog() = DialogResult.OK) Then
 
-				Me.Prev.Document.DefaultPageSettings.Landscape = False
+				Me.Prev.Document.DefaultPageSettings.Landscape = Me.lands
 				Me.Prev.Document.PrinterSettings = PrintD.PrinterSettings ' oder eigenes neues im dialoog festlegen
 				Me.CancelPrint = False
 
