@@ -152,7 +152,6 @@ Public Class MyPrintPreview
                             Else
                                 g.DrawString(AktZeile, _Font, FColor, linke_Grenze, obere_Grenze + aktOffsetTop)
                                 aktOffsetTop = aktOffsetTop + g.MeasureString(AktZeile, _Font).Height
-                                AktBuchstabe = AktBuchstabe + 1
                                 If aktOffsetTop > pageUnitHeight - g.MeasureString(AktZeile, _Font).Height Then
                                     aktOffsetTop = 0
                                     more_pages = True
@@ -162,6 +161,8 @@ Public Class MyPrintPreview
                             End If
                         Loop Until AktBuchstabe >= puffer.Length
                         g.DrawString(AktZeile, _Font, FColor, linke_Grenze, obere_Grenze + aktOffsetTop)
+                        aktOffsetTop = aktOffsetTop + g.MeasureString(AktZeile, _Font).Height
+                        AktZeile = ""
                         AktBuchstabe = 0
                         AktWort = AktWort + 1
                     ElseIf puffer = vbCrLf Then
@@ -291,15 +292,15 @@ Public Class MyPrintPreview
 
     Protected Overrides Function ProcessDialogChar(ByVal charCode As Char) As Boolean
         ' Only Ctrl on its own; Ctrl+D prints and Ctrl+S closes, matching the & keys of
-        ' "&Drucken" and "&Schließen".
+        ' "&Drucken" and "&Schließen". With Ctrl held the char codes are 4 and 19.
         If Control.ModifierKeys = Keys.Control Then
             Dim args As DotNetToolbarItemClickEventArgs
             Select Case charCode
-                Case "d"c
+                Case ChrW(4)
                     args = New DotNetToolbarItemClickEventArgs(btnPrint)
                     CommandButtonClickHandler(Me, args)
                     Return True
-                Case "s"c
+                Case ChrW(19)
                     args = New DotNetToolbarItemClickEventArgs(btnClose)
                     CommandButtonClickHandler(Me, args)
                     Return True
@@ -326,8 +327,17 @@ Public Class MyPrintPreview
     Private Sub PrintPageHandler(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PD1.PrintPage
         ' DrawPage measures and draws in points.
         e.Graphics.PageUnit = GraphicsUnit.Point
+        ' Of a page range, the pages before it are laid out without drawing and the last ends printing.
+        Dim ps As PrinterSettings = PD1.PrinterSettings
+        If ps.PrintRange = PrintRange.SomePages Then
+            e.Graphics.SetClip(RectangleF.Empty)
+            Do While m_PageCount < ps.FromPage - 1
+                DrawPage(e.Graphics)
+            Loop
+            e.Graphics.ResetClip()
+        End If
         DrawPage(e.Graphics)
-        e.HasMorePages = more_pages
+        e.HasMorePages = more_pages AndAlso (ps.PrintRange <> PrintRange.SomePages OrElse m_PageCount < ps.ToPage)
     End Sub
 
 

@@ -1,8 +1,8 @@
 Imports System.Drawing.Printing
 
 ''' <summary>
-''' Plain-text printing: Printing.PrintText, its document printed through a preview controller into
-''' page images.
+''' Plain-text printing: the text module editor's preview MyPrintPreview and Printing.PrintText, their
+''' documents printed through a preview controller into page images.
 ''' </summary>
 Public Class PrintingTests
     Inherits FormTest
@@ -74,5 +74,28 @@ Public Class PrintingTests
             pt.Print()
         End Using
         Assert.Equal({True, True}, landscape.ToArray())
+    End Sub
+
+    ''' <summary>Drucken in the preview: Initialize, then PD1 prints (here into page images).</summary>
+    Private Shared Function Print(ByVal f As MyPrintPreview) As Image()
+        Raise(f, "Initialize")
+        Dim pc As New PreviewPrintController
+        f.PD1.PrintController = pc
+        f.PD1.Print()
+        Return pc.GetPreviewPageInfo().Select(Function(p) p.Image).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub PreviewPrintsOnlyTheChosenPageRange()
+        Dim f As New MyPrintPreview(String.Join(" ", Enumerable.Range(1, 3000).Select(Function(i) "W" & i)))
+        forms.Add(f)
+        Dim all As Image() = Print(f)
+        Assert.True(all.Length >= 3)
+        f.PD1.PrinterSettings.PrintRange = PrintRange.SomePages
+        f.PD1.PrinterSettings.FromPage = 2
+        f.PD1.PrinterSettings.ToPage = 2
+        Dim some As Image() = Print(f)
+        Assert.Equal(1, some.Length)
+        Assert.True(Pixels(all(1)).SequenceEqual(Pixels(some(0))))
     End Sub
 End Class
