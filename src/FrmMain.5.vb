@@ -1,4 +1,4 @@
-﻿Imports System.Data.SqlTypes
+Imports System.Data.SqlTypes
 Imports System.Data.SqlClient
 Imports ADODB
 Imports Janus.Windows.GridEX
