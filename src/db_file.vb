@@ -14,7 +14,7 @@ Public Class db_file
     Public field As String
     ''' <summary>
     ''' Inserts the file as a new t_txb row and then hands the pending T_ZUORDNUNG rows to it.
-    ''' Errors are shown in a message box and are not rethrown.
+    ''' Returns True on success; errors are shown in a message box and are not rethrown.
     ''' </summary>
     Public Shared Function Write_TXB_To_DB(ByVal fileout As String)
         Dim sqlstring As String
@@ -22,7 +22,7 @@ Public Class db_file
 
         Try
             Dim thefile As New FileStream(fileout, FileMode.Open, FileAccess.Read)
-            Dim mydata(thefile.Length) As Byte
+            Dim mydata(thefile.Length - 1) As Byte
             Dim newid As Long
 
 
@@ -59,6 +59,7 @@ Public Class db_file
             ' so it must run after the insert.
             sqlstring = "update T_ZUORDNUNG set ID = " & newid & " where ID = 0"
             sql_cmd(sqlstring, False)
+            Return True
 
         Catch ex As Exception
             MsgBox(sqlstring & vbCr & ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Fehler: Datenbank textbaustein speichern")
@@ -66,14 +67,14 @@ Public Class db_file
 
     End Function
     ''' <summary>
-    ''' Overwrites the t_txb row with ID TXB.ID. If no such row exists, Rows(0) throws and the
-    ''' message box is shown.
+    ''' Overwrites the t_txb row with ID TXB.ID and returns True. If no such row exists, Rows(0)
+    ''' throws and the message box is shown.
     ''' </summary>
     Public Shared Function update_txb_to_DB(ByVal fileout As String)
         Dim sqlstring As String
         Try
             Dim thefile As New FileStream(fileout, FileMode.Open, FileAccess.Read)
-            Dim mydata(thefile.Length) As Byte
+            Dim mydata(thefile.Length - 1) As Byte
 
             thefile.Read(mydata, 0, thefile.Length)
             thefile.Close()
@@ -107,16 +108,15 @@ Public Class db_file
             datenbankdata.Update(DS, "txb")
             datenbankdata.Dispose()
 
-            ' Pending ID 0 assignments go to the highest ID in T_TXB.
-            sqlstring = "select MAX(ID) from T_TXB"
-            Dim nextID As String = one_shot_query(sqlstring, False)
+            ' Pending ID 0 assignments go to the updated module.
+            Dim nextID As String = TXB.ID
 
             sqlstring = "update T_ZUORDNUNG set ID = " & nextID & " where ID = 0"
             sql_cmd(sqlstring, False)
-
+            Return True
 
         Catch ex As Exception
-            MsgBox(sqlstring.ToString & vbCr & ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Fehler: Datenbank textbaustein speichern")
+            MsgBox(sqlstring & vbCr & ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Fehler: Datenbank textbaustein speichern")
         End Try
     End Function
     ''' <summary>
@@ -151,8 +151,8 @@ Public Class db_file
             If ADTAB.Rows.Count = 0 Then Exit Function
             ADROW = ADTAB.Rows(0)
             theString = ADROW("bin")
-            theString.Replace(SPECIALCHAR, "")
-            theString.Replace(Separator_Char, "")
+            theString = theString.Replace(SPECIALCHAR, "")
+            theString = theString.Replace(Separator_Char, "")
             Dim UNIcode = New System.Text.UnicodeEncoding()
             BIN = UNIcode.GetBytes(theString)
             ' FileMode.Create truncates an existing file before writing.

@@ -8,7 +8,7 @@ Partial Module db_functions
 
     Public Function XML_To_Tree(ByVal tree As TreeView, ByVal file As String, ByVal hash As Hashtable) As XmlDocument
         Dim doc As New XmlDocument
-        ' UTF-16 as Tree_To_XML writes it; db_file's round trip may leave a stray character after the root.
+        ' UTF-16 as Tree_To_XML writes it; modules stored earlier may end in a stray character after the root.
         Dim r As New StreamReader(file, Encoding.Unicode, True)
         Dim s As String = r.ReadToEnd()
         r.Close()

@@ -112,6 +112,7 @@ Public Class TextModuleTests
         Assert.Equal(id, CInt(Sql("select ID from T_TXB where NAME = 'Befund Thorax' and STATUS_ID = 1")))
         Assert.Equal("Befunde", Sql("select DESCRIPTION from T_TXB where ID = @p0", id))
         Assert.Equal(id.ToString, CStr(Sql("select ID from T_ZUORDNUNG")))
+        Assert.EndsWith(">", CStr(Sql("select BIN from T_TXB where ID = @p0", id)), StringComparison.Ordinal)
         CloseEditor(ed)
 
         Dim ed2 As testxml = EditModule(id)
@@ -189,6 +190,7 @@ Public Class TextModuleTests
         Assert.Equal(first, WSS.TXB.ID)
         Assert.Equal(1L, Sql("select count(*) from T_TXB"))
         Assert.Contains("Zweite Fassung", CStr(Sql("select BIN from T_TXB where ID = @p0", first)))
+        Assert.EndsWith(">", CStr(Sql("select BIN from T_TXB where ID = @p0", first)), StringComparison.Ordinal)
         CloseEditor(ed2)
     End Sub
 
@@ -319,6 +321,38 @@ Public Class TextModuleTests
         Assert.Equal("HZ", Code(ed2, herz))
         AssertStatus(2, herz)
         CloseEditor(ed2)
+    End Sub
+
+    <Fact>
+    Public Sub SeparatorCharactersAreDroppedWhenAModuleIsRead()
+        Dim ed As testxml = NewModule("Zeichen")
+        AddNode(ed, "Be" & Chr(253) & "fund" & Chr(254))
+        Save(ed)
+        CloseEditor(ed)
+        Dim ed2 As testxml = EditModule(WSS.TXB.ID)
+        Assert.Equal("Befund", ed2.TreeView1.Nodes(0).Text)
+        CloseEditor(ed2)
+    End Sub
+
+    <Fact>
+    Public Sub PendingAssignmentsGoToTheUpdatedModule()
+        Dim ed As testxml = NewModule("Erster")
+        AddNode(ed, "Befund")
+        Save(ed)
+        Dim first As Integer = WSS.TXB.ID
+        Sql("insert into T_TXB (ID, NAME, STATUS_ID) values (@p0, 'Zweiter', 1)", first + 1)
+        Sql("insert into T_ZUORDNUNG values (0)")
+        Save(ed)
+        Assert.Equal(first, CInt(Sql("select ID from T_ZUORDNUNG")))
+        CloseEditor(ed)
+    End Sub
+
+    <Fact>
+    Public Sub AModuleFileThatCannotBeOpenedIsReported()
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
+            db_file.update_txb_to_DB(IO.Path.Combine(WSS.AppPath, "fehlt"))
+            Assert.Equal({"Fehler: Datenbank textbaustein speichern"}, d.Titles)
+        End Using
     End Sub
 
 End Class
