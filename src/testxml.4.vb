@@ -104,8 +104,10 @@ Partial Public Class testxml
             Select Case MsgBox(render, MsgBoxStyle.YesNoCancel)
                 Case MsgBoxResult.Yes
                     save_txb()
+                    If treeModified Then e.Cancel = True
                 Case MsgBoxResult.Cancel
-                    ' Cancel keeps the form open; Yes saves before closing.
+                    ' Cancel keeps the form open; Yes saves before closing, and a save that
+                    ' stored nothing keeps it open too.
                     e.Cancel = True
                     Exit Sub
                 Case MsgBoxResult.No
@@ -169,8 +171,6 @@ Partial Public Class testxml
             ' ID is zeroed so that only a positive ID after the dialog means a block was picked;
             ' the previous ID is kept in my_TXB_ID and put back on both paths.
             TXB.ID = 0
-            ' Clearing the table also removes the "void" entry added on form load.
-            hash.Clear()
             Dim auswahl As New frm_select
             auswahl.table = "T_TXB"
             auswahl.Icon = txb_icon
@@ -178,6 +178,8 @@ Partial Public Class testxml
             auswahl.ShowDialog()
 
             If TXB.ID > 0 Then
+                ' Clearing the table also removes the "void" entry added on form load.
+                hash.Clear()
                 Me.Cursor = Cursors.WaitCursor
                 TreeView1.Cursor = Cursors.WaitCursor
                 ' The matching EndUpdate runs in do_load_textbaustein once the tree is filled.
@@ -216,6 +218,9 @@ Partial Public Class testxml
             undo_init()
             If intern_use Then count_nodes()
         Catch e As Exception
+            Me.Cursor = Cursors.Default
+            TreeView1.Cursor = Cursors.Arrow
+            TreeView1.EndUpdate()
             MsgBox(my_FILE_txb & vbCr & e.Message & vbCr & e.StackTrace, MsgBoxStyle.Exclamation, "Fehler: DB Textbaustein laden")
         End Try
     End Sub
@@ -231,11 +236,14 @@ Partial Public Class testxml
         ' The code in the editor box is stored for the selected node first, so unsaved edits are
         ' part of the save.
         If Not TreeView1.SelectedNode Is Nothing Then save_code_to_hashtable(TreeView1.SelectedNode, txt_code.Text, ht)
-        do_save()
-        treeModified = False
+        If do_save() Then treeModified = False
     End Sub
 
-    Private Sub do_save()
+    ''' <summary>
+    ''' Returns True when the block was stored, or when the tree is empty and there is nothing to
+    ''' store.
+    ''' </summary>
+    Private Function do_save() As Boolean
 
         Dim res As String
         Dim file_txb, where As String
@@ -247,7 +255,7 @@ Partial Public Class testxml
                 show_properties()
 
                 If TXB.created = False Then
-                    Exit Sub
+                    Exit Function
                 End If
             End If
 
@@ -280,33 +288,36 @@ Partial Public Class testxml
                                 file_txb = AppPath & "\TempXML\" & TXB.ID.ToString
 
                                 Tree_To_XML(rootNode, file_txb, ht)
-                                update_txb_to_DB(file_txb)
+                                do_save = update_txb_to_DB(file_txb)
                             Else
-                                Write_TXB_To_DB(file_txb)
+                                do_save = Write_TXB_To_DB(file_txb)
                             End If
                         End If
 
                     Else
-                        Write_TXB_To_DB(file_txb)
+                        do_save = Write_TXB_To_DB(file_txb)
 
                     End If
                 Else
-                    update_txb_to_DB(file_txb)
+                    do_save = update_txb_to_DB(file_txb)
                 End If
                 ' The snapshot is rebuilt after saving so that closing does not ask again for
-                ' already saved changes.
+                ' already saved changes. When nothing was stored (overwrite declined, or a write
+                ' failed), the snapshot and the flags stay, so closing still asks.
+                If Not do_save Then Exit Function
                 tvNodeCollection = New Collection
                 fillCollection(TreeView1.Nodes(0), tvNodeCollection)
                 modified = False
             Else
                 MsgBox("Der Textbaustein ist leer und kann daher nicht gespeichert werden.", MsgBoxStyle.Information)
+                do_save = True
             End If
 
         Catch e As Exception
             MsgBox(file_txb & vbCr & e.Message & vbCr & e.StackTrace, MsgBoxStyle.Exclamation, "Fehler: DB Textbaustein speichern")
         End Try
 
-    End Sub
+    End Function
 #End Region
 
 #Region " Print TXB"

@@ -133,6 +133,9 @@ Public Class TextModuleTests
         Assert.Equal("BF", Code(ed2, root))
         Assert.Equal("HZ", Code(ed2, herz))
         Assert.Equal("LU", Code(ed2, lunge))
+        Using New DialogDriver()
+            ed2.TXBLoad.PerformClick()
+        End Using
         SelectNode(ed2, herz)
         Assert.Equal("HZ", ed2.txt_code.Text)
         Assert.True(ed2.check_structure.Checked)
@@ -185,6 +188,10 @@ Public Class TextModuleTests
         Assert.Equal(0, WSS.TXB.ID)
         Assert.Equal(1L, Sql("select count(*) from T_TXB"))
         Assert.DoesNotContain("Zweite Fassung", CStr(Sql("select BIN from T_TXB where ID = @p0", first)))
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Cancel))
+            ed2.Close()
+            Assert.Equal(1, d.Titles.Count)
+        End Using
 
         Save(ed2, DialogDriver.Answer(DialogResult.Yes))
         Assert.Equal(first, WSS.TXB.ID)
@@ -345,6 +352,23 @@ Public Class TextModuleTests
         Save(ed)
         Assert.Equal(first, CInt(Sql("select ID from T_ZUORDNUNG")))
         CloseEditor(ed)
+    End Sub
+
+    <Fact>
+    Public Sub AFailedSaveOnClosingKeepsTheEditorOpen()
+        Dim ed As testxml = NewModule("Verschwunden")
+        AddNode(ed, "Befund")
+        Save(ed)
+        Sql("delete from T_TXB")
+        AddNode(ed, "Herz")
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Yes), DialogDriver.Answer(DialogResult.OK))
+            ed.Close()
+            Assert.Equal(2, d.Titles.Count)
+        End Using
+        Assert.True(ed.Visible)
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
     End Sub
 
     <Fact>
