@@ -563,7 +563,7 @@ Add:
                         End If
                     Else
                         If InStr(UCase(TreeView1.SelectedNode.Text), UCase(tool2.CB_text)) Then
-                            TreeView1.SelectedNode.Text = Replace(TreeView1.SelectedNode.Text, CStr(tool2.CB_text), CStr(tool2.replace_text))
+                            TreeView1.SelectedNode.Text = Replace(TreeView1.SelectedNode.Text, CStr(tool2.CB_text), CStr(tool2.replace_text), 1, -1, CompareMethod.Text)
                         End If
                     End If
                 End If

@@ -176,7 +176,7 @@ Partial Public Class testxml
                         If whole_only Then
                             n.Text = tool2.replace_text
                         Else
-                            n.Text = Replace(n.Text, tool2.CB_text, tool2.replace_text)
+                            n.Text = Replace(n.Text, tool2.CB_text, tool2.replace_text, 1, -1, IIf(mcase, CompareMethod.Binary, CompareMethod.Text))
                         End If
                 End Select
             End If
@@ -582,16 +582,15 @@ Partial Public Class testxml
         Dim sn As TreeNode
         sn = node
         Dim s As New StringBuilder
-        ' Each line reads "path text", for example "1.0.2 Entry", and each node is written
+        ' Each line reads "path text", for example "1.0.12 Entry", and each node is written
         ' before its descendants.
         s.Append(node.Index)
         sn = node.Parent
         While Not sn Is Nothing
-            s.Append(".")
-            s.Append(sn.Index.ToString)
+            s.Insert(0, sn.Index.ToString & ".")
             sn = sn.Parent
         End While
-        Dim x As String = StrReverse(s.ToString)
+        Dim x As String = s.ToString
         s.Length = 0
         s.Append(x)
         s.Append(" " & node.Text & vbCr)

@@ -248,7 +248,7 @@ Public Class TextModuleTests
         ed.tool2.btn_find.PerformClick()
         Assert.Same(lunge, ed.TreeView1.SelectedNode)
 
-        ed.tool2.CB_text = "unauffällig"
+        ed.tool2.CB_text = "Unauffällig"
         ed.tool2.replace_text = "o.B."
         ed.tool2.btn_replace.PerformClick()
         Save(ed)
@@ -328,6 +328,24 @@ Public Class TextModuleTests
         Assert.Equal("HZ", Code(ed2, herz))
         AssertStatus(2, herz)
         CloseEditor(ed2)
+    End Sub
+
+    <Fact>
+    Public Sub RtfExportNumbersEachNodeByItsPath()
+        Dim ed As testxml = NewModule("Liste")
+        Dim root As TreeNode = AddNode(ed, "Befund")
+        For i As Integer = 0 To 10
+            SelectNode(ed, root)
+            AddNode(ed, "Punkt " & i)
+        Next
+        Dim file As String = IO.Path.Combine(WSS.AppPath, "liste.rtf")
+        Using New DialogDriver(DialogDriver.ChooseFile(file))
+            ed.mnu_export_rtf.PerformClick()
+        End Using
+        Assert.Contains("0.10 Punkt 10", IO.File.ReadAllText(file))
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
     End Sub
 
     <Fact>
