@@ -84,6 +84,8 @@ Partial Public Class testxml
                 If status = 3 Then
                     Call reset_selection()
                     endnode = node
+                    ' Without an anchor from an earlier click, the clicked node becomes the anchor.
+                    If startnode Is Nothing Then startnode = node
                     'evita il caso che sia ri-cliccato else non fa select range
                     If endnode.Bounds.Top = startnode.Bounds.Top Then
                         Exit Sub
@@ -533,7 +535,6 @@ Partial Public Class testxml
         Dim mo_Spell As New clsSpellMe
         mo_Spell.InitializeMe()
         node_text.Text = mo_Spell.SpellMe(node_text.Text)
-        spellcheck = True
         If spellcheck = True Then
             MsgBox("Rechtschreibprüfung beendet", 64)
         End If
@@ -919,7 +920,7 @@ Partial Public Class testxml
         spellcheck = True
         spellcheck_markierter_knoten()
         ' Refresh the text box from the selected node, whose text the check may have changed.
-        node_text.Text = TreeView1.SelectedNode.Text
+        If Not TreeView1.SelectedNode Is Nothing Then node_text.Text = TreeView1.SelectedNode.Text
         If spellcheck = True Then
             MsgBox("Rechtschreibprüfung beendet", 64)
         End If

@@ -42,8 +42,8 @@ Partial Public Class testxml
 
         WSS.spellcheck = True
         spellcheck_markierter_zweig()
-        ' Requires a selected node; SelectedNode.Text is read without a check.
-        node_text.Text = TreeView1.SelectedNode.Text
+        ' With no node selected, the text box is left as it is.
+        If Not TreeView1.SelectedNode Is Nothing Then node_text.Text = TreeView1.SelectedNode.Text
         If WSS.spellcheck Then
             MsgBox("Rechtschreibprüfung beendet", MsgBoxStyle.Information)
         End If
@@ -87,7 +87,7 @@ Partial Public Class testxml
 
         WSS.spellcheck = True
         spellcheck_markierter_knoten()
-        node_text.Text = TreeView1.SelectedNode.Text
+        If Not TreeView1.SelectedNode Is Nothing Then node_text.Text = TreeView1.SelectedNode.Text
         If WSS.spellcheck Then
             MsgBox("Rechtschreibprüfung beendet", MsgBoxStyle.Information)
         End If
@@ -99,7 +99,7 @@ Partial Public Class testxml
 
         WSS.spellcheck = True
         spellcheck_markierter_zweig()
-        node_text.Text = TreeView1.SelectedNode.Text
+        If Not TreeView1.SelectedNode Is Nothing Then node_text.Text = TreeView1.SelectedNode.Text
         If WSS.spellcheck Then
             MsgBox("Rechtschreibprüfung beendet", MsgBoxStyle.Information)
         End If
@@ -387,11 +387,13 @@ Partial Public Class testxml
         Try
 
             TreeView1.BeginUpdate()
-            ' The stored node is put into the tree as it is, not cloned again.
+            ' A clone of the stored node is put into the tree, so later edits leave the snapshot
+            ' as it was recorded.
             Dim n1 As TreeNode = CType(HN(undo_count), TreeNode)
             TreeView1.Nodes.Clear()
 
             If Not IsNothing(n1) Then
+                n1 = CType(n1.Clone, TreeNode)
                 TreeView1.Nodes.Add(n1)
                 Dim nn As ArrayList = CType(HA(undo_count), ArrayList)
                 get_ar(n1, nn)

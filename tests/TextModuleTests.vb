@@ -224,6 +224,13 @@ Public Class TextModuleTests
         Assert.False(ed.mnu_redo.Enabled)
         ed.mnu_undo.PerformClick()
         Assert.Equal(0, ed.TreeView1.Nodes(0).Nodes.Count)
+
+        SelectNode(ed, ed.TreeView1.Nodes(0))
+        ed.node_text.Text = "Geändert"
+        Raise(ed, "node_text_KeyDown", ed.node_text, New KeyEventArgs(Keys.Enter))
+        ed.mnu_redo.PerformClick()
+        ed.mnu_undo.PerformClick()
+        Assert.Equal("Befund", ed.TreeView1.Nodes(0).Text)
         Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
             ed.Close()
         End Using
@@ -343,6 +350,20 @@ Public Class TextModuleTests
             ed.mnu_export_rtf.PerformClick()
         End Using
         Assert.Contains("0.10 Punkt 10", IO.File.ReadAllText(file))
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SpellCheckOfMarkedNodesWithNoNodeSelected()
+        Dim ed As testxml = NewModule("Leer")
+        For Each item As MenuItem In {ed.mnu_spell_check_markierter_knoten, ed.mnu_spell_check_markierter_zweig}
+            Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
+                item.PerformClick()
+                Assert.Equal(1, d.Titles.Count)
+            End Using
+        Next
         Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
             ed.Close()
         End Using
