@@ -395,6 +395,9 @@ Partial Public Class testxml
             If Not IsNothing(n1) Then
                 n1 = CType(n1.Clone, TreeNode)
                 TreeView1.Nodes.Add(n1)
+                ' ht is keyed by node, so the codes the clones keep in Tag are entered for them.
+                save_code_to_hashtable(n1, n1.Tag, ht)
+                sync_hash(ht, n1)
                 Dim nn As ArrayList = CType(HA(undo_count), ArrayList)
                 get_ar(n1, nn)
                 HA.Item(undo_count) = nn

@@ -237,6 +237,27 @@ Public Class TextModuleTests
     End Sub
 
     <Fact>
+    Public Sub UndoKeepsTheNodeCodes()
+        Dim ed As testxml = NewModule("Codes")
+        BuildTree(ed)
+        db_functions.save_code_to_hashtable(ed.TreeView1.Nodes(0), "BF", ed.ht)
+        SelectNode(ed, ed.TreeView1.Nodes(0).Nodes(1))
+        ed.node_text.Text = "Lunge o.B."
+        Raise(ed, "node_text_KeyDown", ed.node_text, New KeyEventArgs(Keys.Enter))
+        SelectNode(ed, ed.TreeView1.Nodes(0))
+        AddNode(ed, "Milz")
+        ed.mnu_undo.PerformClick()
+        Dim root As TreeNode = ed.TreeView1.Nodes(0)
+        SelectNode(ed, root)
+        Assert.Equal("BF", ed.txt_code.Text)
+        SelectNode(ed, root.Nodes(0))
+        Assert.Equal("HZ", ed.txt_code.Text)
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SearchAndReplace()
         Dim ed As testxml = NewModule("Suchen")
         Dim root As TreeNode = AddNode(ed, "Befund")
