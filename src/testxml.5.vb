@@ -84,6 +84,8 @@ Partial Public Class testxml
                 If status = 3 Then
                     Call reset_selection()
                     endnode = node
+                    ' Without an anchor from an earlier click, the clicked node becomes the anchor.
+                    If startnode Is Nothing Then startnode = node
                     'evita il caso che sia ri-cliccato else non fa select range
                     If endnode.Bounds.Top = startnode.Bounds.Top Then
                         Exit Sub
@@ -176,7 +178,7 @@ Partial Public Class testxml
                         If whole_only Then
                             n.Text = tool2.replace_text
                         Else
-                            n.Text = Replace(n.Text, tool2.CB_text, tool2.replace_text)
+                            n.Text = Replace(n.Text, tool2.CB_text, tool2.replace_text, 1, -1, IIf(mcase, CompareMethod.Binary, CompareMethod.Text))
                         End If
                 End Select
             End If
@@ -533,7 +535,6 @@ Partial Public Class testxml
         Dim mo_Spell As New clsSpellMe
         mo_Spell.InitializeMe()
         node_text.Text = mo_Spell.SpellMe(node_text.Text)
-        spellcheck = True
         If spellcheck = True Then
             MsgBox("Rechtschreibprüfung beendet", 64)
         End If
@@ -582,16 +583,15 @@ Partial Public Class testxml
         Dim sn As TreeNode
         sn = node
         Dim s As New StringBuilder
-        ' Each line reads "path text", for example "1.0.2 Entry", and each node is written
+        ' Each line reads "path text", for example "1.0.12 Entry", and each node is written
         ' before its descendants.
         s.Append(node.Index)
         sn = node.Parent
         While Not sn Is Nothing
-            s.Append(".")
-            s.Append(sn.Index.ToString)
+            s.Insert(0, sn.Index.ToString & ".")
             sn = sn.Parent
         End While
-        Dim x As String = StrReverse(s.ToString)
+        Dim x As String = s.ToString
         s.Length = 0
         s.Append(x)
         s.Append(" " & node.Text & vbCr)
@@ -920,7 +920,7 @@ Partial Public Class testxml
         spellcheck = True
         spellcheck_markierter_knoten()
         ' Refresh the text box from the selected node, whose text the check may have changed.
-        node_text.Text = TreeView1.SelectedNode.Text
+        If Not TreeView1.SelectedNode Is Nothing Then node_text.Text = TreeView1.SelectedNode.Text
         If spellcheck = True Then
             MsgBox("Rechtschreibprüfung beendet", 64)
         End If

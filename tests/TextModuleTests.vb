@@ -112,6 +112,7 @@ Public Class TextModuleTests
         Assert.Equal(id, CInt(Sql("select ID from T_TXB where NAME = 'Befund Thorax' and STATUS_ID = 1")))
         Assert.Equal("Befunde", Sql("select DESCRIPTION from T_TXB where ID = @p0", id))
         Assert.Equal(id.ToString, CStr(Sql("select ID from T_ZUORDNUNG")))
+        Assert.EndsWith(">", CStr(Sql("select BIN from T_TXB where ID = @p0", id)), StringComparison.Ordinal)
         CloseEditor(ed)
 
         Dim ed2 As testxml = EditModule(id)
@@ -132,6 +133,9 @@ Public Class TextModuleTests
         Assert.Equal("BF", Code(ed2, root))
         Assert.Equal("HZ", Code(ed2, herz))
         Assert.Equal("LU", Code(ed2, lunge))
+        Using New DialogDriver()
+            ed2.TXBLoad.PerformClick()
+        End Using
         SelectNode(ed2, herz)
         Assert.Equal("HZ", ed2.txt_code.Text)
         Assert.True(ed2.check_structure.Checked)
@@ -184,11 +188,16 @@ Public Class TextModuleTests
         Assert.Equal(0, WSS.TXB.ID)
         Assert.Equal(1L, Sql("select count(*) from T_TXB"))
         Assert.DoesNotContain("Zweite Fassung", CStr(Sql("select BIN from T_TXB where ID = @p0", first)))
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Cancel))
+            ed2.Close()
+            Assert.Equal(1, d.Titles.Count)
+        End Using
 
         Save(ed2, DialogDriver.Answer(DialogResult.Yes))
         Assert.Equal(first, WSS.TXB.ID)
         Assert.Equal(1L, Sql("select count(*) from T_TXB"))
         Assert.Contains("Zweite Fassung", CStr(Sql("select BIN from T_TXB where ID = @p0", first)))
+        Assert.EndsWith(">", CStr(Sql("select BIN from T_TXB where ID = @p0", first)), StringComparison.Ordinal)
         CloseEditor(ed2)
     End Sub
 
@@ -215,6 +224,34 @@ Public Class TextModuleTests
         Assert.False(ed.mnu_redo.Enabled)
         ed.mnu_undo.PerformClick()
         Assert.Equal(0, ed.TreeView1.Nodes(0).Nodes.Count)
+
+        SelectNode(ed, ed.TreeView1.Nodes(0))
+        ed.node_text.Text = "Geändert"
+        Raise(ed, "node_text_KeyDown", ed.node_text, New KeyEventArgs(Keys.Enter))
+        ed.mnu_redo.PerformClick()
+        ed.mnu_undo.PerformClick()
+        Assert.Equal("Befund", ed.TreeView1.Nodes(0).Text)
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UndoKeepsTheNodeCodes()
+        Dim ed As testxml = NewModule("Codes")
+        BuildTree(ed)
+        db_functions.save_code_to_hashtable(ed.TreeView1.Nodes(0), "BF", ed.ht)
+        SelectNode(ed, ed.TreeView1.Nodes(0).Nodes(1))
+        ed.node_text.Text = "Lunge o.B."
+        Raise(ed, "node_text_KeyDown", ed.node_text, New KeyEventArgs(Keys.Enter))
+        SelectNode(ed, ed.TreeView1.Nodes(0))
+        AddNode(ed, "Milz")
+        ed.mnu_undo.PerformClick()
+        Dim root As TreeNode = ed.TreeView1.Nodes(0)
+        SelectNode(ed, root)
+        Assert.Equal("BF", ed.txt_code.Text)
+        SelectNode(ed, root.Nodes(0))
+        Assert.Equal("HZ", ed.txt_code.Text)
         Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
             ed.Close()
         End Using
@@ -239,7 +276,7 @@ Public Class TextModuleTests
         ed.tool2.btn_find.PerformClick()
         Assert.Same(lunge, ed.TreeView1.SelectedNode)
 
-        ed.tool2.CB_text = "unauffällig"
+        ed.tool2.CB_text = "Unauffällig"
         ed.tool2.replace_text = "o.B."
         ed.tool2.btn_replace.PerformClick()
         Save(ed)
@@ -319,6 +356,87 @@ Public Class TextModuleTests
         Assert.Equal("HZ", Code(ed2, herz))
         AssertStatus(2, herz)
         CloseEditor(ed2)
+    End Sub
+
+    <Fact>
+    Public Sub RtfExportNumbersEachNodeByItsPath()
+        Dim ed As testxml = NewModule("Liste")
+        Dim root As TreeNode = AddNode(ed, "Befund")
+        For i As Integer = 0 To 10
+            SelectNode(ed, root)
+            AddNode(ed, "Punkt " & i)
+        Next
+        Dim file As String = IO.Path.Combine(WSS.AppPath, "liste.rtf")
+        Using New DialogDriver(DialogDriver.ChooseFile(file))
+            ed.mnu_export_rtf.PerformClick()
+        End Using
+        Assert.Contains("0.10 Punkt 10", IO.File.ReadAllText(file))
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SpellCheckOfMarkedNodesWithNoNodeSelected()
+        Dim ed As testxml = NewModule("Leer")
+        For Each item As MenuItem In {ed.mnu_spell_check_markierter_knoten, ed.mnu_spell_check_markierter_zweig}
+            Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
+                item.PerformClick()
+                Assert.Equal(1, d.Titles.Count)
+            End Using
+        Next
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SeparatorCharactersAreDroppedWhenAModuleIsRead()
+        Dim ed As testxml = NewModule("Zeichen")
+        AddNode(ed, "Be" & Chr(253) & "fund" & Chr(254))
+        Save(ed)
+        CloseEditor(ed)
+        Dim ed2 As testxml = EditModule(WSS.TXB.ID)
+        Assert.Equal("Befund", ed2.TreeView1.Nodes(0).Text)
+        CloseEditor(ed2)
+    End Sub
+
+    <Fact>
+    Public Sub PendingAssignmentsGoToTheUpdatedModule()
+        Dim ed As testxml = NewModule("Erster")
+        AddNode(ed, "Befund")
+        Save(ed)
+        Dim first As Integer = WSS.TXB.ID
+        Sql("insert into T_TXB (ID, NAME, STATUS_ID) values (@p0, 'Zweiter', 1)", first + 1)
+        Sql("insert into T_ZUORDNUNG values (0)")
+        Save(ed)
+        Assert.Equal(first, CInt(Sql("select ID from T_ZUORDNUNG")))
+        CloseEditor(ed)
+    End Sub
+
+    <Fact>
+    Public Sub AFailedSaveOnClosingKeepsTheEditorOpen()
+        Dim ed As testxml = NewModule("Verschwunden")
+        AddNode(ed, "Befund")
+        Save(ed)
+        Sql("delete from T_TXB")
+        AddNode(ed, "Herz")
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Yes), DialogDriver.Answer(DialogResult.OK))
+            ed.Close()
+            Assert.Equal(2, d.Titles.Count)
+        End Using
+        Assert.True(ed.Visible)
+        Using New DialogDriver(DialogDriver.Answer(DialogResult.No))
+            ed.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AModuleFileThatCannotBeOpenedIsReported()
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
+            db_file.update_txb_to_DB(IO.Path.Combine(WSS.AppPath, "fehlt"))
+            Assert.Equal({"Fehler: Datenbank textbaustein speichern"}, d.Titles)
+        End Using
     End Sub
 
 End Class
