@@ -121,7 +121,9 @@ Partial Public Class Designer
                         field_name = template(1)
                         txb_name = template(2)
                         fach_name = template(3)
-                        sql = "delete from T_FIELDEF where rep_table = 'BERICHT_" & f_id & "'"
+                        ' The imported definition replaces the field's entry among the designer's
+                        ' definitions (BERICHT_0); the form's own are rebuilt from these on saving.
+                        sql = "delete from T_FIELDEF where rep_table = 'BERICHT_0' AND field_name = '" & Replace(field_name, "'", "''") & "'"
                         db_functions.sql_cmd(sql, False)
                         ' Single quotes are doubled so names can sit inside an SQL string literal.
                         sql = "select id from T_FACHBEREIT where Title = '" & Replace(fach_name, "'", "''") & "'"

@@ -264,17 +264,27 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub TemplateIsExportedToTheChosenFileAndImportedIntoAnotherForm()
+        Sql("insert into T_FACHBEREIT (ID, TITLE) values (2, 'Kardiologie')")
+        Sql("insert into T_TXB (ID, NAME, STATUS_ID, OWNER_VERSION) values (3000, 'Herzbefund', 1, 0)")
         Dim zip As String = WSS.AppPath & "\Vorlage.zip"
+        Dim source As Integer = NewTemplate("Befundbogen")
+        Sql("insert into T_FIELDEF values (@p0, 'Befund', 2, 3000, 1)", "BERICHT_" & source)
+        Sql("insert into T_FIELDEF values ('BERICHT_0', 'Befund', 2, 3000, 1)")
         Using dlg As New DialogDriver(DialogDriver.ChooseFile(zip))
-            Click(OpenDesigner(NewTemplate("Befundbogen")), "mnu_export_templates")
+            Click(OpenDesigner(source), "mnu_export_templates")
         End Using
         Assert.True(IO.File.Exists(zip))
         Dim f_id As Integer = db_functions.AddNew_Formular(New ActiveReport, 2, "Leer", 1, 1)
+        Sql("insert into T_FIELDEF values (@p0, 'Alt', 2, 3000, 1)", "BERICHT_" & f_id)
         Using dlg As New DialogDriver(DialogDriver.ChooseFile(zip), DialogDriver.Answer(DialogResult.Yes))
             Dim d As Designer = OpenDesigner(f_id)
             Click(d, "mnu_import_template")
             Assert.Equal(New String() {"Befund", "Kontrolle", "Patient"}, ControlNames(Designer1(d).Report))
         End Using
+        ' the imported definition replaces the designer's one; the form keeps its own until it is saved
+        Assert.Equal(2L, Sql("select BEH from T_FIELDEF where REP_TABLE = 'BERICHT_0' and FIELD_NAME = 'Befund'"))
+        Assert.Equal(1L, Sql("select count(*) from T_FIELDEF where REP_TABLE = 'BERICHT_0'"))
+        Assert.Equal(1L, Sql("select count(*) from T_FIELDEF where REP_TABLE = @p0", "BERICHT_" & f_id))
     End Sub
 
     <Fact>
