@@ -202,8 +202,8 @@ Partial Public Class B_Editor_2
         JanusCombo_Fill_Oledb(access_connection, sql_str, cmb_formular)
         If check_favoriten.Checked = False Then
             If neue_bericht Then
-                f_id = one_shot_query("select F_ID from t_formular  where Aktiv > 0 order by title")
-                ' A context template id takes precedence over the first active template by title.
+                f_id = one_shot_query(sql_str)
+                ' A context template id takes precedence over the first template of the list.
                 If WSF.context_id > 0 Then
                     cmb_formular.Value = WSF.context_id
                 Else
@@ -213,7 +213,7 @@ Partial Public Class B_Editor_2
                 cmb_formular.Value = WSC.f_id
             End If
         Else
-            f_id = one_shot_query("select F_ID from t_formular  where Aktiv > 0 and favoriten = true order by title")
+            f_id = one_shot_query(sql_str)
             If f_id > 0 Then
                 cmb_formular.Value = f_id
             Else

@@ -261,6 +261,16 @@ Public Class ReportEditorTests
     End Sub
 
     <Fact>
+    Public Sub NewReportForAPatientPreselectsATemplateWithAPatient()
+        Sql("update T_FORMULAR set HAS_PATIENT = 1 where F_ID = @p0", f_id)
+        NewTemplate("Anamnese")
+        WSS.WSC.context_patient_id = pat_id
+        Assert.Equal(f_id, CInt(Ctl(Of MyMultiColumnCombo)(OpenEditor(0), "cmb_formular").Value))
+        Sql("update T_FORMULAR set FAVORITEN = 1")
+        Assert.Equal(f_id, CInt(Ctl(Of MyMultiColumnCombo)(OpenEditor(0), "cmb_formular").Value))
+    End Sub
+
+    <Fact>
     Public Sub DemoRefusesThe51stReport()
         Sql("update T_BCOUNTER set BERICHTE = 49")
         Dim msg As String = Nothing
