@@ -405,7 +405,7 @@ Partial Public Class B_Editor_2
                     Return True
                 Else
 
-                    do_save(False)
+                    If do_save(False) = False Then GoTo gleich_weiter
                     Return True
                 End If
 

@@ -271,6 +271,20 @@ Public Class ReportEditorTests
     End Sub
 
     <Fact>
+    Public Sub FailedSaveOnClosingKeepsTheReportOpen()
+        Sql("insert into T_FIELDEF values (@p0, 'Befund', 1, 0, 1)", "BERICHT_" & f_id)
+        Dim cr_id As Integer = NewReport("Erster Befund")
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Yes), DialogDriver.Answer(DialogResult.No))
+            Dim ed As B_Editor_2 = OpenEditor(cr_id)
+            Ctl(Of Button)(ed, "cmd_next").PerformClick()
+            ed.current_usercontrol.richtext.Text = ""
+            ed.Close()
+            Assert.Equal(2, d.Titles.Count)
+            Assert.False(ed.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DemoRefusesThe51stReport()
         Sql("update T_BCOUNTER set BERICHTE = 49")
         Dim msg As String = Nothing
