@@ -423,9 +423,9 @@ Partial Public Class B_Editor_2
             my_cfg.Write(read_data("plz") & vbCrLf)
             my_cfg.Write(read_data("ort") & vbCrLf)
         Else
-            ' A missing doctor writes a single blank line instead of five, so every following line
-            ' moves up by four. A missing patient likewise writes one line instead of six.
-            my_cfg.Write(vbCrLf)
+            ' A missing doctor writes five blank lines, and a missing patient six, so every
+            ' following value keeps its line.
+            my_cfg.Write(vbCrLf & vbCrLf & vbCrLf & vbCrLf & vbCrLf)
         End If
 
         sql = "SELECT vorname, name, datum, strasse, plz, ort FROM T_PATIENTS WHERE ID = " & WSC.patient_id
@@ -439,7 +439,7 @@ Partial Public Class B_Editor_2
             my_cfg.Write(read_data("plz") & vbCrLf)
             my_cfg.Write(read_data("ort") & vbCrLf)
         Else
-            my_cfg.Write(vbCrLf)
+            my_cfg.Write(vbCrLf & vbCrLf & vbCrLf & vbCrLf & vbCrLf & vbCrLf)
         End If
 
         my_cfg.Write(WSC.betreff & vbCrLf)

@@ -122,10 +122,13 @@ Partial Public Class B_Editor_2
                             ' 3-4, year 6-9) and rebuilt as a #MM/DD/YYYY# literal, so
                             ' "07.03.1985" becomes #03/07/1985#. A value shorter than 10
                             ' characters or with non-digits there throws, ends the import
-                            ' through the Catch block and returns False.
-                            sql = "select id from T_PATIENTS where Name = '" & Replace(pat_nachName, "'", "''") & "' and Vorname = '" & Replace(pat_vorName, "'", "''") & "' and PLZ = '" & Replace(pat_PLZ, "'", "''") & "' and ort = '" & Replace(pat_ORT, "'", "''") & "' and datum = " _
-                            & "#" & CInt(pat_geb.Substring(3, 2)).ToString("00") & "/" & CInt(pat_geb.Substring(0, 2)).ToString("00") & "/" & CInt(pat_geb.Substring(6, 4)).ToString("0000") & "#"
-                            patient = db_functions.one_shot_query(sql, False)
+                            ' through the Catch block and returns False. Without a patient name
+                            ' there is no lookup, as the exemption below allows.
+                            If Not (pat_nachName = "" And pat_vorName = "") Then
+                                sql = "select id from T_PATIENTS where Name = '" & Replace(pat_nachName, "'", "''") & "' and Vorname = '" & Replace(pat_vorName, "'", "''") & "' and PLZ = '" & Replace(pat_PLZ, "'", "''") & "' and ort = '" & Replace(pat_ORT, "'", "''") & "' and datum = " _
+                                & "#" & CInt(pat_geb.Substring(3, 2)).ToString("00") & "/" & CInt(pat_geb.Substring(0, 2)).ToString("00") & "/" & CInt(pat_geb.Substring(6, 4)).ToString("0000") & "#"
+                                patient = db_functions.one_shot_query(sql, False)
+                            End If
                             If CType(patient, Double) <= 0 And Not (pat_nachName = "" And pat_vorName = "") Then
                                 MessageBox.Show("Der in dem importierten Bericht verwendete Patient '" & pat_nachName & ", " & pat_vorName & " aus " & pat_PLZ & " " & pat_ORT & ", geb. am " & pat_geb & "' ist in dieser Datenbank nicht vorhanden." & vbCrLf & vbCrLf _
                                                     & "Legen Sie zuerst den genannten Patienten an.", _

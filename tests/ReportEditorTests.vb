@@ -285,6 +285,25 @@ Public Class ReportEditorTests
     End Sub
 
     <Fact>
+    Public Sub ReportWhosePatientAndDoctorAreGoneIsExportedLineByLine()
+        Dim sbb As String = IO.Path.Combine(WSS.AppPath, "Bericht.sbb")
+        Using d As New DialogDriver(DialogDriver.ChooseFile(sbb), DialogDriver.Answer(DialogResult.No),
+                                    DialogDriver.ChooseFile(sbb), DialogDriver.Answer(DialogResult.Yes))
+            Dim ed As B_Editor_2 = OpenEditor(0)
+            Header(ed)
+            Fill(ed, Vals("Befund ohne Stammdaten", True))
+            Sql("delete from T_PATIENTS where ID = @p0", pat_id)
+            Sql("delete from T_DOCTORS where ID = 0")
+            Ctl(Of Button)(ed, "cmd_export").PerformClick()
+            ed.Close()
+            ed = OpenEditor(0)
+            Ctl(Of Button)(ed, "cmd_import").PerformClick()
+            Assert.Equal("Kontrolle", Ctl(Of System.Windows.Forms.TextBox)(ed, "txt_title").Text)
+            Assert.DoesNotContain("Importieren ...", d.Titles)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DemoRefusesThe51stReport()
         Sql("update T_BCOUNTER set BERICHTE = 49")
         Dim msg As String = Nothing
