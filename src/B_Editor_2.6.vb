@@ -620,6 +620,7 @@ Public Class spell_check
                 objWord.WindowState = Word.WdWindowState.wdWindowStateMaximize
                 objWord.visible = False
                 System.Windows.Forms.Application.DoEvents()
+                objTempDoc.CheckSpelling()
             Else
                 objTempDoc.CheckGrammar()
             End If
@@ -657,8 +658,10 @@ Public Class spell_check
             SpellOrGrammarCheck = strBuffer
         Catch exc As System.Runtime.InteropServices.COMException
             MsgBox("Bitte überprufen Sie die MS Word-Installation" & vbCr & exc.Message & vbCr & exc.Source, vbOKOnly + vbExclamation, "Fehler: Spell Checker")
+            SpellOrGrammarCheck = testo
         Catch ex As Exception
             MsgBox(ex.Message & vbCr & ex.StackTrace, vbOKOnly + vbExclamation, "Fehler: Grammar check")
+            SpellOrGrammarCheck = testo
         End Try
 
 

@@ -304,6 +304,19 @@ Public Class ReportEditorTests
     End Sub
 
     <Fact>
+    Public Sub TreeSpellCheckCorrectsEachNodeThroughWord()
+        Using d As New DialogDriver(Sub(f As Form)
+                                        f.Controls.Find("txt_change", True)(0).Text = "Patient"
+                                        f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Ändern").PerformClick()
+                                    End Sub)
+            Dim walker As New RSP With {.c = New spell_check, .node = New TreeNode("Der Patinet")}
+            walker.correct_treenode()
+            Assert.Equal("Der Patient", walker.node.Text)
+            Assert.Equal(New String() {"Rechtschreibung und Grammatik"}, d.Titles.ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DemoRefusesThe51stReport()
         Sql("update T_BCOUNTER set BERICHTE = 49")
         Dim msg As String = Nothing

@@ -108,6 +108,11 @@ Namespace Global.Microsoft.Office.Interop.Word
         Public Sub [Select]()
             app.ActiveDocument = Me
         End Sub
+        ' Word's spelling dialog over this document.
+        Public Sub CheckSpelling()
+            app.ActiveDocument = Me
+            app.Dialogs.Item(WdWordDialog.wdDialogToolsSpellingAndGrammar).Display()
+        End Sub
         Public Function Range() As Range
             Return New Range(Me)
         End Function
