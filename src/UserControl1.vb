@@ -117,6 +117,7 @@ Public Class UserControl1
         ' SelectionLength 2 gives txt1 "ab" and txt2 "ef" (4 characters in, 6 - 2 - 2 = 2 long).
         Dim txt2 As String = richtext.Text.Substring(richtext.SelectionStart + richtext.SelectionLength, richtext.TextLength - richtext.SelectionLength - richtext.SelectionStart)
         theText = ParsePlaceholder(theText)
+        If theText Is Nothing Then Exit Sub
         ' The caret position is computed before Text is replaced, because assigning Text resets
         ' the selection. Inserting "XY" into the example above gives "abXYef" with the caret at 4.
         Dim n As Integer = txt1.Length + theText.length
@@ -134,6 +135,7 @@ Public Class UserControl1
         Dim txt1 As String = richtext.Text.Substring(0, richtext.SelectionStart)
         Dim txt2 As String = richtext.Text.Substring(richtext.SelectionStart + richtext.SelectionLength, richtext.TextLength - richtext.SelectionLength - richtext.SelectionStart)
         theText = ParsePlaceholder(theText)
+        If theText Is Nothing Then Exit Sub
         Dim n As Integer = txt1.Length + theText.length
         richtext.Text = txt1 + theText + txt2
         richtext.SelectionStart = n
@@ -512,7 +514,7 @@ Public Class UserControl1
 
         Catch ex As Exception
             ' Shows the last query built, together with the error. The function then returns
-            ' Nothing.
+            ' Nothing, and the callers leave the field unchanged.
             MsgBox(theQuery.ToString & vbCr & ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Platzhalter einfügen")
         End Try
     End Function

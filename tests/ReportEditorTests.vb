@@ -215,6 +215,11 @@ Public Class ReportEditorTests
             Ctl(Of Button)(uc, "cmd_copy").PerformClick()
             Assert.Equal("Frau Muster ist beschwerdefrei, sie kommt wieder.", uc.richtext.Text)
             Assert.Empty(d.Titles)
+            ' Without the patient's row the placeholder fails: the error shows and the field stays.
+            Sql("delete from T_PATIENTS where ID = @p0", pat_id)
+            Ctl(Of Button)(uc, "cmd_copy").PerformClick()
+            Assert.Equal("Frau Muster ist beschwerdefrei, sie kommt wieder.", uc.richtext.Text)
+            Assert.Equal(New String() {"Fehler: Platzhalter einfügen"}, d.Titles.ToArray())
         End Using
     End Sub
 
