@@ -305,6 +305,9 @@ Partial Public Class B_Editor_2
 
         Catch ex As Exception
             MsgBox(ex.Message & Chr(13) & ex.StackTrace, vbExclamation, "Fehler: Update Vorschau")
+            Me.Pan_preview.remove_rect(current_arcontrol)
+            Me.Pan_preview.Viewer1.ResumeLayout()
+            Me.Pan_preview.ResumeLayout()
         End Try
 
     End Sub

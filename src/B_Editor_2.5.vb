@@ -130,8 +130,7 @@ Partial Public Class B_Editor_2
         docs.Icon = WSS.doc_icon
         docs.ShowDialog()
         New_Connection(False)
-        sql = "select ID, name, vorname, (name + ', ' + vorname) as DisplayMember from t_doctors where aktiv = 1 AND ID > 1 order by name"
-        JanusCombo_Fill_Oledb(WSS.access_connection, sql, cmb_doctor)
+        fill_doctor_combo()
         If anzahl < cmb_doctor.DropDownList.RowCount Then
             sql = "select max(ID) from T_DOCTORS where AKTIV = 1 and ID > 1"
             nummer = CInt(one_shot_query(sql, False))

@@ -309,7 +309,7 @@ Public Class TextBoxEx
                 textSize = pg.MeasureString(Text, Font)
                 drawPoint = New PointF(area.Left + 1, CInt(area.Top + (area.Height - textSize.Height) / 2))
 
-                If CDbl(Char.GetNumericValue(PasswordChar)) <> 0 Then
+                If PasswordChar <> Chr(0) Then
                     Dim pwd As String
                     pwd = New String(PasswordChar, Text.Length)
 
