@@ -215,6 +215,11 @@ Public Class ReportEditorTests
             Ctl(Of Button)(uc, "cmd_copy").PerformClick()
             Assert.Equal("Frau Muster ist beschwerdefrei, sie kommt wieder.", uc.richtext.Text)
             Assert.Empty(d.Titles)
+            ' Without the patient's row the placeholder fails: the error shows and the field stays.
+            Sql("delete from T_PATIENTS where ID = @p0", pat_id)
+            Ctl(Of Button)(uc, "cmd_copy").PerformClick()
+            Assert.Equal("Frau Muster ist beschwerdefrei, sie kommt wieder.", uc.richtext.Text)
+            Assert.Equal(New String() {"Fehler: Platzhalter einfügen"}, d.Titles.ToArray())
         End Using
     End Sub
 
@@ -257,6 +262,62 @@ Public Class ReportEditorTests
             Assert.False(ed.IsDisposed)
             Assert.Equal("Bitte füllen Sie alle erforderlichen Felder aus.", msg)
             Assert.Equal(0L, CLng(Sql("select count(*) from T_CROSS")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewReportForAPatientPreselectsATemplateWithAPatient()
+        Sql("update T_FORMULAR set HAS_PATIENT = 1 where F_ID = @p0", f_id)
+        NewTemplate("Anamnese")
+        WSS.WSC.context_patient_id = pat_id
+        Assert.Equal(f_id, CInt(Ctl(Of MyMultiColumnCombo)(OpenEditor(0), "cmb_formular").Value))
+        Sql("update T_FORMULAR set FAVORITEN = 1")
+        Assert.Equal(f_id, CInt(Ctl(Of MyMultiColumnCombo)(OpenEditor(0), "cmb_formular").Value))
+    End Sub
+
+    <Fact>
+    Public Sub FailedSaveOnClosingKeepsTheReportOpen()
+        Sql("insert into T_FIELDEF values (@p0, 'Befund', 1, 0, 1)", "BERICHT_" & f_id)
+        Dim cr_id As Integer = NewReport("Erster Befund")
+        Using d As New DialogDriver(DialogDriver.Answer(DialogResult.Yes), DialogDriver.Answer(DialogResult.No))
+            Dim ed As B_Editor_2 = OpenEditor(cr_id)
+            Ctl(Of Button)(ed, "cmd_next").PerformClick()
+            ed.current_usercontrol.richtext.Text = ""
+            ed.Close()
+            Assert.Equal(2, d.Titles.Count)
+            Assert.False(ed.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportWhosePatientAndDoctorAreGoneIsExportedLineByLine()
+        Dim sbb As String = IO.Path.Combine(WSS.AppPath, "Bericht.sbb")
+        Using d As New DialogDriver(DialogDriver.ChooseFile(sbb), DialogDriver.Answer(DialogResult.No),
+                                    DialogDriver.ChooseFile(sbb), DialogDriver.Answer(DialogResult.Yes))
+            Dim ed As B_Editor_2 = OpenEditor(0)
+            Header(ed)
+            Fill(ed, Vals("Befund ohne Stammdaten", True))
+            Sql("delete from T_PATIENTS where ID = @p0", pat_id)
+            Sql("delete from T_DOCTORS where ID = 0")
+            Ctl(Of Button)(ed, "cmd_export").PerformClick()
+            ed.Close()
+            ed = OpenEditor(0)
+            Ctl(Of Button)(ed, "cmd_import").PerformClick()
+            Assert.Equal("Kontrolle", Ctl(Of System.Windows.Forms.TextBox)(ed, "txt_title").Text)
+            Assert.DoesNotContain("Importieren ...", d.Titles)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TreeSpellCheckCorrectsEachNodeThroughWord()
+        Using d As New DialogDriver(Sub(f As Form)
+                                        f.Controls.Find("txt_change", True)(0).Text = "Patient"
+                                        f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Ändern").PerformClick()
+                                    End Sub)
+            Dim walker As New RSP With {.c = New spell_check, .node = New TreeNode("Der Patinet")}
+            walker.correct_treenode()
+            Assert.Equal("Der Patient", walker.node.Text)
+            Assert.Equal(New String() {"Rechtschreibung und Grammatik"}, d.Titles.ToArray())
         End Using
     End Sub
 
