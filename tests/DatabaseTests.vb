@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Issue 4: the database behind the program's own callers, on a fresh database per test.</summary>
+''' <summary>The database behind the program's own callers, on a fresh database per test.</summary>
 Public Class DatabaseTests
     Inherits FormTest
 
