@@ -169,7 +169,7 @@ Public Class XmlClass
         Dim daPatient As OleDbDataAdapter
         Dim Zaehler As Long
         Dim Tabelle As String = "T_PATIENTS"
-        Dim doctors_sql As String
+        Dim patients_sql As String
         Dim dt_PatNummerImportKey As New DataTable
         Dim ds_PatNummerImportKey As New Data.DataSet
         Dim ds As DataSet = New DataSet
@@ -178,7 +178,7 @@ Public Class XmlClass
         Zaehler = 1 ' Überschrift
 
         ' Datentabelle zur Prüfung der Patientennummern
-        doctors_sql = "select distinct iif(isnull(nummer), '', nummer) as ImportKey, iif(isnull(nummer), '', nummer) from T_PATIENTS WHERE nummer <> '' AND mandant = '" + adjustQuotes(ik) + "'"
+        patients_sql = "select distinct iif(isnull(nummer), '', nummer) as ImportKey, iif(isnull(nummer), '', nummer) from T_PATIENTS WHERE nummer <> '' AND mandant = '" + adjustQuotes(ik) + "'"
 
         ' id < 0 is meant to return no rows, so the table supplies only the column layout and the
         ' later Update writes just the rows added by insertPatient, as inserts.
@@ -188,7 +188,7 @@ Public Class XmlClass
             db_functions.get_data_adapter(sql, daPatient)
             daPatient.Fill(ds)
 
-            db_functions.get_dataset(doctors_sql, ds_PatNummerImportKey)
+            db_functions.get_dataset(patients_sql, ds_PatNummerImportKey)
             dt_PatNummerImportKey = ds_PatNummerImportKey.Tables(0)
             dt_PatNummerImportKey.PrimaryKey = New DataColumn() _
                        {dt_PatNummerImportKey.Columns(0)}
@@ -677,7 +677,7 @@ Public Class XmlClass
     Public Shared Sub insertDoctor(ByVal ik As String, ByRef newId As String, ByRef ds2 As DataSet, ByVal conta As Long, ByVal nummer As String, ByVal lanr As String, Optional ByVal AskInsert As Boolean = False)
         Dim data As New StringBuilder(MaxDataLen)
         Dim key As String
-        Dim dr_pat() As DataRow
+        Dim dr_doctor() As DataRow
         Dim query As String
         Dim dbanswer As String
 
@@ -761,8 +761,8 @@ Public Class XmlClass
                         "' and typ_id = 1 and mandant = '" + adjustQuotes(ik.ToString) + "' and (lanr = '" + adjustQuotes(nummer) + "' or nummer = '" + adjustQuotes(lanr) + "')"
                     ' Rows in ds2 are not yet in the database, so the queries above cannot see
                     ' them; crossings within one run are caught only here.
-                    dr_pat = ds2.Tables(0).Select(query, "ID desc")
-                    If dr_pat.Length > 0 Then
+                    dr_doctor = ds2.Tables(0).Select(query, "ID desc")
+                    If dr_doctor.Length > 0 Then
                         If lanr <> "" Then
                             MsgBox("Alte Arztnummer und neue lebenslange Arztnummer wurden in Dortebex Praxis mit den gleichen Werten vergeben." & _
                                 vbCrLf & vbCrLf & "Überprüfen Sie die Empfänger mit der Nummer '" & lanr & "' und legen Sie den fehlenden Empfänger in Dortebex Berichte an oder korrigieren Sie die Arztnummern in Dortebex Praxis und starten Sie den Import erneut.", _
