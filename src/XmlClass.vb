@@ -246,18 +246,18 @@ Public Class XmlClass
                             nodename = nodename + Geburtsdatum.ToString("dd.MM.yyyy")
                         End If
 
-                        nodename = nodename + nummer + ik.ToString()
+                        nodename = nodename + nummer + ik
                         ' A nummer already stored for this mandant updates that row in place.
                         ' Patients without nummer, or with a new one, go through insertPatient,
                         ' which looks for duplicates by name and birth date.
                         If nummer > "" Then 'patientensuche über die Nummer
                             If dt_PatNummerImportKey.Rows.Contains(nummer) Then
-                                syncPatDataSP_SB(ik.ToString(), Nachname, Vorname, Geburtsdatum, nummer)
+                                syncPatDataSP_SB(ik, Nachname, Vorname, Geburtsdatum, nummer)
                             Else
-                                insertPatient(ik.ToString(), lID, ds, Zaehler, Nachname, Vorname, Geburtsdatum, nummer, True)
+                                insertPatient(ik, lID, ds, Zaehler, Nachname, Vorname, Geburtsdatum, nummer, True)
                             End If
                         Else
-                            insertPatient(ik.ToString(), lID, ds, Zaehler, Nachname, Vorname, Geburtsdatum, "", True)
+                            insertPatient(ik, lID, ds, Zaehler, Nachname, Vorname, Geburtsdatum, "", True)
                         End If
                     End If
                     form_pbar.Value = form_pbar.Value + 1
@@ -359,7 +359,7 @@ Public Class XmlClass
         key = XmlHeader + vbCrLf + FormatPatKey(ik, Nachname, Vorname, Geburtsdatum, nummer)
         If ReadXml(key, data, data.Capacity) > 0 Then
 
-            Get_Data(data.ToString, ik.ToString, nummer)
+            Get_Data(data.ToString, ik, nummer)
 
             updatePatRecords(id)
 
@@ -381,7 +381,7 @@ Public Class XmlClass
 
             If ReadXml(key, data, data.Capacity) > 0 Then
 
-                Get_Data(data.ToString, ik.ToString, nummer)
+                Get_Data(data.ToString, ik, nummer)
                 If STA.name = "Mustermann" Then
                     STA.name = STA.name
                 End If
@@ -408,12 +408,12 @@ Public Class XmlClass
                         ' Once set, every later match is merged without asking; nothing in this
                         ' class sets it back to False.
                         If AutoPatImport Then
-                            syncPatDataSP_SB(ik.ToString(), Nachname, Vorname, Geburtsdatum, nummer, CType(dbanswer, Integer))
+                            syncPatDataSP_SB(ik, Nachname, Vorname, Geburtsdatum, nummer, CType(dbanswer, Integer))
                             Exit Sub
                         End If
                         If MsgBox("Es gibt bereits einen nicht importierten Patienten mit Namen '" & STA.name & ", " & STA.vorname & "', geb. am " & STA.geburtsdatum & "." & _
                         vbCrLf & vbCrLf & "Soll dieser Patient mit dem Import aus Mandant '" & STA.mandant & "' überschieben werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Import") = MsgBoxResult.Yes Then
-                            syncPatDataSP_SB(ik.ToString(), Nachname, Vorname, Geburtsdatum, nummer, CType(dbanswer, Integer))
+                            syncPatDataSP_SB(ik, Nachname, Vorname, Geburtsdatum, nummer, CType(dbanswer, Integer))
                             If MsgBox("Sollen alle weiteren nicht importierten Patienten mit dem Import überschieben werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Import") = MsgBoxResult.Yes Then
                                 AutoPatImport = True
                             End If
@@ -426,20 +426,20 @@ Public Class XmlClass
                     'Patientenmanadntcheck
                     If STA.geburtsdatum = "" Then
                         query = "select top 1 id from T_PATIENTS where name = '" & adjustQuotes(STA.name) & "' and vorname = '" & adjustQuotes(STA.vorname) & _
-                           "' and datum is null and mandant = '" & adjustQuotes(ik.ToString) & "' order by ID desc "
+                           "' and datum is null and mandant = '" & adjustQuotes(ik) & "' order by ID desc "
                     Else
                         query = "select top 1 id from T_PATIENTS where name = '" & adjustQuotes(STA.name) & "' and vorname = '" & adjustQuotes(STA.vorname) & _
-                            "' and  datum = #" & (DateTime.Parse(STA.geburtsdatum)).Month & "/" & DateTime.Parse(STA.geburtsdatum).Day & "/" & (DateTime.Parse(STA.geburtsdatum)).Year & "# and mandant = '" & adjustQuotes(ik.ToString) & "' order by ID desc "
+                            "' and  datum = #" & (DateTime.Parse(STA.geburtsdatum)).Month & "/" & DateTime.Parse(STA.geburtsdatum).Day & "/" & (DateTime.Parse(STA.geburtsdatum)).Year & "# and mandant = '" & adjustQuotes(ik) & "' order by ID desc "
                     End If
                     dbanswer = db_functions.one_shot_query(query, False)
                     If dbanswer > "" Then
                         If AutoPatImport Then
-                            syncPatDataSP_SB(ik.ToString(), Nachname, Vorname, Geburtsdatum, nummer, CType(dbanswer, Integer))
+                            syncPatDataSP_SB(ik, Nachname, Vorname, Geburtsdatum, nummer, CType(dbanswer, Integer))
                             Exit Sub
                         End If
                         If MsgBox("Es gibt bereits einen Patienten aus diesem Mandanten mit Namen '" & STA.name & ", " & STA.vorname & "', geb. am " & STA.geburtsdatum & "." & _
                         vbCrLf & vbCrLf & "Soll dieser Patient mit dem Import aus Mandant '" & STA.mandant & "' überschieben werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Import") = MsgBoxResult.Yes Then
-                            syncPatDataSP_SB(ik.ToString(), Nachname, Vorname, Geburtsdatum, nummer, CType(dbanswer, Integer))
+                            syncPatDataSP_SB(ik, Nachname, Vorname, Geburtsdatum, nummer, CType(dbanswer, Integer))
                             If MsgBox("Sollen alle weiteren nicht importierten Patienten mit dem Import überschieben werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Import") = MsgBoxResult.Yes Then
                                 AutoPatImport = True
                             End If
@@ -612,7 +612,7 @@ Public Class XmlClass
         End If
         If ReadXml(key, data, data.Capacity) > 0 Then 'Der Arzt wurde in Dortebex AIS bzw. SB gefunden
 
-            Get_Data(data.ToString, ik.ToString, nummer, lanr)
+            Get_Data(data.ToString, ik, nummer, lanr)
 
             updateDocRecords(id)
 
@@ -689,7 +689,7 @@ Public Class XmlClass
             End If
 
             If ReadXml(key, data, data.Capacity) > 0 Then
-                Get_Data(data.ToString, ik.ToString, nummer, lanr)
+                Get_Data(data.ToString, ik, nummer, lanr)
 
                 ' Checks run in order: same name without mandant; same name in this mandant with
                 ' unrelated numbers; same name whose stored lanr equals the incoming nummer or
@@ -705,13 +705,13 @@ Public Class XmlClass
                         ' Once set, every later match is merged without asking; nothing in this
                         ' class sets it back to False.
                         If AutoEmpfImport Then
-                            syncDocDataSP_SB(ik.ToString(), nummer, lanr, CType(dbanswer, Integer))
+                            syncDocDataSP_SB(ik, nummer, lanr, CType(dbanswer, Integer))
                             Exit Sub
                         End If
                         'Doctorenname In Dortebex SB gefunden
                         If MsgBox("Es gibt bereits einen nicht importierten Empfänger mit Namen '" & STA.name & ", " & STA.vorname & "'." & _
                         vbCrLf & vbCrLf & "Soll dieser Empfänger mit dem Import aus Mandant '" & STA.mandant & "' überschieben werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Import") = MsgBoxResult.Yes Then
-                            syncDocDataSP_SB(ik.ToString(), nummer, lanr, CType(dbanswer, Integer))
+                            syncDocDataSP_SB(ik, nummer, lanr, CType(dbanswer, Integer))
                             If MsgBox("Sollen alle weiteren nicht importierten Empfänger mit dem Import überschieben werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Import") = MsgBoxResult.Yes Then
                                 AutoEmpfImport = True
                             End If
@@ -720,17 +720,17 @@ Public Class XmlClass
                     End If
                     'Empfängermandantcheck
                     query = "select top 1 id from T_DOCTORS where name = '" + adjustQuotes(STA.name) + "' and vorname = '" + adjustQuotes(STA.vorname) + _
-                       "' and mandant = '" + adjustQuotes(ik.ToString) + "' and not (lanr = '" + adjustQuotes(nummer) + "' or nummer = '" + adjustQuotes(lanr) + "') order by ID desc"
+                       "' and mandant = '" + adjustQuotes(ik) + "' and not (lanr = '" + adjustQuotes(nummer) + "' or nummer = '" + adjustQuotes(lanr) + "') order by ID desc"
                     dbanswer = db_functions.one_shot_query(query, False)
                     If dbanswer > "" Then
                         If AutoEmpfImport Then
-                            syncDocDataSP_SB(ik.ToString(), nummer, lanr, CType(dbanswer, Integer))
+                            syncDocDataSP_SB(ik, nummer, lanr, CType(dbanswer, Integer))
                             Exit Sub
                         End If
                         'Doctorenname In Dortebex SB gefunden
                         If MsgBox("Es gibt bereits einen Empfänger aus diesem Mandanten mit Namen '" & STA.name & ", " & STA.vorname & "'." & _
                         vbCrLf & vbCrLf & "Soll dieser Empfänger mit dem Import aus Mandant '" & STA.mandant & "' überschieben werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Import") = MsgBoxResult.Yes Then
-                            syncDocDataSP_SB(ik.ToString(), nummer, lanr, CType(dbanswer, Integer))
+                            syncDocDataSP_SB(ik, nummer, lanr, CType(dbanswer, Integer))
                             If MsgBox("Sollen alle weiteren nicht importierten Empfänger mit dem Import überschieben werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Import") = MsgBoxResult.Yes Then
                                 AutoEmpfImport = True
                             End If
@@ -741,7 +741,7 @@ Public Class XmlClass
 
                     'Empfänger mit lanr und nummer check
                     query = "select top 1 id from T_DOCTORS where name = '" + adjustQuotes(STA.name) + "' and vorname = '" + adjustQuotes(STA.vorname) + _
-                        "' and typ_id = 1 and mandant = '" + adjustQuotes(ik.ToString) + "' and (lanr = '" + adjustQuotes(nummer) + "' or nummer = '" + adjustQuotes(lanr) + "') order by ID desc"
+                        "' and typ_id = 1 and mandant = '" + adjustQuotes(ik) + "' and (lanr = '" + adjustQuotes(nummer) + "' or nummer = '" + adjustQuotes(lanr) + "') order by ID desc"
                     dbanswer = db_functions.one_shot_query(query, False)
                     If dbanswer > "" Then
                         If lanr <> "" Then
@@ -758,7 +758,7 @@ Public Class XmlClass
                     'Empfänger mit lanr und nummer check Ende
                     'Empfänger in AP-Programm vorhanden?
                     query = "name = '" + adjustQuotes(STA.name) + "' and vorname = '" + adjustQuotes(STA.vorname) + _
-                        "' and typ_id = 1 and mandant = '" + adjustQuotes(ik.ToString) + "' and (lanr = '" + adjustQuotes(nummer) + "' or nummer = '" + adjustQuotes(lanr) + "')"
+                        "' and typ_id = 1 and mandant = '" + adjustQuotes(ik) + "' and (lanr = '" + adjustQuotes(nummer) + "' or nummer = '" + adjustQuotes(lanr) + "')"
                     ' Rows in ds2 are not yet in the database, so the queries above cannot see
                     ' them; crossings within one run are caught only here.
                     dr_doctor = ds2.Tables(0).Select(query, "ID desc")
