@@ -69,7 +69,7 @@ Module WSS
 
     Public Function New_Connection(Optional ByVal Force_Return As Boolean = False) As Boolean
         Try
-            If access_connection.State = 1 Then
+            If access_connection.State = ConnectionState.Open Then
                 access_connection.Close()
             End If
 
