@@ -79,7 +79,7 @@ Public Class DB_Backup_Restore
 
             ' The timer is started before the thread so the status form keeps animating while
             ' the zip is built.
-            backupform.Timer1.Enabled = True
+            backupform.tmr_progress.Enabled = True
             Application.DoEvents()
 
 
@@ -128,9 +128,9 @@ Public Class DB_Backup_Restore
             File.Delete(AppPath & "\database.mdb")
             backupform.Invoke(New MethodInvoker(Sub() backupform.pbar.Value = backupform.pbar.Maximum))
 
-            backupform.Invoke(New MethodInvoker(Sub() backupform.Timer1.Enabled = False))
+            backupform.Invoke(New MethodInvoker(Sub() backupform.tmr_progress.Enabled = False))
             Application.DoEvents()
-            backupform.Invoke(New MethodInvoker(Sub() backupform.Timer1.Enabled = False))
+            backupform.Invoke(New MethodInvoker(Sub() backupform.tmr_progress.Enabled = False))
             backupform.Invoke(New MethodInvoker(Sub() System.Windows.Forms.MessageBox.Show("Die Sicherung wurde erfolgreich durchgeführt.", "Sichern", MessageBoxButtons.OK, MessageBoxIcon.Information)))
             Exit Sub
 
@@ -141,7 +141,7 @@ Public Class DB_Backup_Restore
             backupform.Invoke(New MethodInvoker(Sub() backupform.Cursor = Cursors.Default))
             Application.DoEvents()
 
-            backupform.Invoke(New MethodInvoker(Sub() backupform.Timer1.Enabled = False))
+            backupform.Invoke(New MethodInvoker(Sub() backupform.tmr_progress.Enabled = False))
             backupform.Invoke(New MethodInvoker(Sub() backupform.Close()))
         End Try
     End Sub
@@ -179,7 +179,7 @@ Public Class DB_Backup_Restore
             End If
             ze.Close()
 
-            backupform.Invoke(New MethodInvoker(Sub() backupform.Timer1.Enabled = False))
+            backupform.Invoke(New MethodInvoker(Sub() backupform.tmr_progress.Enabled = False))
             If Not File.Exists(AccessDB) Then
                 backupform.Invoke(New MethodInvoker(Sub() System.Windows.Forms.MessageBox.Show("Die entpackte Datei " & AccessDB & " konnte nicht gefunden werden.", "Wiederherstellen", MessageBoxButtons.OK, MessageBoxIcon.Information)))
                 Exit Sub
@@ -235,7 +235,7 @@ Public Class DB_Backup_Restore
 
                 MyForm.Cursor = Cursors.WaitCursor
                 Application.DoEvents()
-                backupform.Timer1.Enabled = True
+                backupform.tmr_progress.Enabled = True
                 System.Windows.Forms.Application.DoEvents()
 
                 trd = New System.Threading.Thread(AddressOf restoreThread)

@@ -7,7 +7,7 @@ Public Class backupstatus
 
     Public isBackup As Boolean
     Public mainForm As FrmMain
-    Friend WithEvents Timer1 As New Timer
+    Friend WithEvents tmr_progress As New Timer
     Friend pbar As New ProgressBar
     Private lbl As New Label
     Private db As New DB_Backup_Restore
@@ -20,7 +20,7 @@ Public Class backupstatus
         lbl.SetBounds(10, 10, 300, 20)
         pbar.SetBounds(10, 40, 300, 20)
         Me.Controls.AddRange(New Control() {lbl, pbar})
-        Timer1.Interval = 100
+        tmr_progress.Interval = 100
     End Sub
 
     Private Sub backupstatus_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
@@ -36,7 +36,7 @@ Public Class backupstatus
         Me.Close()
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer1.Tick
+    Private Sub tmr_progress_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmr_progress.Tick
         pbar.Value = (pbar.Value + 5) Mod (pbar.Maximum + 1)
     End Sub
 End Class
