@@ -112,11 +112,11 @@ Public Class DB_Connection
             OpenFileDialog.RestoreDirectory = True
             Dim R As DialogResult = OpenFileDialog.ShowDialog()
             If R = DialogResult.OK Then
-                AccessDB = OpenFileDialog.FileName.ToString
+                AccessDB = OpenFileDialog.FileName
                 Dim FileName As String = AppPath & "\config\datenbank.txt"
                 Dim fs As Integer = 1
                 FileOpen(fs, FileName, OpenMode.Output)
-                PrintLine(fs, OpenFileDialog.FileName.ToString)
+                PrintLine(fs, OpenFileDialog.FileName)
                 FileClose(fs)
                 Return True
             End If
