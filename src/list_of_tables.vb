@@ -36,26 +36,26 @@ Public Class list_of_tables
     End Sub
     Public Sub DBGrid_Fill_Oledb(ByVal dbconnection As OleDbConnection, ByVal sql As String, ByRef grid As System.Windows.Forms.DataGrid)
         Try
-            Dim satz As Integer
+            Dim spalten As Integer
             If dbconnection.State = ConnectionState.Broken Or dbconnection.State = ConnectionState.Closed Then
                 dbconnection.Open()
             End If
             Dim DBSet As New System.Data.DataSet
             Dim Dataadapter As New OleDb.OleDbDataAdapter(sql.ToString, dbconnection)
-            Dim tables As String = "table"
+            Dim tablename As String = "table"
             DBSet.Clear()
-            Dataadapter.Fill(DBSet, tables)
+            Dataadapter.Fill(DBSet, tablename)
 
             grid.PreferredColumnWidth = 100
 
-            satz = DBSet.Tables(tables).Columns.Count
-            If satz > 0 Then
-                grid.PreferredColumnWidth = CInt((grid.Size.Width - 60) / DBSet.Tables(tables).Columns.Count)
+            spalten = DBSet.Tables(tablename).Columns.Count
+            If spalten > 0 Then
+                grid.PreferredColumnWidth = CInt((grid.Size.Width - 60) / DBSet.Tables(tablename).Columns.Count)
             End If
 
             If grid.PreferredColumnWidth < 100 Then grid.PreferredColumnWidth = 100
     
-            grid.DataSource = DBSet.Tables(tables)
+            grid.DataSource = DBSet.Tables(tablename)
             grid.Refresh()
             DBSet.Dispose()
             Dataadapter.Dispose()
@@ -120,10 +120,10 @@ Public Class list_of_tables
             End If
             Dim DBSet As New System.Data.DataSet
             Dim Dataadapter As New OleDb.OleDbDataAdapter(sql.ToString, dbconnection)
-            Dim tables As String = "table"
+            Dim tablename As String = "table"
             DBSet.Clear()
-            Dataadapter.Fill(DBSet, tables)
-            grid.DataSource = DBSet.Tables(tables)
+            Dataadapter.Fill(DBSet, tablename)
+            grid.DataSource = DBSet.Tables(tablename)
             If retrieve_structure Then
                 grid.RetrieveStructure()
                 gridroot = False
