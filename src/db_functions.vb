@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.Data.OleDb
 
 ''' <summary>
-''' Database helpers on WSS.access_connection. The flag of one_shot_query, sql_cmd and
+''' Database helpers on WSS.access_connection. The caller_handles flag of one_shot_query, sql_cmd and
 ''' AddNew_Generic_Record: True leaves errors to the caller, False shows them here.
 ''' </summary>
 Partial Module db_functions
@@ -28,22 +28,22 @@ Partial Module db_functions
     ''' First column of the first row as text: "" for NULL, Nothing when there is no row (so a
     ''' numeric caller gets 0). Also runs DELETE and INSERT statements.
     ''' </summary>
-    Public Function one_shot_query(ByVal sql As String, Optional ByVal flag As Boolean = False) As String
+    Public Function one_shot_query(ByVal sql As String, Optional ByVal caller_handles As Boolean = False) As String
         Try
             Dim rdr As OleDbDataReader = New OleDbCommand(sql, connection()).ExecuteReader()
             If rdr.FieldCount > 0 AndAlso rdr.Read() Then one_shot_query = rdr.GetValue(0).ToString()
             rdr.Close()
         Catch ex As Exception
-            show_error(sql, ex, flag)
+            show_error(sql, ex, caller_handles)
         End Try
     End Function
 
-    Public Sub sql_cmd(ByVal sql As String, Optional ByVal flag As Boolean = False)
+    Public Sub sql_cmd(ByVal sql As String, Optional ByVal caller_handles As Boolean = False)
         Try
             Dim cmd As New OleDbCommand(sql, connection())
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            show_error(sql, ex, flag)
+            show_error(sql, ex, caller_handles)
         End Try
     End Sub
 
@@ -92,7 +92,7 @@ Partial Module db_functions
     End Function
 
     ''' <summary>Inserts one row; values fill the table's columns from the first on.</summary>
-    Public Sub AddNew_Generic_Record(ByVal table As String, ByVal values As ArrayList, Optional ByVal flag As Boolean = False)
+    Public Sub AddNew_Generic_Record(ByVal table As String, ByVal values As ArrayList, Optional ByVal caller_handles As Boolean = False)
         Dim sql As String = "insert into " & table & " values (" & String.Join(", ", Array.ConvertAll(values.ToArray(), Function(v) "?")) & ")"
         Try
             Dim cols As DataColumnCollection = table_columns(table)
@@ -102,7 +102,7 @@ Partial Module db_functions
             Next
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            show_error(sql, ex, flag)
+            show_error(sql, ex, caller_handles)
         End Try
     End Sub
 
