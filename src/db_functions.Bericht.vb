@@ -32,7 +32,7 @@ Partial Module db_functions
     Public Function open_report(ByVal f_id As Integer, ByVal cr As CR_info) As ActiveReport
         Dim rpt As New ActiveReport
         load_formular_from_DB(f_id, rpt)
-        If Not cr Is Nothing Then load_rpt_values_from_database("BERICHT_" & CStr(f_id), cr, rpt)
+        If Not cr Is Nothing Then load_rpt_values_from_database("BERICHT_" & f_id, cr, rpt)
         run_report(rpt, cr)
         Return rpt
     End Function
