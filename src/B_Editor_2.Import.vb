@@ -9,14 +9,12 @@ Imports System.ComponentModel
 Imports System.Windows.Forms
 Imports System.Data
 Imports System.IO
-Imports Nordelio.DB2CPro
 
 Imports System.Management
 Imports Microsoft.VisualBasic
 Imports System.Drawing.Printing
 Imports System.Windows.Forms.VisualStyles
 Imports Janus.Windows.GridEX
-Imports ActiveReports
 
 Partial Public Class B_Editor_2
     Inherits System.Windows.Forms.Form

@@ -2,7 +2,6 @@ Imports DataDynamics.ActiveReports
 Imports DataDynamics.ActiveReports.Document
 Imports DataDynamics.ActiveReports.Toolbar
 Imports DataDynamics.ActiveReports.Viewer
-Imports DataDynamics.ActiveReports.Export
 Imports System
 Imports System.ComponentModel
 Imports System.Drawing.Printing
