@@ -115,7 +115,7 @@ Partial Public Class B_Editor_2
             fname = control.name.ToString
             Dim cnt As Integer = fname.LastIndexOf("_")
             fname = Mid(fname, cnt + 2)
-            sb.Append(" AND field_name = '" & Replace(fname.ToString, "'", "''") & "'")
+            sb.Append(" AND field_name = '" & Replace(fname, "'", "''") & "'")
             ' Rows for fach_id 1 and for the current fach_id both count. MAX picks the highest
             ' txb_id among them.
             sb.Append(" AND (fach_id = 1 OR fach_id = " & WSC.fach_id & ")")
@@ -132,7 +132,7 @@ Partial Public Class B_Editor_2
                 Case Is > 0
                     usercontrol.TreeView1.BeginUpdate()
 
-                    Dim xmlFile As String = WSS.AppPath & "\TempXML\" & txb_id.ToString
+                    Dim xmlFile As String = WSS.AppPath & "\TempXML\" & txb_id
                     If read_txb_from_DB(xmlFile, txb_id) Then
                         Dim r_hash As New Hashtable
                         Dim twy As New TreeView
@@ -223,7 +223,6 @@ Partial Public Class B_Editor_2
         Try
             Dim chkbox As DataDynamics.ActiveReports.CheckBox
             chkbox = control
-            chkbox = control
             If chkbox.Tag Is Nothing Or Trim(chkbox.Tag) = "" Then
                 chkbox.Tag = "CheckBox"
             End If
@@ -234,7 +233,7 @@ Partial Public Class B_Editor_2
             nd.node_icon = 1
             tv_fields.Nodes.Add(nd)
             Dim nr As Integer = tv_fields.GetNodeCount(False)
-            tv_fields.Nodes(nr - 1).Tag = CType(chkbox, DataDynamics.ActiveReports.ARControl).Tag
+            tv_fields.Nodes(nr - 1).Tag = chkbox.Tag
 
             Dim usercontrol As UserControl1
             usercontrol = New UserControl1
@@ -251,7 +250,7 @@ Partial Public Class B_Editor_2
             With f_desc
                 .s_repfield = control
                 .s_usercontrol = usercontrol
-                .s_TITLE = CType(chkbox, DataDynamics.ActiveReports.ARControl).Tag
+                .s_TITLE = chkbox.Tag
             End With
             rpt_fields.Add(usercontrol.Name, f_desc)
         Catch ex As Exception

@@ -691,7 +691,7 @@ Public Class RSP
         ' The flag is checked once per node, so setting abbrechen lets the current node finish
         ' and stops before the next one.
         If abbrechen Then Exit Sub
-        node.Text = c.SpellOrGrammarCheck(True, CType(node.Text, String))
+        node.Text = c.SpellOrGrammarCheck(True, node.Text)
         Dim blatt As TreeNode
         For Each blatt In node.Nodes
             spellcheck_zweig(blatt, c)

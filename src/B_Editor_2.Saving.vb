@@ -68,7 +68,7 @@ Partial Public Class B_Editor_2
             as_changes.Add(WSS.WSC.title)
             ' An empty date is stored as DBNull rather than as an empty string.
             If WSS.WSC.datum <> "" Then
-                as_changes.Add(CType(WSS.WSC.datum, String))
+                as_changes.Add(WSS.WSC.datum)
             Else
                 as_changes.Add(DBNull.Value)
             End If
@@ -376,13 +376,13 @@ Partial Public Class B_Editor_2
             sqlstring = db_functions.one_shot_query("insert into T_MASKPOS (USER_ID, MASKNAME, XPOS, YPOS, HOEHE, BREITE, SPLIT, MAXIMIZED, ZOOM) values (" _
                                                     & WSS.BEN.ID & ", " _
                                                     & "'B_Editor', " _
-                                                    & CType(xpos, String) & ", " _
-                                                    & CType(ypos, String) & ", " _
-                                                    & CType(hoehe, String) & ", " _
-                                                    & CType(breite, String) & ", " _
-                                                    & CType(_split, String) & ", " _
-                                                    & CType(maximized, String) & ", " _
-                                                    & CType(zoom.ToString.Replace(",", "."), String) & ")", False)
+                                                    & xpos & ", " _
+                                                    & ypos & ", " _
+                                                    & hoehe & ", " _
+                                                    & breite & ", " _
+                                                    & _split & ", " _
+                                                    & maximized & ", " _
+                                                    & zoom.ToString.Replace(",", ".") & ")", False)
 
         Catch ex As Exception
             MsgBox(ex.Message & Chr(13) & ex.StackTrace, vbExclamation, "Fehler: Editorlayout speichern")
@@ -540,7 +540,7 @@ Partial Public Class B_Editor_2
                 ben_new_formular = CType(db_functions.one_shot_query("select neu_formular from t_benutzer where ID = " & WSS.WSC.benutzer_id, False), Boolean)
                 If ben_new_formular Then
                     names = "Es sind neue Formulare verfügbar." & Chr(10) & Chr(13) & "Checken Sie 'Nur Favoriten' aus, um die neuen Formulare auswählen zu können"
-                    Me.lbl_msg.Text = names.ToString
+                    Me.lbl_msg.Text = names
                     Me.lbl_msg.Visible = True
                 End If
             End If
@@ -549,7 +549,7 @@ Partial Public Class B_Editor_2
             db_functions.sql_cmd(sqlstring, False)
             restore_masklayout()
         Catch ex As Exception
-            MsgBox(sqlstring.ToString & Chr(13) & ex.Message & Chr(13) & ex.StackTrace, vbExclamation, "Fehler: Berichtassistant laden")
+            MsgBox(sqlstring & Chr(13) & ex.Message & Chr(13) & ex.StackTrace, vbExclamation, "Fehler: Berichtassistant laden")
         End Try
     End Sub
     ''' <summary>
@@ -605,7 +605,7 @@ Partial Public Class B_Editor_2
                 Me.ZoomFactor = 0.8
             End If
         Catch ex As Exception
-            MsgBox(sqlstring.ToString & Chr(13) & ex.Message & Chr(13) & ex.StackTrace, vbExclamation, "Fehler: Editorlayout speichern")
+            MsgBox(sqlstring & Chr(13) & ex.Message & Chr(13) & ex.StackTrace, vbExclamation, "Fehler: Editorlayout speichern")
         End Try
     End Sub
 End Class

@@ -63,7 +63,7 @@ Public Class UserControl1
             If Value <> "" Then
                 ' The path is stored before the existence check, so the getter returns it even
                 ' when the file was missing and the tree was not reloaded.
-                pXMLfile = Value.ToString
+                pXMLfile = Value
                 ' Dir returns "" when no file matches the path.
                 If Dir(pXMLfile) = "" Then
                     MsgBox("Textbaustein nicht gefunden " & vbCr & pXMLfile, MsgBoxStyle.Exclamation)
