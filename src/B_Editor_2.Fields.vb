@@ -1,11 +1,5 @@
 Partial Public Class B_Editor_2
     Inherits System.Windows.Forms.Form
-#Region " Windows Form Designer generated code "
-
-#End Region
-
-#Region "Form Variables"
-#End Region
 
 #Region "Private Methods and Functions"
 
