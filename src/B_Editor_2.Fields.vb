@@ -68,7 +68,7 @@ Partial Public Class B_Editor_2
             Dim nd As New node_ex
             nd.Text = txtbox.Name
             nd.node_text = txtbox.Tag
-            nd.node_icon = 0
+            nd.node_icon = tree_icon.icon_text
             tv_fields.Nodes.Add(nd)
             Dim nr As Integer = tv_fields.GetNodeCount(False)
             tv_fields.Nodes(nr - 1).Tag = txtbox.Tag
@@ -171,7 +171,7 @@ Partial Public Class B_Editor_2
             Dim nd As New node_ex
             nd.Text = txtbox.Name
             nd.node_text = txtbox.Tag
-            nd.node_icon = 2
+            nd.node_icon = tree_icon.icon_date
             tv_fields.Nodes.Add(nd)
             Dim nr As Integer = tv_fields.GetNodeCount(False)
             tv_fields.Nodes(nr - 1).Tag = txtbox.Tag
@@ -224,7 +224,7 @@ Partial Public Class B_Editor_2
             Dim nd As New node_ex
             nd.Text = chkbox.Name
             nd.node_text = chkbox.Tag
-            nd.node_icon = 1
+            nd.node_icon = tree_icon.icon_checkbox
             tv_fields.Nodes.Add(nd)
             Dim nr As Integer = tv_fields.GetNodeCount(False)
             tv_fields.Nodes(nr - 1).Tag = chkbox.Tag

@@ -221,9 +221,9 @@ Partial Public Class B_Editor_2
         If checked Then
             ' Needs a selected node. Image 1 marks checked and 3 unchecked; the selected image is
             ' set too, so the icon does not switch when the node is selected.
-            tv_ctrls.SelectedNode.ImageIndex = 1
+            tv_ctrls.SelectedNode.ImageIndex = tree_icon.icon_checkbox
         Else
-            tv_ctrls.SelectedNode.ImageIndex = 3
+            tv_ctrls.SelectedNode.ImageIndex = tree_icon.icon_checkbox_empty
         End If
         tv_ctrls.SelectedNode.SelectedImageIndex = tv_ctrls.SelectedNode.ImageIndex
     End Sub
