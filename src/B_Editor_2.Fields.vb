@@ -129,12 +129,12 @@ Partial Public Class B_Editor_2
                     Dim xmlFile As String = WSS.AppPath & "\TempXML\" & txb_id
                     If read_txb_from_DB(xmlFile, txb_id) Then
                         Dim r_hash As New Hashtable
-                        Dim twy As New TreeView
-                        XML_To_Tree(twy, xmlFile, r_hash)
+                        Dim temp_tree As New TreeView
+                        XML_To_Tree(temp_tree, xmlFile, r_hash)
                         ' Only the first root node is copied, and as a clone, because a TreeNode
                         ' cannot belong to two trees. The temporary tree is then disposed.
-                        usercontrol.TreeView1.Nodes.Add(twy.Nodes.Item(0).Clone)
-                        twy.Dispose()
+                        usercontrol.TreeView1.Nodes.Add(temp_tree.Nodes.Item(0).Clone)
+                        temp_tree.Dispose()
                         usercontrol.pan_treeview.Visible = True
                     End If
                     usercontrol.TreeView1.EndUpdate()

@@ -289,9 +289,9 @@ Partial Public Class B_Editor_2
             MsgBox("Bitte speichern Sie den Bericht, bevor Sie ihn drucken!", MsgBoxStyle.Exclamation)
             Exit Sub
         End If
-        Dim nds As New Report_Preview
-        nds.SetReport(Pan_preview.rpt2)
-        nds.Show()
+        Dim frm_preview As New Report_Preview
+        frm_preview.SetReport(Pan_preview.rpt2)
+        frm_preview.Show()
     End Sub
 
     Private Sub mnu_text_korrektur_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_text_korrektur.Click

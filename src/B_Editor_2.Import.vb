@@ -28,12 +28,12 @@ Partial Public Class B_Editor_2
         Dim fach_id As String
         Dim doc_nachName As String
         Dim doc_vorName As String
-        Dim doc_Zeile5 As String
+        Dim doc_strasse As String
         Dim doc_PLZ As String
         Dim doc_ORT As String
         Dim pat_nachName As String
         Dim pat_vorName As String
-        Dim pat_Zeile11 As String
+        Dim pat_strasse As String
         Dim pat_PLZ As String
         Dim pat_ORT As String
         Dim pat_geb As String
@@ -86,7 +86,7 @@ Partial Public Class B_Editor_2
                         Case 4
                             doc_nachName = zeile
                         Case 5
-                            doc_Zeile5 = zeile
+                            doc_strasse = zeile
                         Case 6
                             doc_PLZ = zeile
                         Case 7
@@ -111,7 +111,7 @@ Partial Public Class B_Editor_2
                         Case 10
                             pat_geb = zeile
                         Case 11
-                            pat_Zeile11 = zeile
+                            pat_strasse = zeile
                         Case 12
                             pat_PLZ = zeile
                         Case 13

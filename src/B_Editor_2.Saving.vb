@@ -393,9 +393,9 @@ Partial Public Class B_Editor_2
     ''' stay in step with full.
     ''' </summary>
     Public Sub full_screen()
-        Dim double_width As Integer
+        Dim split_position As Integer
 
-        double_width = SplitterPosition
+        split_position = SplitterPosition
 
         If full Then
             full = False
@@ -413,16 +413,16 @@ Partial Public Class B_Editor_2
             Splitter1.SplitPosition = SplitterPosition
         End If
         ' SplitterPosition is kept across the toggle; only SplitPosition changes.
-        SplitterPosition = double_width
+        SplitterPosition = split_position
     End Sub
-    Private Sub formular_choice_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub B_Editor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim sqlstring As String = ""
-        Dim new_formular_check As Integer
+        Dim autor_aktiv As Integer
 
         Dim anzahl As Integer
         Dim st As String
-        Dim names As String
-        Dim februar_short As String
+        Dim hinweis As String
+        Dim autor_name As String
 
         Try
             ' The first active favourite F_ID; a value above 0 means at least one favourite
@@ -497,12 +497,12 @@ Partial Public Class B_Editor_2
                 ' The author is kept only while active. A deactivated author is named in a
                 ' warning, and the user must pick another.
                 If WSS.WSC.author_id > 0 Then
-                    new_formular_check = CType(db_functions.one_shot_query("select aktiv from t_benutzer where id = " & WSS.WSC.author_id, False), Integer)
-                    If new_formular_check <> 0 Then
+                    autor_aktiv = CType(db_functions.one_shot_query("select aktiv from t_benutzer where id = " & WSS.WSC.author_id, False), Integer)
+                    If autor_aktiv <> 0 Then
                         cmb_autor.Value = WSS.WSC.author_id
                     Else
-                        februar_short = db_functions.one_shot_query("select (kurzname + ', ' + name) as benu from t_benutzer where id = " & WSS.WSC.author_id, False)
-                        st = "Der Autor: " & februar_short & " ist gelöscht. " & Chr(13) & "Bitte wählen Sie einen neuen Autor aus."
+                        autor_name = db_functions.one_shot_query("select (kurzname + ', ' + name) as benu from t_benutzer where id = " & WSS.WSC.author_id, False)
+                        st = "Der Autor: " & autor_name & " ist gelöscht. " & Chr(13) & "Bitte wählen Sie einen neuen Autor aus."
                         MsgBox(st, vbExclamation)
                     End If
                 End If
@@ -539,8 +539,8 @@ Partial Public Class B_Editor_2
                 Dim ben_new_formular As Boolean
                 ben_new_formular = CType(db_functions.one_shot_query("select neu_formular from t_benutzer where ID = " & WSS.WSC.benutzer_id, False), Boolean)
                 If ben_new_formular Then
-                    names = "Es sind neue Formulare verfügbar." & Chr(10) & Chr(13) & "Checken Sie 'Nur Favoriten' aus, um die neuen Formulare auswählen zu können"
-                    Me.lbl_msg.Text = names
+                    hinweis = "Es sind neue Formulare verfügbar." & Chr(10) & Chr(13) & "Checken Sie 'Nur Favoriten' aus, um die neuen Formulare auswählen zu können"
+                    Me.lbl_msg.Text = hinweis
                     Me.lbl_msg.Visible = True
                 End If
             End If

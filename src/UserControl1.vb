@@ -164,14 +164,14 @@ Public Class UserControl1
                     'found a placeholder
                     Dim theResult As String = "" 'this gets the result
                     theQuery = ""
-                    Dim vv As String
+                    Dim placeholder_name As String
                     ' An opening "##" with no closing "##" is dropped and the rest of the text is
                     ' kept, because the loop condition then fails as well.
                     If InStr(InText, "##", CompareMethod.Text) > 0 Then
                         pos = InStr(InText, "##", CompareMethod.Text)
-                        ' vv is the name between the two markers; InText continues after the
+                        ' placeholder_name is the name between the two markers; InText continues after the
                         ' closing marker.
-                        vv = InText.Substring(0, pos - 1)
+                        placeholder_name = InText.Substring(0, pos - 1)
                         InText = InText.Substring(pos + 1, InText.Length - pos - 1)
 
                         ' True means theResult must still be fetched with theQuery at the end; the
@@ -180,11 +180,11 @@ Public Class UserControl1
                         Dim IsSetYet As Boolean = True 'traduce anche qualcosa come "cara signora"
 
                         If WSS.WSC.patient_id Then
-                            ' The prefix is matched anywhere in vv and without regard to case, but
+                            ' The prefix is matched anywhere in placeholder_name and without regard to case, but
                             ' the Select below compares whole names. Some names differ only in
                             ' capitalization, such as Pat_er_sie and Pat_Er_Sie, so that Select
                             ' must stay case-sensitive.
-                            If InStr(vv, "Pat_", CompareMethod.Text) > 0 Then
+                            If InStr(placeholder_name, "Pat_", CompareMethod.Text) > 0 Then
                                 ' The salutation is read for every Pat_ placeholder, even one that
                                 ' only needs a name, so each costs two queries.
                                 theQuery = "select top 1 Anredekurz from T_PATIENTS where ID = " & CStr(WSS.WSC.patient_id)
@@ -206,7 +206,7 @@ Public Class UserControl1
                                         ' used.
                                         iSex = Nothing
                                 End Select
-                                Select Case vv
+                                Select Case placeholder_name
                                     Case "Pat_Vorname_Name"
                                         theQuery = "select top 1 Vorname + ' ' + Name as PatName from T_PATIENTS where ID = " & CStr(WSS.WSC.patient_id)
                                     Case "Pat_Vorname"
@@ -350,7 +350,7 @@ Public Class UserControl1
                         ' Runs only for names containing "Emp_", so results from the patient block
                         ' are not overwritten by doctor data.
                         If WSS.WSC.doctor_id Then
-                            If InStr(vv, "Emp_", CompareMethod.Text) > 0 Then
+                            If InStr(placeholder_name, "Emp_", CompareMethod.Text) > 0 Then
                                 ' Uses the same three-letter salutation rule as the patient block,
                                 ' applied to T_DOCTORS.
                                 theQuery = "select top 1 Anredekurz from T_DOCTORS where ID = " & CStr(WSS.WSC.doctor_id)
@@ -366,7 +366,7 @@ Public Class UserControl1
                                     Case Else
                                         iSex = Nothing
                                 End Select
-                                Select Case vv
+                                Select Case placeholder_name
                                     Case "Emp_Titel"
                                         theQuery = "select top 1 titel from T_DOCTORS where ID = " & CStr(WSS.WSC.doctor_id)
                                     Case "Emp_Vorname_Name"
