@@ -476,14 +476,14 @@ Partial Public Class B_Editor_2
                         ' three characters are assumed to be the extension.
                         tempFile = FD.FileName.Substring(0, FD.FileName.Length - 3) & "ber"
                         cfgFile = tempFile & "cfg"
-                        Dim extractDir As String = FD.FileName
+                        Dim archiveFile As String = FD.FileName
                         Dim zipStream As New ZipInputStream(File.OpenRead(FD.FileName))
                         entry = zipStream.GetNextEntry
                         If Not (entry Is Nothing) Then
                             ' Entries are written into the folder of the chosen archive, replacing
                             ' files of the same name. Only the first two entries are read; any
                             ' further ones are ignored.
-                            Dim outStream As New FileStream(entry_target_path(Path.GetDirectoryName(extractDir), entry.Name), FileMode.Create)
+                            Dim outStream As New FileStream(entry_target_path(Path.GetDirectoryName(archiveFile), entry.Name), FileMode.Create)
                             Do
                                 ' Copies in 2048-byte blocks until Read returns 0 at the end of
                                 ' the entry.
@@ -498,7 +498,7 @@ Partial Public Class B_Editor_2
                         End If
                         entry = zipStream.GetNextEntry
                         If Not (entry Is Nothing) Then
-                            Dim outStream As New FileStream(entry_target_path(Path.GetDirectoryName(extractDir), entry.Name), FileMode.Create)
+                            Dim outStream As New FileStream(entry_target_path(Path.GetDirectoryName(archiveFile), entry.Name), FileMode.Create)
                             Do
                                 numByte = zipStream.Read(buf, 0, buf.Length)
                                 If numByte > 0 Then
