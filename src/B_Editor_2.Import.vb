@@ -9,14 +9,12 @@ Imports System.ComponentModel
 Imports System.Windows.Forms
 Imports System.Data
 Imports System.IO
-Imports Nordelio.DB2CPro
 
 Imports System.Management
 Imports Microsoft.VisualBasic
 Imports System.Drawing.Printing
 Imports System.Windows.Forms.VisualStyles
 Imports Janus.Windows.GridEX
-Imports ActiveReports
 
 Partial Public Class B_Editor_2
     Inherits System.Windows.Forms.Form
@@ -30,12 +28,12 @@ Partial Public Class B_Editor_2
         Dim fach_id As String
         Dim doc_nachName As String
         Dim doc_vorName As String
-        Dim doc_Zeile5 As String
+        Dim doc_strasse As String
         Dim doc_PLZ As String
         Dim doc_ORT As String
         Dim pat_nachName As String
         Dim pat_vorName As String
-        Dim pat_Zeile11 As String
+        Dim pat_strasse As String
         Dim pat_PLZ As String
         Dim pat_ORT As String
         Dim pat_geb As String
@@ -88,7 +86,7 @@ Partial Public Class B_Editor_2
                         Case 4
                             doc_nachName = zeile
                         Case 5
-                            doc_Zeile5 = zeile
+                            doc_strasse = zeile
                         Case 6
                             doc_PLZ = zeile
                         Case 7
@@ -113,7 +111,7 @@ Partial Public Class B_Editor_2
                         Case 10
                             pat_geb = zeile
                         Case 11
-                            pat_Zeile11 = zeile
+                            pat_strasse = zeile
                         Case 12
                             pat_PLZ = zeile
                         Case 13
@@ -693,7 +691,7 @@ Public Class RSP
         ' The flag is checked once per node, so setting abbrechen lets the current node finish
         ' and stops before the next one.
         If abbrechen Then Exit Sub
-        node.Text = c.SpellOrGrammarCheck(True, CType(node.Text, String))
+        node.Text = c.SpellOrGrammarCheck(True, node.Text)
         Dim blatt As TreeNode
         For Each blatt In node.Nodes
             spellcheck_zweig(blatt, c)

@@ -1,11 +1,5 @@
 Partial Public Class B_Editor_2
     Inherits System.Windows.Forms.Form
-#Region " Windows Form Designer generated code "
-
-#End Region
-
-#Region "Form Variables"
-#End Region
 
 #Region "Private Methods and Functions"
 
@@ -74,7 +68,7 @@ Partial Public Class B_Editor_2
             Dim nd As New node_ex
             nd.Text = txtbox.Name
             nd.node_text = txtbox.Tag
-            nd.node_icon = 0
+            nd.node_icon = tree_icon.icon_text
             tv_fields.Nodes.Add(nd)
             Dim nr As Integer = tv_fields.GetNodeCount(False)
             tv_fields.Nodes(nr - 1).Tag = txtbox.Tag
@@ -115,7 +109,7 @@ Partial Public Class B_Editor_2
             fname = control.name.ToString
             Dim cnt As Integer = fname.LastIndexOf("_")
             fname = Mid(fname, cnt + 2)
-            sb.Append(" AND field_name = '" & Replace(fname.ToString, "'", "''") & "'")
+            sb.Append(" AND field_name = '" & Replace(fname, "'", "''") & "'")
             ' Rows for fach_id 1 and for the current fach_id both count. MAX picks the highest
             ' txb_id among them.
             sb.Append(" AND (fach_id = 1 OR fach_id = " & WSC.fach_id & ")")
@@ -132,15 +126,15 @@ Partial Public Class B_Editor_2
                 Case Is > 0
                     usercontrol.TreeView1.BeginUpdate()
 
-                    Dim xmlFile As String = WSS.AppPath & "\TempXML\" & txb_id.ToString
+                    Dim xmlFile As String = WSS.AppPath & "\TempXML\" & txb_id
                     If read_txb_from_DB(xmlFile, txb_id) Then
                         Dim r_hash As New Hashtable
-                        Dim twy As New TreeView
-                        XML_To_Tree(twy, xmlFile, r_hash)
+                        Dim temp_tree As New TreeView
+                        XML_To_Tree(temp_tree, xmlFile, r_hash)
                         ' Only the first root node is copied, and as a clone, because a TreeNode
                         ' cannot belong to two trees. The temporary tree is then disposed.
-                        usercontrol.TreeView1.Nodes.Add(twy.Nodes.Item(0).Clone)
-                        twy.Dispose()
+                        usercontrol.TreeView1.Nodes.Add(temp_tree.Nodes.Item(0).Clone)
+                        temp_tree.Dispose()
                         usercontrol.pan_treeview.Visible = True
                     End If
                     usercontrol.TreeView1.EndUpdate()
@@ -177,7 +171,7 @@ Partial Public Class B_Editor_2
             Dim nd As New node_ex
             nd.Text = txtbox.Name
             nd.node_text = txtbox.Tag
-            nd.node_icon = 2
+            nd.node_icon = tree_icon.icon_date
             tv_fields.Nodes.Add(nd)
             Dim nr As Integer = tv_fields.GetNodeCount(False)
             tv_fields.Nodes(nr - 1).Tag = txtbox.Tag
@@ -223,7 +217,6 @@ Partial Public Class B_Editor_2
         Try
             Dim chkbox As DataDynamics.ActiveReports.CheckBox
             chkbox = control
-            chkbox = control
             If chkbox.Tag Is Nothing Or Trim(chkbox.Tag) = "" Then
                 chkbox.Tag = "CheckBox"
             End If
@@ -231,10 +224,10 @@ Partial Public Class B_Editor_2
             Dim nd As New node_ex
             nd.Text = chkbox.Name
             nd.node_text = chkbox.Tag
-            nd.node_icon = 1
+            nd.node_icon = tree_icon.icon_checkbox
             tv_fields.Nodes.Add(nd)
             Dim nr As Integer = tv_fields.GetNodeCount(False)
-            tv_fields.Nodes(nr - 1).Tag = CType(chkbox, DataDynamics.ActiveReports.ARControl).Tag
+            tv_fields.Nodes(nr - 1).Tag = chkbox.Tag
 
             Dim usercontrol As UserControl1
             usercontrol = New UserControl1
@@ -251,7 +244,7 @@ Partial Public Class B_Editor_2
             With f_desc
                 .s_repfield = control
                 .s_usercontrol = usercontrol
-                .s_TITLE = CType(chkbox, DataDynamics.ActiveReports.ARControl).Tag
+                .s_TITLE = chkbox.Tag
             End With
             rpt_fields.Add(usercontrol.Name, f_desc)
         Catch ex As Exception
