@@ -1,4 +1,3 @@
-Imports DN_Common_GUI_Classes
 Imports ICSharpCode.SharpZipLib
 Imports System.Collections
 Imports System.IO
@@ -6,18 +5,9 @@ Imports System.XML
 Imports System.Data.OleDb
 Imports ADODB
 Imports System.Windows.Forms
-Imports DNBasicFunctions
 
 Partial Public Class testxml
     Inherits System.Windows.Forms.Form
-
-
-#Region " Windows-Form-Designer Variables"
-
-#Region " Windows Form Designer generated code "
-
-#End Region
-#End Region
 
 #Region " Form Events"
     'Form load event

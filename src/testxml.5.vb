@@ -10,7 +10,6 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing.Text
 Imports DotNetWidgets
 Imports ADODB
-Imports ActiveReports
 
 Partial Public Class testxml
     Inherits Form

@@ -1,5 +1,4 @@
 #Region "Imports"
-Imports EndUserDesigner.SearchTool
 Imports Microsoft.Win32
 Imports System.Windows.Forms
 Imports System.Xml.Serialization
