@@ -13,7 +13,7 @@ Partial Class TxbSaveAs
         MyBase.Dispose(disposing)
     End Sub
     Friend WithEvents txt_name As System.Windows.Forms.TextBox
-    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents lbl_name As System.Windows.Forms.Label
     Friend WithEvents btn_cancel As System.Windows.Forms.Button
     Friend WithEvents btn_ok As System.Windows.Forms.Button
 
@@ -26,7 +26,7 @@ Partial Class TxbSaveAs
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.txt_name = New System.Windows.Forms.TextBox
-        Me.Label7 = New System.Windows.Forms.Label
+        Me.lbl_name = New System.Windows.Forms.Label
         Me.btn_cancel = New System.Windows.Forms.Button
         Me.btn_ok = New System.Windows.Forms.Button
         Me.SuspendLayout()
@@ -43,15 +43,15 @@ Partial Class TxbSaveAs
         Me.txt_name.TabIndex = 44
         Me.txt_name.Text = ""
         '
-        'Label7
+        'lbl_name
         '
-        Me.Label7.ImageAlign = System.Drawing.ContentAlignment.TopCenter
-        Me.Label7.Location = New System.Drawing.Point(16, 24)
-        Me.Label7.Name = "Label7"
-        Me.Label7.Size = New System.Drawing.Size(96, 24)
-        Me.Label7.TabIndex = 45
-        Me.Label7.Text = "Name"
-        Me.Label7.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.lbl_name.ImageAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.lbl_name.Location = New System.Drawing.Point(16, 24)
+        Me.lbl_name.Name = "lbl_name"
+        Me.lbl_name.Size = New System.Drawing.Size(96, 24)
+        Me.lbl_name.TabIndex = 45
+        Me.lbl_name.Text = "Name"
+        Me.lbl_name.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'btn_cancel
         '
@@ -81,7 +81,7 @@ Partial Class TxbSaveAs
         Me.Controls.Add(Me.btn_cancel)
         Me.Controls.Add(Me.btn_ok)
         Me.Controls.Add(Me.txt_name)
-        Me.Controls.Add(Me.Label7)
+        Me.Controls.Add(Me.lbl_name)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "TxbSaveAs"
