@@ -48,7 +48,7 @@ Partial Public Class testxml
     Friend WithEvents mnu_status_options_subnodes As System.Windows.Forms.MenuItem
     Friend WithEvents DotNetMenuProvider1 As DotNetWidgets.DotNetMenuProvider
     Friend WithEvents mnu_export As System.Windows.Forms.MenuItem
-    Friend WithEvents tool2 As search_tool
+    Friend WithEvents searchTool As search_tool
     Friend WithEvents mnu_import As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_properties As System.Windows.Forms.MenuItem
     Friend WithEvents tb1 As DotNetWidgets.DotNetToolbar

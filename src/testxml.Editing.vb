@@ -61,7 +61,7 @@ Partial Public Class testxml
     Private Sub TreeView1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TreeView1.Click
         If Not TreeView1.SelectedNode Is Nothing Then
             ' Clicking a node puts its text into the search box.
-            tool2.CB_text = TreeView1.SelectedNode.Text
+            searchTool.CB_text = TreeView1.SelectedNode.Text
         End If
     End Sub
 
@@ -135,8 +135,8 @@ Partial Public Class testxml
         Dim n As TreeNode
         Dim act As String
         Dim whole_only As Boolean
-        mcase = tool2.ch_match
-        whole_only = tool2.ch_whole
+        mcase = searchTool.ch_match
+        whole_only = searchTool.ch_whole
         If quit Then Exit Sub
         ' Only the children of the passed node are tested, depth first, each node before its
         ' descendants. The passed node's own text is never compared.
@@ -175,9 +175,9 @@ Partial Public Class testxml
                         End If
                     Case "REPLACE_ALL"
                         If whole_only Then
-                            n.Text = tool2.replace_text
+                            n.Text = searchTool.replace_text
                         Else
-                            n.Text = Replace(n.Text, tool2.CB_text, tool2.replace_text, 1, -1, IIf(mcase, CompareMethod.Binary, CompareMethod.Text))
+                            n.Text = Replace(n.Text, searchTool.CB_text, searchTool.replace_text, 1, -1, IIf(mcase, CompareMethod.Binary, CompareMethod.Text))
                         End If
                 End Select
             End If

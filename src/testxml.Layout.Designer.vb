@@ -40,9 +40,9 @@ Partial Public Class testxml
         Me.node_text = New System.Windows.Forms.TextBox
         Me.CTextMenu = New System.Windows.Forms.ContextMenu
         Me.MenuItem51 = New System.Windows.Forms.MenuItem
-        Me.MenuItem52 = New System.Windows.Forms.MenuItem
-        Me.MenuItem53 = New System.Windows.Forms.MenuItem
-        Me.MenuItem54 = New System.Windows.Forms.MenuItem
+        Me.tcm_spell_check_mk = New System.Windows.Forms.MenuItem
+        Me.tcm_spell_check_mz = New System.Windows.Forms.MenuItem
+        Me.tcm_spell_check_whole_tree = New System.Windows.Forms.MenuItem
         Me.MenuItem55 = New System.Windows.Forms.MenuItem
         Me.tcm_copy = New System.Windows.Forms.MenuItem
         Me.tcm_cut = New System.Windows.Forms.MenuItem
@@ -127,11 +127,11 @@ Partial Public Class testxml
         Me.MenuItem4 = New System.Windows.Forms.MenuItem
         Me.mnu_status_options_subnodes = New System.Windows.Forms.MenuItem
         Me.MenuItem6 = New System.Windows.Forms.MenuItem
-        Me.MenuItem12 = New System.Windows.Forms.MenuItem
-        Me.MenuItem9 = New System.Windows.Forms.MenuItem
+        Me.mnu_thread_start = New System.Windows.Forms.MenuItem
+        Me.mnu_thread_stop = New System.Windows.Forms.MenuItem
         Me.DotNetMenuProvider1 = New DotNetWidgets.DotNetMenuProvider
-        Me.MenuItem20 = New System.Windows.Forms.MenuItem
-        Me.tool2 = New search_tool
+        Me.cpm_insert_placeholder = New System.Windows.Forms.MenuItem
+        Me.searchTool = New search_tool
         Me.tb1 = New DotNetWidgets.DotNetToolbar
         Me.tb1_btn_new = New DotNetWidgets.DotNetToolbarButtonItem
         Me.tb1_btn_open = New DotNetWidgets.DotNetToolbarButtonItem
@@ -147,20 +147,20 @@ Partial Public Class testxml
         Me.tb1_btn_delete = New DotNetWidgets.DotNetToolbarButtonItem
         Me.txt_code = New System.Windows.Forms.TextBox
         Me.check_structure = New System.Windows.Forms.CheckBox
-        Me.Label2 = New System.Windows.Forms.Label
+        Me.lbl_code = New System.Windows.Forms.Label
         Me.btn_code_search = New System.Windows.Forms.Button
         Me.panTree = New System.Windows.Forms.Panel
         Me.PrintTextBox = New System.Windows.Forms.TextBox
         Me.panSearch = New System.Windows.Forms.Panel
         Me.panEdit = New System.Windows.Forms.Panel
         Me.Panel_info = New System.Windows.Forms.Panel
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.btn_count_nodes = New System.Windows.Forms.Button
         Me.lbl_total_nodes = New System.Windows.Forms.Label
-        Me.Label7 = New System.Windows.Forms.Label
+        Me.lbl_total_title = New System.Windows.Forms.Label
         Me.lbl_content_nodes = New System.Windows.Forms.Label
-        Me.Label5 = New System.Windows.Forms.Label
+        Me.lbl_content_title = New System.Windows.Forms.Label
         Me.lbl_structure_nodes = New System.Windows.Forms.Label
-        Me.Label3 = New System.Windows.Forms.Label
+        Me.lbl_structure_title = New System.Windows.Forms.Label
         Me.btn_InsertPlaceholder = New System.Windows.Forms.Button
         Me.Lst_Placeholder = New System.Windows.Forms.ListBox
         Me.CPmenu = New System.Windows.Forms.ContextMenu
@@ -404,26 +404,26 @@ Partial Public Class testxml
         '
         Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem51, True)
         Me.MenuItem51.Index = 0
-        Me.MenuItem51.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem52, Me.MenuItem53, Me.MenuItem54})
+        Me.MenuItem51.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.tcm_spell_check_mk, Me.tcm_spell_check_mz, Me.tcm_spell_check_whole_tree})
         Me.MenuItem51.Text = "Rechtschreibprüfung"
         '
-        'MenuItem52
+        'tcm_spell_check_mk
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem52, True)
-        Me.MenuItem52.Index = 0
-        Me.MenuItem52.Text = "markierter Knoten"
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.tcm_spell_check_mk, True)
+        Me.tcm_spell_check_mk.Index = 0
+        Me.tcm_spell_check_mk.Text = "markierter Knoten"
         '
-        'MenuItem53
+        'tcm_spell_check_mz
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem53, True)
-        Me.MenuItem53.Index = 1
-        Me.MenuItem53.Text = "markierter Zweig"
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.tcm_spell_check_mz, True)
+        Me.tcm_spell_check_mz.Index = 1
+        Me.tcm_spell_check_mz.Text = "markierter Zweig"
         '
-        'MenuItem54
+        'tcm_spell_check_whole_tree
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem54, True)
-        Me.MenuItem54.Index = 2
-        Me.MenuItem54.Text = "gesamter Textbaustein"
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.tcm_spell_check_whole_tree, True)
+        Me.tcm_spell_check_whole_tree.Index = 2
+        Me.tcm_spell_check_whole_tree.Text = "gesamter Textbaustein"
         '
         'MenuItem55
         '
@@ -959,39 +959,39 @@ Partial Public Class testxml
         '
         Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem6, True)
         Me.MenuItem6.Index = 7
-        Me.MenuItem6.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem12, Me.MenuItem9})
+        Me.MenuItem6.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_thread_start, Me.mnu_thread_stop})
         Me.MenuItem6.Text = "Thread"
         Me.MenuItem6.Visible = False
         '
-        'MenuItem12
+        'mnu_thread_start
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem12, True)
-        Me.MenuItem12.Index = 0
-        Me.MenuItem12.Text = "Starten"
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.mnu_thread_start, True)
+        Me.mnu_thread_start.Index = 0
+        Me.mnu_thread_start.Text = "Starten"
         '
-        'MenuItem9
+        'mnu_thread_stop
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem9, True)
-        Me.MenuItem9.Index = 1
-        Me.MenuItem9.Text = "Beenden"
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.mnu_thread_stop, True)
+        Me.mnu_thread_stop.Index = 1
+        Me.mnu_thread_stop.Text = "Beenden"
         '
         'DotNetMenuProvider1
         '
         Me.DotNetMenuProvider1.OwnerForm = Me
         '
-        'MenuItem20
+        'cpm_insert_placeholder
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem20, True)
-        Me.MenuItem20.Index = 0
-        Me.MenuItem20.Text = "&Einfügen"
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.cpm_insert_placeholder, True)
+        Me.cpm_insert_placeholder.Index = 0
+        Me.cpm_insert_placeholder.Text = "&Einfügen"
         '
-        'tool2
+        'searchTool
         '
-        Me.tool2.CB_text = ""
-        Me.tool2.Location = New System.Drawing.Point(4, 4)
-        Me.tool2.Name = "tool2"
-        Me.tool2.Size = New System.Drawing.Size(433, 89)
-        Me.tool2.TabIndex = 8
+        Me.searchTool.CB_text = ""
+        Me.searchTool.Location = New System.Drawing.Point(4, 4)
+        Me.searchTool.Name = "searchTool"
+        Me.searchTool.Size = New System.Drawing.Size(433, 89)
+        Me.searchTool.TabIndex = 8
         '
         'tb1
         '
@@ -1113,14 +1113,14 @@ Partial Public Class testxml
         Me.check_structure.TabIndex = 2
         Me.check_structure.Text = "Struktur"
         '
-        'Label2
+        'lbl_code
         '
-        Me.Label2.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Label2.Location = New System.Drawing.Point(538, 10)
-        Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(34, 13)
-        Me.Label2.TabIndex = 13
-        Me.Label2.Text = "Code"
+        Me.lbl_code.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lbl_code.Location = New System.Drawing.Point(538, 10)
+        Me.lbl_code.Name = "lbl_code"
+        Me.lbl_code.Size = New System.Drawing.Size(34, 13)
+        Me.lbl_code.TabIndex = 13
+        Me.lbl_code.Text = "Code"
         '
         'btn_code_search
         '
@@ -1155,7 +1155,7 @@ Partial Public Class testxml
         '
         'panSearch
         '
-        Me.panSearch.Controls.Add(Me.tool2)
+        Me.panSearch.Controls.Add(Me.searchTool)
         Me.panSearch.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.panSearch.Location = New System.Drawing.Point(0, 408)
         Me.panSearch.Name = "panSearch"
@@ -1169,7 +1169,7 @@ Partial Public Class testxml
         Me.panEdit.Controls.Add(Me.btn_code_search)
         Me.panEdit.Controls.Add(Me.txt_code)
         Me.panEdit.Controls.Add(Me.check_structure)
-        Me.panEdit.Controls.Add(Me.Label2)
+        Me.panEdit.Controls.Add(Me.lbl_code)
         Me.panEdit.Controls.Add(Me.node_text)
         Me.panEdit.Controls.Add(Me.btn_InsertPlaceholder)
         Me.panEdit.Controls.Add(Me.Lst_Placeholder)
@@ -1182,26 +1182,26 @@ Partial Public Class testxml
         'Panel_info
         '
         Me.Panel_info.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.Panel_info.Controls.Add(Me.Button1)
+        Me.Panel_info.Controls.Add(Me.btn_count_nodes)
         Me.Panel_info.Controls.Add(Me.lbl_total_nodes)
-        Me.Panel_info.Controls.Add(Me.Label7)
+        Me.Panel_info.Controls.Add(Me.lbl_total_title)
         Me.Panel_info.Controls.Add(Me.lbl_content_nodes)
-        Me.Panel_info.Controls.Add(Me.Label5)
+        Me.Panel_info.Controls.Add(Me.lbl_content_title)
         Me.Panel_info.Controls.Add(Me.lbl_structure_nodes)
-        Me.Panel_info.Controls.Add(Me.Label3)
+        Me.Panel_info.Controls.Add(Me.lbl_structure_title)
         Me.Panel_info.Location = New System.Drawing.Point(98, 4)
         Me.Panel_info.Name = "Panel_info"
         Me.Panel_info.Size = New System.Drawing.Size(422, 24)
         Me.Panel_info.TabIndex = 14
         '
-        'Button1
+        'btn_count_nodes
         '
-        Me.Button1.BackColor = System.Drawing.Color.FromArgb(CType(192, Byte), CType(255, Byte), CType(192, Byte))
-        Me.Button1.Location = New System.Drawing.Point(336, 1)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(82, 18)
-        Me.Button1.TabIndex = 24
-        Me.Button1.Text = "Aktualisieren"
+        Me.btn_count_nodes.BackColor = System.Drawing.Color.FromArgb(CType(192, Byte), CType(255, Byte), CType(192, Byte))
+        Me.btn_count_nodes.Location = New System.Drawing.Point(336, 1)
+        Me.btn_count_nodes.Name = "btn_count_nodes"
+        Me.btn_count_nodes.Size = New System.Drawing.Size(82, 18)
+        Me.btn_count_nodes.TabIndex = 24
+        Me.btn_count_nodes.Text = "Aktualisieren"
         '
         'lbl_total_nodes
         '
@@ -1212,14 +1212,14 @@ Partial Public Class testxml
         Me.lbl_total_nodes.TabIndex = 23
         Me.lbl_total_nodes.Text = "0"
         '
-        'Label7
+        'lbl_total_title
         '
-        Me.Label7.Location = New System.Drawing.Point(231, 2)
-        Me.Label7.Name = "Label7"
-        Me.Label7.Size = New System.Drawing.Size(52, 20)
-        Me.Label7.TabIndex = 22
-        Me.Label7.Text = "Ingesamt"
-        Me.Label7.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lbl_total_title.Location = New System.Drawing.Point(231, 2)
+        Me.lbl_total_title.Name = "lbl_total_title"
+        Me.lbl_total_title.Size = New System.Drawing.Size(52, 20)
+        Me.lbl_total_title.TabIndex = 22
+        Me.lbl_total_title.Text = "Ingesamt"
+        Me.lbl_total_title.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'lbl_content_nodes
         '
@@ -1230,14 +1230,14 @@ Partial Public Class testxml
         Me.lbl_content_nodes.TabIndex = 21
         Me.lbl_content_nodes.Text = "0"
         '
-        'Label5
+        'lbl_content_title
         '
-        Me.Label5.Location = New System.Drawing.Point(124, 2)
-        Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(40, 20)
-        Me.Label5.TabIndex = 20
-        Me.Label5.Text = "Inhalt"
-        Me.Label5.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lbl_content_title.Location = New System.Drawing.Point(124, 2)
+        Me.lbl_content_title.Name = "lbl_content_title"
+        Me.lbl_content_title.Size = New System.Drawing.Size(40, 20)
+        Me.lbl_content_title.TabIndex = 20
+        Me.lbl_content_title.Text = "Inhalt"
+        Me.lbl_content_title.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'lbl_structure_nodes
         '
@@ -1248,14 +1248,14 @@ Partial Public Class testxml
         Me.lbl_structure_nodes.TabIndex = 19
         Me.lbl_structure_nodes.Text = "0"
         '
-        'Label3
+        'lbl_structure_title
         '
-        Me.Label3.Location = New System.Drawing.Point(4, 2)
-        Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(52, 20)
-        Me.Label3.TabIndex = 18
-        Me.Label3.Text = "Struktur"
-        Me.Label3.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lbl_structure_title.Location = New System.Drawing.Point(4, 2)
+        Me.lbl_structure_title.Name = "lbl_structure_title"
+        Me.lbl_structure_title.Size = New System.Drawing.Size(52, 20)
+        Me.lbl_structure_title.TabIndex = 18
+        Me.lbl_structure_title.Text = "Struktur"
+        Me.lbl_structure_title.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'btn_InsertPlaceholder
         '
@@ -1277,7 +1277,7 @@ Partial Public Class testxml
         '
         'CPmenu
         '
-        Me.CPmenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem20})
+        Me.CPmenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cpm_insert_placeholder})
         '
         'testxml
         '

@@ -521,39 +521,39 @@ Add:
 #End Region
 
 #Region "Raise Node Event Handlers"
-    Private Sub tool1_click(ByVal action As String) Handles tool2.search_click
+    Private Sub searchTool_search_click(ByVal action As String) Handles searchTool.search_click
 
 
         ' An undo point is taken before every search tool action and a redo point after it.
         create_undo()
 
         ' A changed search text starts again at the first match.
-        If testo <> tool2.CB_text Then conta = 0
+        If testo <> searchTool.CB_text Then conta = 0
 
 
         Select Case action
 
             Case "REPLACE"
-                If tool2.ch_match Then
+                If searchTool.ch_match Then
 
-                    If tool2.ch_whole Then
-                        If TreeView1.SelectedNode.Text = tool2.CB_text Then
-                            TreeView1.SelectedNode.Text = CStr(tool2.replace_text)
+                    If searchTool.ch_whole Then
+                        If TreeView1.SelectedNode.Text = searchTool.CB_text Then
+                            TreeView1.SelectedNode.Text = CStr(searchTool.replace_text)
                         End If
                     Else
-                        If InStr(TreeView1.SelectedNode.Text, CStr(tool2.CB_text)) Then
-                            TreeView1.SelectedNode.Text = Replace(TreeView1.SelectedNode.Text, CStr(tool2.CB_text), CStr(tool2.replace_text))
+                        If InStr(TreeView1.SelectedNode.Text, CStr(searchTool.CB_text)) Then
+                            TreeView1.SelectedNode.Text = Replace(TreeView1.SelectedNode.Text, CStr(searchTool.CB_text), CStr(searchTool.replace_text))
                         End If
                     End If
 
                 Else
-                    If tool2.ch_whole Then
-                        If UCase(TreeView1.SelectedNode.Text) = UCase(tool2.CB_text) Then
-                            TreeView1.SelectedNode.Text = CStr(tool2.replace_text)
+                    If searchTool.ch_whole Then
+                        If UCase(TreeView1.SelectedNode.Text) = UCase(searchTool.CB_text) Then
+                            TreeView1.SelectedNode.Text = CStr(searchTool.replace_text)
                         End If
                     Else
-                        If InStr(UCase(TreeView1.SelectedNode.Text), UCase(tool2.CB_text)) Then
-                            TreeView1.SelectedNode.Text = Replace(TreeView1.SelectedNode.Text, CStr(tool2.CB_text), CStr(tool2.replace_text), 1, -1, CompareMethod.Text)
+                        If InStr(UCase(TreeView1.SelectedNode.Text), UCase(searchTool.CB_text)) Then
+                            TreeView1.SelectedNode.Text = Replace(TreeView1.SelectedNode.Text, CStr(searchTool.CB_text), CStr(searchTool.replace_text), 1, -1, CompareMethod.Text)
                         End If
                     End If
                 End If
@@ -568,7 +568,7 @@ Add:
                     node_text.Text = TreeView1.SelectedNode.Text
                 End If
             Case "FIND", "REPLACE_ALL"
-                testo = tool2.CB_text
+                testo = searchTool.CB_text
                 search_and_replace(action)
         End Select
         TreeView1.Focus()
@@ -678,8 +678,8 @@ Add:
 
     Private Function recursive(ByVal node As TreeNode)
         Dim oneNode As TreeNode
-        Dim matches As Boolean = tool2.ch_match
-        Dim whole_only As Boolean = tool2.ch_whole
+        Dim matches As Boolean = searchTool.ch_match
+        Dim whole_only As Boolean = searchTool.ch_whole
 
         For Each oneNode In node.Nodes
 

@@ -83,7 +83,7 @@ Partial Public Class testxml
         End Try
     End Sub
 
-    Private Sub cmn_spell_check_mk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_mk.Click, MenuItem52.Click
+    Private Sub cmn_spell_check_mk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_mk.Click, tcm_spell_check_mk.Click
 
         WSS.spellcheck = True
         spellcheck_markierter_knoten()
@@ -95,7 +95,7 @@ Partial Public Class testxml
 
     End Sub
 
-    Private Sub cmn_spell_check_mz_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_mz.Click, MenuItem53.Click
+    Private Sub cmn_spell_check_mz_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_mz.Click, tcm_spell_check_mz.Click
 
         WSS.spellcheck = True
         spellcheck_markierter_zweig()
@@ -108,7 +108,7 @@ Partial Public Class testxml
     End Sub
 
 
-    Private Sub cmn_spell_check_whole_tree_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_whole_tree.Click, MenuItem54.Click
+    Private Sub cmn_spell_check_whole_tree_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn_spell_check_whole_tree.Click, tcm_spell_check_whole_tree.Click
 
         WSS.spellcheck = True
         spellcheck_whole_tree()
@@ -627,7 +627,7 @@ Partial Public Class testxml
         End If
     End Sub
 
-    Private Sub MenuItem20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
+    Private Sub cpm_insert_placeholder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cpm_insert_placeholder.Click
         Do_PlaceholderInsert()
     End Sub
 
@@ -636,11 +636,11 @@ Partial Public Class testxml
     End Sub
 
 
-    Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
+    Private Sub mnu_thread_stop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_thread_stop.Click
         myRSP.abbrechen = True
     End Sub
 
-    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
+    Private Sub mnu_thread_start_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_thread_start.Click
         correct_treeview(TreeView1.Nodes(0))
     End Sub
 
@@ -660,7 +660,7 @@ Partial Public Class testxml
             node_text.SelectAll()
         End If
     End Sub
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btn_count_nodes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_count_nodes.Click
         count_nodes()
     End Sub
 

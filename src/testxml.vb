@@ -221,21 +221,21 @@ Partial Public Class testxml
     Friend WithEvents btn_InsertPlaceholder As System.Windows.Forms.Button
     Friend WithEvents tcm_delete As System.Windows.Forms.MenuItem
     Friend WithEvents tcm_select_all As System.Windows.Forms.MenuItem
-    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents lbl_code As System.Windows.Forms.Label
     Friend WithEvents MenuItem16 As System.Windows.Forms.MenuItem
-    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents lbl_structure_title As System.Windows.Forms.Label
     Friend WithEvents tcm_paste As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem15 As System.Windows.Forms.MenuItem
     Friend WithEvents tcm_cut As System.Windows.Forms.MenuItem
     Friend WithEvents Lst_Placeholder As System.Windows.Forms.ListBox
     Friend WithEvents tcm_copy As System.Windows.Forms.MenuItem
     Friend WithEvents cm_struktur As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
-    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents mnu_thread_start As System.Windows.Forms.MenuItem
+    Friend WithEvents lbl_content_title As System.Windows.Forms.Label
     Friend WithEvents cm_inhalt As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem11 As System.Windows.Forms.MenuItem
     Friend WithEvents cm_Freigegeben_Zweig As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem9 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_thread_stop As System.Windows.Forms.MenuItem
     Friend WithEvents cm_InBearbeitung_Zweig As System.Windows.Forms.MenuItem
     Friend WithEvents cm_Freigegeben_knoten As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
@@ -247,7 +247,7 @@ Partial Public Class testxml
     Friend WithEvents mnu_struktur As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_inhalt As System.Windows.Forms.MenuItem
     Friend WithEvents CPmenu As System.Windows.Forms.ContextMenu
-    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents lbl_total_title As System.Windows.Forms.Label
     Friend WithEvents mnu_Freigegeben_Zweig As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_InBearbeitung_Zweig As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_Freigegeben_Knoten As System.Windows.Forms.MenuItem
@@ -257,11 +257,11 @@ Partial Public Class testxml
     Friend WithEvents MenuItem61 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem59 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem55 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem54 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem53 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem20 As System.Windows.Forms.MenuItem
+    Friend WithEvents tcm_spell_check_whole_tree As System.Windows.Forms.MenuItem
+    Friend WithEvents tcm_spell_check_mz As System.Windows.Forms.MenuItem
+    Friend WithEvents cpm_insert_placeholder As System.Windows.Forms.MenuItem
     Friend WithEvents TXBPrint As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem52 As System.Windows.Forms.MenuItem
+    Friend WithEvents tcm_spell_check_mk As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem51 As System.Windows.Forms.MenuItem
     Friend WithEvents CTextMenu As System.Windows.Forms.ContextMenu
     Friend WithEvents MenuItem47 As System.Windows.Forms.MenuItem
@@ -274,7 +274,7 @@ Partial Public Class testxml
     Friend WithEvents MenuItem19 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem35 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem33 As System.Windows.Forms.MenuItem
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btn_count_nodes As System.Windows.Forms.Button
     Friend WithEvents MenuItem29 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem24 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem23 As System.Windows.Forms.MenuItem

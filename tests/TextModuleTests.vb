@@ -270,26 +270,26 @@ Public Class TextModuleTests
         ed.menSearch.PerformClick()
         Assert.True(ed.panSearch.Visible)
         Assert.False(ed.panEdit.Visible)
-        ed.tool2.CB_text = "UNAUFFÄLLIG"
-        ed.tool2.btn_find.PerformClick()
+        ed.searchTool.CB_text = "UNAUFFÄLLIG"
+        ed.searchTool.btn_find.PerformClick()
         Assert.Same(herz, ed.TreeView1.SelectedNode)
-        ed.tool2.btn_find.PerformClick()
+        ed.searchTool.btn_find.PerformClick()
         Assert.Same(lunge, ed.TreeView1.SelectedNode)
 
-        ed.tool2.CB_text = "Unauffällig"
-        ed.tool2.replace_text = "o.B."
-        ed.tool2.btn_replace.PerformClick()
+        ed.searchTool.CB_text = "Unauffällig"
+        ed.searchTool.replace_text = "o.B."
+        ed.searchTool.btn_replace.PerformClick()
         Save(ed)
         Assert.Equal("Lunge o.B.", lunge.Text)
         Assert.Same(lunge, root.Nodes(1))
         Assert.Equal("Herz unauffällig", herz.Text)
-        ed.tool2.btn_replace_all.PerformClick()
+        ed.searchTool.btn_replace_all.PerformClick()
         Assert.Equal("Herz o.B.", herz.Text)
         Assert.Equal("Abdomen weich", root.Nodes(2).Text)
 
-        ed.tool2.ch_whole = True
-        ed.tool2.CB_text = "herz o.b."
-        ed.tool2.btn_find.PerformClick()
+        ed.searchTool.ch_whole = True
+        ed.searchTool.CB_text = "herz o.b."
+        ed.searchTool.btn_find.PerformClick()
         Assert.Same(herz, ed.TreeView1.SelectedNode)
 
         ed.menSearch.PerformClick()
