@@ -535,7 +535,7 @@ Partial Public Class testxml
         mo_Spell.InitializeMe()
         node_text.Text = mo_Spell.SpellMe(node_text.Text)
         If spellcheck = True Then
-            MsgBox("Rechtschreibprüfung beendet", 64)
+            MsgBox("Rechtschreibprüfung beendet", MsgBoxStyle.Information)
         End If
         treeModified = True
     End Sub
@@ -565,7 +565,7 @@ Partial Public Class testxml
             Me.SFD.ShowDialog()
             If Me.SFD.FileName = "" Then Exit Sub
         Else
-            MsgBox("Es wurde kein Textbaustein zum Exportieren ausgewählt.", 64)
+            MsgBox("Es wurde kein Textbaustein zum Exportieren ausgewählt.", MsgBoxStyle.Information)
             Exit Sub
         End If
         rtb.AppendText("Textbaustein: " & TXB.name)
@@ -590,9 +590,6 @@ Partial Public Class testxml
             s.Insert(0, sn.Index.ToString & ".")
             sn = sn.Parent
         End While
-        Dim x As String = s.ToString
-        s.Length = 0
-        s.Append(x)
         s.Append(" " & node.Text & vbCr)
         rtb.AppendText(s.ToString)
         Dim sn1 As TreeNode
@@ -865,7 +862,7 @@ Partial Public Class testxml
         spellcheck = True
         spellcheck_whole_tree()
         If spellcheck = True Then
-            MsgBox("Rechtschreibprüfung beendet", 64)
+            MsgBox("Rechtschreibprüfung beendet", MsgBoxStyle.Information)
         End If
         treeModified = True
     End Sub
@@ -921,7 +918,7 @@ Partial Public Class testxml
         ' Refresh the text box from the selected node, whose text the check may have changed.
         If Not TreeView1.SelectedNode Is Nothing Then node_text.Text = TreeView1.SelectedNode.Text
         If spellcheck = True Then
-            MsgBox("Rechtschreibprüfung beendet", 64)
+            MsgBox("Rechtschreibprüfung beendet", MsgBoxStyle.Information)
         End If
         treeModified = True
     End Sub

@@ -504,7 +504,6 @@ Add:
         MyInputBoxRetstring = ""
 
         Dim x As New MyInputBox
-        Dim res As String
         With x
             .Label1.Text = msg
             .Text = title
@@ -513,9 +512,7 @@ Add:
             .Dispose()
         End With
 
-        res = Trim(MyInputBoxRetstring)
-
-        Return res
+        Return Trim(MyInputBoxRetstring)
 
     End Function
 #End Region
@@ -538,22 +535,22 @@ Add:
 
                     If searchTool.ch_whole Then
                         If TreeView1.SelectedNode.Text = searchTool.CB_text Then
-                            TreeView1.SelectedNode.Text = CStr(searchTool.replace_text)
+                            TreeView1.SelectedNode.Text = searchTool.replace_text
                         End If
                     Else
-                        If InStr(TreeView1.SelectedNode.Text, CStr(searchTool.CB_text)) Then
-                            TreeView1.SelectedNode.Text = Replace(TreeView1.SelectedNode.Text, CStr(searchTool.CB_text), CStr(searchTool.replace_text))
+                        If InStr(TreeView1.SelectedNode.Text, searchTool.CB_text) Then
+                            TreeView1.SelectedNode.Text = Replace(TreeView1.SelectedNode.Text, searchTool.CB_text, searchTool.replace_text)
                         End If
                     End If
 
                 Else
                     If searchTool.ch_whole Then
                         If UCase(TreeView1.SelectedNode.Text) = UCase(searchTool.CB_text) Then
-                            TreeView1.SelectedNode.Text = CStr(searchTool.replace_text)
+                            TreeView1.SelectedNode.Text = searchTool.replace_text
                         End If
                     Else
                         If InStr(UCase(TreeView1.SelectedNode.Text), UCase(searchTool.CB_text)) Then
-                            TreeView1.SelectedNode.Text = Replace(TreeView1.SelectedNode.Text, CStr(searchTool.CB_text), CStr(searchTool.replace_text), 1, -1, CompareMethod.Text)
+                            TreeView1.SelectedNode.Text = Replace(TreeView1.SelectedNode.Text, searchTool.CB_text, searchTool.replace_text, 1, -1, CompareMethod.Text)
                         End If
                     End If
                 End If
