@@ -121,7 +121,7 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 		Prev.WindowState = FormWindowState.Maximized
 		Prev.Scale(1)
 
-		Dim rslt As DialogResult = Prev.ShowDialog()
+		Prev.ShowDialog()
 	End Sub
 
 	Public Sub PageSetupDialog()
@@ -171,13 +171,13 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 			Dim ColLine As Integer						'in e.Graphics int Coord
 			Dim ColText As String = ""          'breite text rechteck
 			Dim ColNext As String
-			Dim ColThiese As String
+			Dim ColAllText As String
 
 			If Not Me.FirstTime Then	' wenn der Print Aufruf beginnt Text in Zeilen Array
 				' Spaces are put around CRLF so the split returns it as its own word. Example: "a"
 				' CRLF "b" gives "a", CRLF, "b".
-				ColThiese = _Text.Replace(vbCr & vbLf, " " & vbCr & vbLf & " ")
-				Me.wörter = ColThiese.Split(" ")
+				ColAllText = _Text.Replace(vbCr & vbLf, " " & vbCr & vbLf & " ")
+				Me.wörter = ColAllText.Split(" ")
 				ColText = ""
 				ColNext = ""
 				AktWort = 0
