@@ -109,9 +109,7 @@ Public Class db_file
             datenbankdata.Dispose()
 
             ' Pending ID 0 assignments go to the updated module.
-            Dim nextID As String = TXB.ID
-
-            sqlstring = "update T_ZUORDNUNG set ID = " & nextID & " where ID = 0"
+            sqlstring = "update T_ZUORDNUNG set ID = " & TXB.ID & " where ID = 0"
             sql_cmd(sqlstring, False)
             Return True
 
