@@ -2,11 +2,11 @@
 Public Class SampleFrame
     Inherits System.Windows.Forms.Form
 
-    Friend richTextBoxEx1 As New RichTextBoxEx
+    Friend rtb_outline As New RichTextBoxEx
 
     Public Sub New()
-        richTextBoxEx1.Dock = DockStyle.Fill
-        Controls.Add(richTextBoxEx1)
+        rtb_outline.Dock = DockStyle.Fill
+        Controls.Add(rtb_outline)
         Text = "Textbaustein"
     End Sub
 

@@ -354,14 +354,14 @@ Partial Public Class testxml
         ' Entries that have children are printed bold and underlined; leaves are appended
         ' plain.
         If Not node.FirstNode Is Nothing Then
-            start = printform.richTextBoxEx1.TextLength
+            start = printform.rtb_outline.TextLength
             lunghezza = s.Length
-            printform.richTextBoxEx1.AppendText(s.ToString)
-            printform.richTextBoxEx1.Select(start, lunghezza)
-            printform.richTextBoxEx1.SetSelectionBold(True)
-            printform.richTextBoxEx1.SetSelectionUnderlined(True)
+            printform.rtb_outline.AppendText(s.ToString)
+            printform.rtb_outline.Select(start, lunghezza)
+            printform.rtb_outline.SetSelectionBold(True)
+            printform.rtb_outline.SetSelectionUnderlined(True)
         Else
-            printform.richTextBoxEx1.AppendText(s.ToString)
+            printform.rtb_outline.AppendText(s.ToString)
         End If
         Dim x1 As TreeNode
         For Each x1 In node.Nodes
