@@ -4,7 +4,7 @@ Public Class search_tool
 
     Public Event search_click(ByVal action As String)
 
-    Friend WithEvents CB As New ComboBox
+    Friend WithEvents cbo_search As New ComboBox
     Friend WithEvents txt_replace As New TextBox
     Friend WithEvents chk_match As New CheckBox
     Friend WithEvents chk_whole As New CheckBox
@@ -17,7 +17,7 @@ Public Class search_tool
         Dim lbl_search As New Label, lbl_replace As New Label
         lbl_search.Text = "Suchen nach" : lbl_search.SetBounds(4, 8, 84, 16)
         lbl_replace.Text = "Ersetzen durch" : lbl_replace.SetBounds(4, 34, 84, 16)
-        CB.SetBounds(90, 4, 240, 21)
+        cbo_search.SetBounds(90, 4, 240, 21)
         txt_replace.SetBounds(90, 30, 240, 20)
         chk_match.Text = "Groß-/Kleinschreibung" : chk_match.SetBounds(4, 60, 160, 20)
         chk_whole.Text = "Nur ganzer Text" : chk_whole.SetBounds(170, 60, 160, 20)
@@ -25,15 +25,15 @@ Public Class search_tool
         btn_replace.Text = "Ersetzen" : btn_replace.SetBounds(338, 23, 92, 22)
         btn_replace_all.Text = "Alle ersetzen" : btn_replace_all.SetBounds(338, 45, 92, 22)
         btn_cancel.Text = "Abbrechen" : btn_cancel.SetBounds(338, 67, 92, 22)
-        Controls.AddRange(New Control() {lbl_search, lbl_replace, CB, txt_replace, chk_match, chk_whole, btn_find, btn_replace, btn_replace_all, btn_cancel})
+        Controls.AddRange(New Control() {lbl_search, lbl_replace, cbo_search, txt_replace, chk_match, chk_whole, btn_find, btn_replace, btn_replace_all, btn_cancel})
     End Sub
 
     Public Property CB_text() As String
         Get
-            Return CB.Text
+            Return cbo_search.Text
         End Get
         Set(ByVal Value As String)
-            CB.Text = Value
+            cbo_search.Text = Value
         End Set
     End Property
 
