@@ -10,7 +10,6 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing.Text
 Imports DotNetWidgets
 Imports ADODB
-Imports ActiveReports
 
 Partial Public Class testxml
     Inherits Form
@@ -62,7 +61,7 @@ Partial Public Class testxml
     Private Sub TreeView1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TreeView1.Click
         If Not TreeView1.SelectedNode Is Nothing Then
             ' Clicking a node puts its text into the search box.
-            tool2.CB_text = TreeView1.SelectedNode.Text
+            searchTool.CB_text = TreeView1.SelectedNode.Text
         End If
     End Sub
 
@@ -136,8 +135,8 @@ Partial Public Class testxml
         Dim n As TreeNode
         Dim act As String
         Dim whole_only As Boolean
-        mcase = tool2.ch_match
-        whole_only = tool2.ch_whole
+        mcase = searchTool.ch_match
+        whole_only = searchTool.ch_whole
         If quit Then Exit Sub
         ' Only the children of the passed node are tested, depth first, each node before its
         ' descendants. The passed node's own text is never compared.
@@ -176,9 +175,9 @@ Partial Public Class testxml
                         End If
                     Case "REPLACE_ALL"
                         If whole_only Then
-                            n.Text = tool2.replace_text
+                            n.Text = searchTool.replace_text
                         Else
-                            n.Text = Replace(n.Text, tool2.CB_text, tool2.replace_text, 1, -1, IIf(mcase, CompareMethod.Binary, CompareMethod.Text))
+                            n.Text = Replace(n.Text, searchTool.CB_text, searchTool.replace_text, 1, -1, IIf(mcase, CompareMethod.Binary, CompareMethod.Text))
                         End If
                 End Select
             End If
@@ -355,14 +354,14 @@ Partial Public Class testxml
         ' Entries that have children are printed bold and underlined; leaves are appended
         ' plain.
         If Not node.FirstNode Is Nothing Then
-            start = printform.richTextBoxEx1.TextLength
+            start = printform.rtb_outline.TextLength
             lunghezza = s.Length
-            printform.richTextBoxEx1.AppendText(s.ToString)
-            printform.richTextBoxEx1.Select(start, lunghezza)
-            printform.richTextBoxEx1.SetSelectionBold(True)
-            printform.richTextBoxEx1.SetSelectionUnderlined(True)
+            printform.rtb_outline.AppendText(s.ToString)
+            printform.rtb_outline.Select(start, lunghezza)
+            printform.rtb_outline.SetSelectionBold(True)
+            printform.rtb_outline.SetSelectionUnderlined(True)
         Else
-            printform.richTextBoxEx1.AppendText(s.ToString)
+            printform.rtb_outline.AppendText(s.ToString)
         End If
         Dim x1 As TreeNode
         For Each x1 In node.Nodes
@@ -536,7 +535,7 @@ Partial Public Class testxml
         mo_Spell.InitializeMe()
         node_text.Text = mo_Spell.SpellMe(node_text.Text)
         If spellcheck = True Then
-            MsgBox("Rechtschreibprüfung beendet", 64)
+            MsgBox("Rechtschreibprüfung beendet", MsgBoxStyle.Information)
         End If
         treeModified = True
     End Sub
@@ -566,7 +565,7 @@ Partial Public Class testxml
             Me.SFD.ShowDialog()
             If Me.SFD.FileName = "" Then Exit Sub
         Else
-            MsgBox("Es wurde kein Textbaustein zum Exportieren ausgewählt.", 64)
+            MsgBox("Es wurde kein Textbaustein zum Exportieren ausgewählt.", MsgBoxStyle.Information)
             Exit Sub
         End If
         rtb.AppendText("Textbaustein: " & TXB.name)
@@ -591,9 +590,6 @@ Partial Public Class testxml
             s.Insert(0, sn.Index.ToString & ".")
             sn = sn.Parent
         End While
-        Dim x As String = s.ToString
-        s.Length = 0
-        s.Append(x)
         s.Append(" " & node.Text & vbCr)
         rtb.AppendText(s.ToString)
         Dim sn1 As TreeNode
@@ -866,7 +862,7 @@ Partial Public Class testxml
         spellcheck = True
         spellcheck_whole_tree()
         If spellcheck = True Then
-            MsgBox("Rechtschreibprüfung beendet", 64)
+            MsgBox("Rechtschreibprüfung beendet", MsgBoxStyle.Information)
         End If
         treeModified = True
     End Sub
@@ -922,7 +918,7 @@ Partial Public Class testxml
         ' Refresh the text box from the selected node, whose text the check may have changed.
         If Not TreeView1.SelectedNode Is Nothing Then node_text.Text = TreeView1.SelectedNode.Text
         If spellcheck = True Then
-            MsgBox("Rechtschreibprüfung beendet", 64)
+            MsgBox("Rechtschreibprüfung beendet", MsgBoxStyle.Information)
         End If
         treeModified = True
     End Sub
