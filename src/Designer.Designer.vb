@@ -45,8 +45,8 @@ Partial Public Class Designer
     Friend WithEvents mnu_view As System.Windows.Forms.MenuItem
     Friend WithEvents mnuPageSetup As System.Windows.Forms.MenuItem
     Friend WithEvents mnuExit As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem17 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_sql As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_test As System.Windows.Forms.MenuItem
     Friend WithEvents cnt_butbar_position As System.Windows.Forms.MenuItem
     Friend WithEvents cnt_butbar_formatting As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_import_template As System.Windows.Forms.MenuItem

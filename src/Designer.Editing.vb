@@ -19,7 +19,7 @@ Partial Public Class Designer
         m.Position = 0
         Designer1.LoadReport(m)
         field_sequence = get_current_sequence()
-        debug_control(ReportExplorer1)
+        hide_explorer_parts(ReportExplorer1)
     End Sub
 
     Private Sub mnuLoadLayout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuLoadLayout.Click

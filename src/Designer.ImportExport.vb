@@ -370,18 +370,18 @@ Partial Public Class Designer
             MsgBox(ex.Message & vbCr & ex.StackTrace, MsgBoxStyle.Exclamation, "Fehler: Designer - Arzt -> Empfänger Änderung")
         End Try
     End Sub
-    Private Sub MenuItem17_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
+    Private Sub mnu_sql_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_sql.Click
         Dim dlg As New test()
         dlg.ShowDialog()
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+    Private Sub mnu_test_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_test.Click
         Dim c As System.Windows.Forms.Control
         Panel4.Visible = Not Panel4.Visible
         Me.Designer1.Report.Sections.Item(1).Visible = Not Me.Designer1.Report.Sections.Item(1).Visible
 
         For Each c In Me.ReportExplorer1.Controls
-            debug_control(c)
+            hide_explorer_parts(c)
         Next
     End Sub
     ''' <summary>
@@ -389,7 +389,7 @@ Partial Public Class Designer
     ''' the "Fields" caption. Names and captions are lowercased first, so the comparison ignores
     ''' case.
     ''' </summary>
-    Public Sub debug_control(ByVal c As System.Windows.Forms.Control)
+    Public Sub hide_explorer_parts(ByVal c As System.Windows.Forms.Control)
         Dim thisControl As System.Windows.Forms.Control
         Dim ControlName, Caption As String
         For Each thisControl In c.Controls
@@ -408,7 +408,7 @@ Partial Public Class Designer
             ElseIf Caption = "report contents" Then
                 thisControl.Visible = False
             End If
-            debug_control(thisControl)
+            hide_explorer_parts(thisControl)
         Next
     End Sub
 End Class

@@ -116,8 +116,8 @@ Partial Public Class Designer
         Me.mnuPageSetup = New System.Windows.Forms.MenuItem()
         Me.MenuItem10 = New System.Windows.Forms.MenuItem()
         Me.mnuExit = New System.Windows.Forms.MenuItem()
-        Me.MenuItem17 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem()
+        Me.mnu_sql = New System.Windows.Forms.MenuItem()
+        Me.mnu_test = New System.Windows.Forms.MenuItem()
         Me.MenuItem18 = New System.Windows.Forms.MenuItem()
         Me.MenuItem22 = New System.Windows.Forms.MenuItem()
         Me.cnt_butbar_position = New System.Windows.Forms.MenuItem()
@@ -921,19 +921,19 @@ Partial Public Class Designer
         Me.mnuExit.Index = 13
         Me.mnuExit.Text = "Schließen"
         '
-        'MenuItem17
+        'mnu_sql
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem17, True)
-        Me.MenuItem17.Index = 1
-        Me.MenuItem17.Text = "SQL"
-        Me.MenuItem17.Visible = False
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.mnu_sql, True)
+        Me.mnu_sql.Index = 1
+        Me.mnu_sql.Text = "SQL"
+        Me.mnu_sql.Visible = False
         '
-        'MenuItem1
+        'mnu_test
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem1, True)
-        Me.MenuItem1.Index = 2
-        Me.MenuItem1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem18, Me.MenuItem22})
-        Me.MenuItem1.Text = "Test"
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.mnu_test, True)
+        Me.mnu_test.Index = 2
+        Me.mnu_test.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem18, Me.MenuItem22})
+        Me.mnu_test.Text = "Test"
         '
         'MenuItem18
         '
@@ -1099,7 +1099,7 @@ Partial Public Class Designer
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuFile, Me.MenuItem17, Me.MenuItem1, Me.mnu_templates, Me.MenuItem19})
+        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuFile, Me.mnu_sql, Me.mnu_test, Me.mnu_templates, Me.MenuItem19})
         '
         'Designer
         '
