@@ -35,11 +35,11 @@ Partial Public Class Designer
             End If
             Dim rpx_File, pfad_datei, txb_file, einfügen_template, rep_table, field_name, fach_name, txb_name, sql, fach_id, txb_id As String
             Dim f_id As Integer
-            Dim template As Object
+            Dim parts As Object
             Dim zip_file As ZipEntry
             Dim zip_stream_in As ZipInputStream
-            Dim intOriginalsize As Integer
-            Dim myData1(2047) As Byte
+            Dim bytes_read As Integer
+            Dim buffer(2047) As Byte
             Dim thisSection As Section
             f_id = WSS.WSF.f_id
             OFD.InitialDirectory = WSS.AppPath & "\Formulare\"
@@ -69,9 +69,9 @@ Partial Public Class Designer
                     While True
                         ' Read returns 0 at the end of the current entry, not the end of the
                         ' archive.
-                        intOriginalsize = zip_stream_in.Read(myData1, 0, myData1.Length)
-                        If intOriginalsize > 0 Then
-                            template_stream.Write(myData1, 0, intOriginalsize)
+                        bytes_read = zip_stream_in.Read(buffer, 0, buffer.Length)
+                        If bytes_read > 0 Then
+                            template_stream.Write(buffer, 0, bytes_read)
                         Else
                             Exit While
                         End If
@@ -83,9 +83,9 @@ Partial Public Class Designer
                 If Not zip_file Is Nothing Then
                     Dim txb_stream As New FileStream(zip_entry_path(Path.GetDirectoryName(pfad_datei), zip_file.Name), FileMode.Create)
                     While True
-                        intOriginalsize = zip_stream_in.Read(myData1, 0, myData1.Length)
-                        If intOriginalsize > 0 Then
-                            txb_stream.Write(myData1, 0, intOriginalsize)
+                        bytes_read = zip_stream_in.Read(buffer, 0, buffer.Length)
+                        If bytes_read > 0 Then
+                            txb_stream.Write(buffer, 0, bytes_read)
                         Else
                             Exit While
                         End If
@@ -116,11 +116,11 @@ Partial Public Class Designer
                         ' Each line is rep_table##field_name##txb_name##fach_name, as written by
                         ' export_template. A line with fewer than four parts throws and goes to
                         ' the Catch below, so the extracted files are not deleted.
-                        template = Split(einfügen_template, "##")
-                        rep_table = template(0)
-                        field_name = template(1)
-                        txb_name = template(2)
-                        fach_name = template(3)
+                        parts = Split(einfügen_template, "##")
+                        rep_table = parts(0)
+                        field_name = parts(1)
+                        txb_name = parts(2)
+                        fach_name = parts(3)
                         ' The imported definition replaces the field's entry among the designer's
                         ' definitions (BERICHT_0); the form's own are rebuilt from these on saving.
                         sql = "delete from T_FIELDEF where rep_table = 'BERICHT_0' AND field_name = '" & Replace(field_name, "'", "''") & "'"
@@ -254,16 +254,16 @@ Partial Public Class Designer
             clear_formular()
             OFD.InitialDirectory = WSS.AppPath & "\Formulare\"
             If OFD.ShowDialog = DialogResult.OK Then
-                Dim strReport As New ActiveReport
+                Dim report As New ActiveReport
                 Dim memStream As System.IO.MemoryStream
 
-                strReport.LoadLayout(OFD.FileName)
+                report.LoadLayout(OFD.FileName)
                 ' The layout makes a round trip through memory so that the changes from
                 ' patch_oledb reach the designer through LoadReport.
-                patch_oledb(strReport)
+                patch_oledb(report)
                 memStream = New System.IO.MemoryStream
 
-                strReport.SaveLayout(memStream)
+                report.SaveLayout(memStream)
                 ' Rewinds to the start, because SaveLayout leaves the position at the end of the
                 ' stream.
                 memStream.Position = 0

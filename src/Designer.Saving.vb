@@ -316,7 +316,7 @@ Partial Public Class Designer
             Dim m As New MemoryStream
 
             Dim dirty As Boolean
-            Dim temp_report As Report_Preview
+            Dim preview As Report_Preview
 
             ' The dirty flag is kept and restored so that opening a preview does not change it.
             dirty = Designer1.IsDirty
@@ -327,13 +327,13 @@ Partial Public Class Designer
             m.Position = 0
             r.LoadLayout(m)
             m.Close()
-            temp_report = New Report_Preview
-            temp_report.designer = True
-            temp_report.Icon = temp_report.icon_formular.Icon
+            preview = New Report_Preview
+            preview.designer = True
+            preview.Icon = preview.icon_formular.Icon
             r.Document.Printer.PrinterName = ""
             r.Run()
-            temp_report.SetReport(r)
-            temp_report.Show()
+            preview.SetReport(r)
+            preview.Show()
             Designer1.IsDirty = dirty
 
         Catch ex As Exception
