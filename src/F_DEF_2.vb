@@ -107,10 +107,10 @@ Public Class F_DEF_2
                 row("check") = False
             Next
 
-            Dim nagCol As Janus.Windows.GridEX.GridEXColumn = New Janus.Windows.GridEX.GridEXColumn()
-            nagCol.Key = "check"
+            Dim check_col As Janus.Windows.GridEX.GridEXColumn = New Janus.Windows.GridEX.GridEXColumn()
+            check_col.Key = "check"
             ' Inserted at index 0 because GridEX1_FormattingRow reads the tick from Cells(0).
-            Me.GridEX1.RootTable.Columns.Insert(0, nagCol)
+            Me.GridEX1.RootTable.Columns.Insert(0, check_col)
             Me.GridEX1.RootTable.Columns("check").DataMember = "check"
             Me.GridEX1.RootTable.Columns("check").Key = "check"
             Me.GridEX1.RootTable.Columns("check").EditType = Janus.Windows.GridEX.EditType.CheckBox
@@ -187,7 +187,7 @@ Public Class F_DEF_2
             Dim txb_value As New Text.StringBuilder
             Dim id_value As New Text.StringBuilder
             Dim rep_table As String
-            Dim jump As Boolean
+            Dim has_links As Boolean
             rep_table = "BERICHT_0"
 
             ' All links of this field are deleted first, so the inserts below form the complete
@@ -218,12 +218,12 @@ Public Class F_DEF_2
                                         id_value.Append(id & ";")
                                     End If
                                 End If
-                                jump = True
+                                has_links = True
                             End If
                         End If
 
                     Next
-                    If jump Then
+                    If has_links Then
                         sql.Length = 0
                         txb_value.Length -= 1
                         sql.Append("select ID from t_txb where status_id = 0 AND id in (" & txb_value.ToString & ")")
