@@ -276,10 +276,8 @@ Public Class MyMultiColumnCombo
     End Sub
 
     Private Sub MyMultiColumnCombo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
-        Dim dummy = sender
     End Sub
 
     Private Sub MyMultiColumnCombo_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ValueChanged
-        Dim dummy = sender
     End Sub
 End Class
