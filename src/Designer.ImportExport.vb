@@ -18,7 +18,7 @@ Partial Public Class Designer
         multiControls = 2
         noControls = 3
     End Enum
-    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents pan_property_grid As System.Windows.Forms.Panel
     Friend WithEvents ReportExplorer1 As DataDynamics.ActiveReports.Design.ReportExplorer
     Friend WithEvents SFD As System.Windows.Forms.SaveFileDialog
     Friend WithEvents OFD As System.Windows.Forms.OpenFileDialog
@@ -377,7 +377,7 @@ Partial Public Class Designer
 
     Private Sub mnu_test_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_test.Click
         Dim c As System.Windows.Forms.Control
-        Panel4.Visible = Not Panel4.Visible
+        pan_property_grid.Visible = Not pan_property_grid.Visible
         Me.Designer1.Report.Sections.Item(1).Visible = Not Me.Designer1.Report.Sections.Item(1).Visible
 
         For Each c In Me.ReportExplorer1.Controls

@@ -61,7 +61,7 @@ Partial Public Class Designer
         Me.ReportExplorer1 = New DataDynamics.ActiveReports.Design.ReportExplorer()
         Me.Designer1 = New DataDynamics.ActiveReports.Design.Designer()
         Me.Splitter2 = New System.Windows.Forms.Splitter()
-        Me.Panel4 = New System.Windows.Forms.Panel()
+        Me.pan_property_grid = New System.Windows.Forms.Panel()
         Me.PropertyGrid1 = New System.Windows.Forms.PropertyGrid()
         Me.Splitter1 = New System.Windows.Forms.Splitter()
         Me.Panel3 = New System.Windows.Forms.Panel()
@@ -146,7 +146,7 @@ Partial Public Class Designer
         Me.Panel1.SuspendLayout()
         Me.Panel2.SuspendLayout()
         Me.Panel5.SuspendLayout()
-        Me.Panel4.SuspendLayout()
+        Me.pan_property_grid.SuspendLayout()
         Me.Panel3.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -503,7 +503,7 @@ Partial Public Class Designer
         '
         Me.Panel2.Controls.Add(Me.Panel5)
         Me.Panel2.Controls.Add(Me.Splitter2)
-        Me.Panel2.Controls.Add(Me.Panel4)
+        Me.Panel2.Controls.Add(Me.pan_property_grid)
         Me.Panel2.Dock = System.Windows.Forms.DockStyle.Right
         Me.Panel2.Location = New System.Drawing.Point(760, 77)
         Me.Panel2.Name = "Panel2"
@@ -555,14 +555,14 @@ Partial Public Class Designer
         Me.Splitter2.TabIndex = 1
         Me.Splitter2.TabStop = False
         '
-        'Panel4
+        'pan_property_grid
         '
-        Me.Panel4.Controls.Add(Me.PropertyGrid1)
-        Me.Panel4.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.Panel4.Location = New System.Drawing.Point(0, 512)
-        Me.Panel4.Name = "Panel4"
-        Me.Panel4.Size = New System.Drawing.Size(144, 100)
-        Me.Panel4.TabIndex = 0
+        Me.pan_property_grid.Controls.Add(Me.PropertyGrid1)
+        Me.pan_property_grid.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.pan_property_grid.Location = New System.Drawing.Point(0, 512)
+        Me.pan_property_grid.Name = "pan_property_grid"
+        Me.pan_property_grid.Size = New System.Drawing.Size(144, 100)
+        Me.pan_property_grid.TabIndex = 0
         '
         'PropertyGrid1
         '
@@ -1123,7 +1123,7 @@ Partial Public Class Designer
         Me.Panel1.ResumeLayout(False)
         Me.Panel2.ResumeLayout(False)
         Me.Panel5.ResumeLayout(False)
-        Me.Panel4.ResumeLayout(False)
+        Me.pan_property_grid.ResumeLayout(False)
         Me.Panel3.ResumeLayout(False)
         Me.ResumeLayout(False)
 
