@@ -27,14 +27,14 @@ Partial Public Class Designer
     Friend tbbLine8, tbbEditScript, tbbLine9, tbbBold, tbbItalic, tbbUnderline, tbbLine10, tbbAlignLeft As System.Windows.Forms.ToolBarButton
     Friend tbbCenter, tbbAlignRight, tbbJustify, tbbLine11, tbbBullets, tbbDecreaseIndent, tbbIncreaseIndent, tbbline12 As System.Windows.Forms.ToolBarButton
     Friend ImgLayout, Imgtoolbox, ImgReport, imagelist_tb1 As System.Windows.Forms.ImageList
-    Friend Panel1, Panel2, Panel5, Panel3 As System.Windows.Forms.Panel
-    Friend Label1 As System.Windows.Forms.Label
-    Friend Splitter2, Splitter1 As System.Windows.Forms.Splitter
+    Friend pan_toolbox, pan_right, pan_explorer, pan_format As System.Windows.Forms.Panel
+    Friend lbl_toolbox As System.Windows.Forms.Label
+    Friend splitter_explorer, splitter_right As System.Windows.Forms.Splitter
     Friend cmbFontSize, cmbFonts, cmbClassName As System.Windows.Forms.ComboBox
     Friend DotNetMenuProvider1 As DotNetWidgets.DotNetMenuProvider
     Friend MenuItem4, MenuItem8, MenuItem9, MenuItem11, MenuItem5, MenuItem12, MenuItem13, MenuItem14 As System.Windows.Forms.MenuItem
     Friend MenuItem6, MenuItem15, MenuItem16, mnuFile, MenuItem3, MenuItem2, MenuItem7, MenuItem10 As System.Windows.Forms.MenuItem
-    Friend MenuItem18, MenuItem22, mnu_templates, MenuItem19, mnu_undo, mnu_redo As System.Windows.Forms.MenuItem
+    Friend MenuItem18, MenuItem22, mnu_templates, mnu_undo_redo, mnu_undo, mnu_redo As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_new_formular As System.Windows.Forms.MenuItem
     Friend WithEvents mnuLoadLayout As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_export_formular As System.Windows.Forms.MenuItem

@@ -39,7 +39,7 @@ Partial Public Class Designer
         Me.tbbundo = New System.Windows.Forms.ToolBarButton()
         Me.tbbredo = New System.Windows.Forms.ToolBarButton()
         Me.ImgLayout = New System.Windows.Forms.ImageList(Me.components)
-        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.pan_toolbox = New System.Windows.Forms.Panel()
         Me.tlbARToolbox = New System.Windows.Forms.ToolBar()
         Me.tbbPointer = New System.Windows.Forms.ToolBarButton()
         Me.tbbLabel = New System.Windows.Forms.ToolBarButton()
@@ -55,16 +55,16 @@ Partial Public Class Designer
         Me._TIME_ = New System.Windows.Forms.ToolBarButton()
         Me._DATE_ = New System.Windows.Forms.ToolBarButton()
         Me.Imgtoolbox = New System.Windows.Forms.ImageList(Me.components)
-        Me.Label1 = New System.Windows.Forms.Label()
-        Me.Panel2 = New System.Windows.Forms.Panel()
-        Me.Panel5 = New System.Windows.Forms.Panel()
+        Me.lbl_toolbox = New System.Windows.Forms.Label()
+        Me.pan_right = New System.Windows.Forms.Panel()
+        Me.pan_explorer = New System.Windows.Forms.Panel()
         Me.ReportExplorer1 = New DataDynamics.ActiveReports.Design.ReportExplorer()
         Me.Designer1 = New DataDynamics.ActiveReports.Design.Designer()
-        Me.Splitter2 = New System.Windows.Forms.Splitter()
+        Me.splitter_explorer = New System.Windows.Forms.Splitter()
         Me.pan_property_grid = New System.Windows.Forms.Panel()
         Me.PropertyGrid1 = New System.Windows.Forms.PropertyGrid()
-        Me.Splitter1 = New System.Windows.Forms.Splitter()
-        Me.Panel3 = New System.Windows.Forms.Panel()
+        Me.splitter_right = New System.Windows.Forms.Splitter()
+        Me.pan_format = New System.Windows.Forms.Panel()
         Me.cmbFontSize = New System.Windows.Forms.ComboBox()
         Me.cmbFonts = New System.Windows.Forms.ComboBox()
         Me.cmbClassName = New System.Windows.Forms.ComboBox()
@@ -125,7 +125,7 @@ Partial Public Class Designer
         Me.mnu_templates = New System.Windows.Forms.MenuItem()
         Me.mnu_import_template = New System.Windows.Forms.MenuItem()
         Me.mnu_export_templates = New System.Windows.Forms.MenuItem()
-        Me.MenuItem19 = New System.Windows.Forms.MenuItem()
+        Me.mnu_undo_redo = New System.Windows.Forms.MenuItem()
         Me.mnu_undo = New System.Windows.Forms.MenuItem()
         Me.mnu_redo = New System.Windows.Forms.MenuItem()
         Me.DBField_menu = New System.Windows.Forms.ContextMenu()
@@ -143,11 +143,11 @@ Partial Public Class Designer
         Me.cm_tb1 = New System.Windows.Forms.ContextMenu()
         Me.imagelist_tb1 = New System.Windows.Forms.ImageList(Me.components)
         Me.MainMenu1 = New System.Windows.Forms.MainMenu()
-        Me.Panel1.SuspendLayout()
-        Me.Panel2.SuspendLayout()
-        Me.Panel5.SuspendLayout()
+        Me.pan_toolbox.SuspendLayout()
+        Me.pan_right.SuspendLayout()
+        Me.pan_explorer.SuspendLayout()
         Me.pan_property_grid.SuspendLayout()
-        Me.Panel3.SuspendLayout()
+        Me.pan_format.SuspendLayout()
         Me.SuspendLayout()
         '
         'tlbLayout
@@ -351,15 +351,15 @@ Partial Public Class Designer
         Me.ImgLayout.ImageStream = CType(resources.GetObject("ImgLayout.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.ImgLayout.TransparentColor = System.Drawing.Color.Transparent
         '
-        'Panel1
+        'pan_toolbox
         '
-        Me.Panel1.Controls.Add(Me.tlbARToolbox)
-        Me.Panel1.Controls.Add(Me.Label1)
-        Me.Panel1.Dock = System.Windows.Forms.DockStyle.Left
-        Me.Panel1.Location = New System.Drawing.Point(0, 77)
-        Me.Panel1.Name = "Panel1"
-        Me.Panel1.Size = New System.Drawing.Size(104, 612)
-        Me.Panel1.TabIndex = 2
+        Me.pan_toolbox.Controls.Add(Me.tlbARToolbox)
+        Me.pan_toolbox.Controls.Add(Me.lbl_toolbox)
+        Me.pan_toolbox.Dock = System.Windows.Forms.DockStyle.Left
+        Me.pan_toolbox.Location = New System.Drawing.Point(0, 77)
+        Me.pan_toolbox.Name = "pan_toolbox"
+        Me.pan_toolbox.Size = New System.Drawing.Size(104, 612)
+        Me.pan_toolbox.TabIndex = 2
         '
         'tlbARToolbox
         '
@@ -488,36 +488,36 @@ Partial Public Class Designer
         Me.Imgtoolbox.ImageStream = CType(resources.GetObject("Imgtoolbox.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.Imgtoolbox.TransparentColor = System.Drawing.Color.Transparent
         '
-        'Label1
+        'lbl_toolbox
         '
-        Me.Label1.BackColor = System.Drawing.SystemColors.ControlDark
-        Me.Label1.Dock = System.Windows.Forms.DockStyle.Top
-        Me.Label1.ForeColor = System.Drawing.SystemColors.ControlLightLight
-        Me.Label1.Location = New System.Drawing.Point(0, 0)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(104, 16)
-        Me.Label1.TabIndex = 0
-        Me.Label1.Text = "Werkzeuge"
+        Me.lbl_toolbox.BackColor = System.Drawing.SystemColors.ControlDark
+        Me.lbl_toolbox.Dock = System.Windows.Forms.DockStyle.Top
+        Me.lbl_toolbox.ForeColor = System.Drawing.SystemColors.ControlLightLight
+        Me.lbl_toolbox.Location = New System.Drawing.Point(0, 0)
+        Me.lbl_toolbox.Name = "lbl_toolbox"
+        Me.lbl_toolbox.Size = New System.Drawing.Size(104, 16)
+        Me.lbl_toolbox.TabIndex = 0
+        Me.lbl_toolbox.Text = "Werkzeuge"
         '
-        'Panel2
+        'pan_right
         '
-        Me.Panel2.Controls.Add(Me.Panel5)
-        Me.Panel2.Controls.Add(Me.Splitter2)
-        Me.Panel2.Controls.Add(Me.pan_property_grid)
-        Me.Panel2.Dock = System.Windows.Forms.DockStyle.Right
-        Me.Panel2.Location = New System.Drawing.Point(760, 77)
-        Me.Panel2.Name = "Panel2"
-        Me.Panel2.Size = New System.Drawing.Size(144, 612)
-        Me.Panel2.TabIndex = 3
+        Me.pan_right.Controls.Add(Me.pan_explorer)
+        Me.pan_right.Controls.Add(Me.splitter_explorer)
+        Me.pan_right.Controls.Add(Me.pan_property_grid)
+        Me.pan_right.Dock = System.Windows.Forms.DockStyle.Right
+        Me.pan_right.Location = New System.Drawing.Point(760, 77)
+        Me.pan_right.Name = "pan_right"
+        Me.pan_right.Size = New System.Drawing.Size(144, 612)
+        Me.pan_right.TabIndex = 3
         '
-        'Panel5
+        'pan_explorer
         '
-        Me.Panel5.Controls.Add(Me.ReportExplorer1)
-        Me.Panel5.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Panel5.Location = New System.Drawing.Point(0, 0)
-        Me.Panel5.Name = "Panel5"
-        Me.Panel5.Size = New System.Drawing.Size(144, 504)
-        Me.Panel5.TabIndex = 2
+        Me.pan_explorer.Controls.Add(Me.ReportExplorer1)
+        Me.pan_explorer.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.pan_explorer.Location = New System.Drawing.Point(0, 0)
+        Me.pan_explorer.Name = "pan_explorer"
+        Me.pan_explorer.Size = New System.Drawing.Size(144, 504)
+        Me.pan_explorer.TabIndex = 2
         '
         'ReportExplorer1
         '
@@ -546,14 +546,14 @@ Partial Public Class Designer
         Me.Designer1.TabIndex = 5
         Me.Designer1.ToolBoxItem = Nothing
         '
-        'Splitter2
+        'splitter_explorer
         '
-        Me.Splitter2.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.Splitter2.Location = New System.Drawing.Point(0, 504)
-        Me.Splitter2.Name = "Splitter2"
-        Me.Splitter2.Size = New System.Drawing.Size(144, 8)
-        Me.Splitter2.TabIndex = 1
-        Me.Splitter2.TabStop = False
+        Me.splitter_explorer.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.splitter_explorer.Location = New System.Drawing.Point(0, 504)
+        Me.splitter_explorer.Name = "splitter_explorer"
+        Me.splitter_explorer.Size = New System.Drawing.Size(144, 8)
+        Me.splitter_explorer.TabIndex = 1
+        Me.splitter_explorer.TabStop = False
         '
         'pan_property_grid
         '
@@ -579,25 +579,25 @@ Partial Public Class Designer
         Me.PropertyGrid1.ViewBackColor = System.Drawing.SystemColors.Window
         Me.PropertyGrid1.ViewForeColor = System.Drawing.SystemColors.WindowText
         '
-        'Splitter1
+        'splitter_right
         '
-        Me.Splitter1.Dock = System.Windows.Forms.DockStyle.Right
-        Me.Splitter1.Location = New System.Drawing.Point(757, 77)
-        Me.Splitter1.Name = "Splitter1"
-        Me.Splitter1.Size = New System.Drawing.Size(3, 612)
-        Me.Splitter1.TabIndex = 4
-        Me.Splitter1.TabStop = False
+        Me.splitter_right.Dock = System.Windows.Forms.DockStyle.Right
+        Me.splitter_right.Location = New System.Drawing.Point(757, 77)
+        Me.splitter_right.Name = "splitter_right"
+        Me.splitter_right.Size = New System.Drawing.Size(3, 612)
+        Me.splitter_right.TabIndex = 4
+        Me.splitter_right.TabStop = False
         '
-        'Panel3
+        'pan_format
         '
-        Me.Panel3.Controls.Add(Me.cmbFontSize)
-        Me.Panel3.Controls.Add(Me.cmbFonts)
-        Me.Panel3.Controls.Add(Me.cmbClassName)
-        Me.Panel3.Dock = System.Windows.Forms.DockStyle.Top
-        Me.Panel3.Location = New System.Drawing.Point(0, 54)
-        Me.Panel3.Name = "Panel3"
-        Me.Panel3.Size = New System.Drawing.Size(904, 23)
-        Me.Panel3.TabIndex = 6
+        Me.pan_format.Controls.Add(Me.cmbFontSize)
+        Me.pan_format.Controls.Add(Me.cmbFonts)
+        Me.pan_format.Controls.Add(Me.cmbClassName)
+        Me.pan_format.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pan_format.Location = New System.Drawing.Point(0, 54)
+        Me.pan_format.Name = "pan_format"
+        Me.pan_format.Size = New System.Drawing.Size(904, 23)
+        Me.pan_format.TabIndex = 6
         '
         'cmbFontSize
         '
@@ -980,13 +980,13 @@ Partial Public Class Designer
         Me.mnu_export_templates.Index = 1
         Me.mnu_export_templates.Text = "Exportieren"
         '
-        'MenuItem19
+        'mnu_undo_redo
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem19, True)
-        Me.MenuItem19.Index = 4
-        Me.MenuItem19.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_undo, Me.mnu_redo})
-        Me.MenuItem19.Text = "Undo/Redo"
-        Me.MenuItem19.Visible = False
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.mnu_undo_redo, True)
+        Me.mnu_undo_redo.Index = 4
+        Me.mnu_undo_redo.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_undo, Me.mnu_redo})
+        Me.mnu_undo_redo.Text = "Undo/Redo"
+        Me.mnu_undo_redo.Visible = False
         '
         'mnu_undo
         '
@@ -1099,7 +1099,7 @@ Partial Public Class Designer
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuFile, Me.mnu_sql, Me.mnu_test, Me.mnu_templates, Me.MenuItem19})
+        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuFile, Me.mnu_sql, Me.mnu_test, Me.mnu_templates, Me.mnu_undo_redo})
         '
         'Designer
         '
@@ -1107,10 +1107,10 @@ Partial Public Class Designer
         Me.ClientSize = New System.Drawing.Size(904, 689)
         Me.Controls.Add(Me.tlbReport)
         Me.Controls.Add(Me.Designer1)
-        Me.Controls.Add(Me.Splitter1)
-        Me.Controls.Add(Me.Panel2)
-        Me.Controls.Add(Me.Panel1)
-        Me.Controls.Add(Me.Panel3)
+        Me.Controls.Add(Me.splitter_right)
+        Me.Controls.Add(Me.pan_right)
+        Me.Controls.Add(Me.pan_toolbox)
+        Me.Controls.Add(Me.pan_format)
         Me.Controls.Add(Me.tlbLayout)
         Me.Controls.Add(Me.tb1)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
@@ -1120,11 +1120,11 @@ Partial Public Class Designer
         Me.ShowInTaskbar = False
         Me.Text = "Formular Designer"
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
-        Me.Panel1.ResumeLayout(False)
-        Me.Panel2.ResumeLayout(False)
-        Me.Panel5.ResumeLayout(False)
+        Me.pan_toolbox.ResumeLayout(False)
+        Me.pan_right.ResumeLayout(False)
+        Me.pan_explorer.ResumeLayout(False)
         Me.pan_property_grid.ResumeLayout(False)
-        Me.Panel3.ResumeLayout(False)
+        Me.pan_format.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub
