@@ -1,13 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports EndUserDesigner.CDataGrid
-Imports EndUserDesigner.myList
-Imports EndUserDesigner.helper
-Imports EndUserDesigner.CGeneral
-Imports EndUserDesigner.reporting
-Imports ActiveReports.Design
-Imports ActiveReports.Viewer
-Imports ActiveReports
 Imports System.Text
 Imports System.IO
 

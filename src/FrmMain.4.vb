@@ -1,5 +1,4 @@
 Imports System.io
-Imports ActiveReports.Viewer
 Imports word = Microsoft.Office.Interop.Word
 
 Partial Public Class FrmMain

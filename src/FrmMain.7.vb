@@ -3,15 +3,6 @@ Imports System.Data.OleDb
 Imports System.Windows.Forms
 Imports System.Drawing
 Imports Janus.Windows.GridEX
-Imports enums
-Imports system_management
-Imports db_functions
-Imports WSS.BEN
-Imports WSS.WSC
-Imports settings
-Imports mail_functions
-Imports EndUserDesigner.My.Resources
-Imports word_functions
 #End Region
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form

@@ -1,11 +1,7 @@
-Imports com.ms.win32
 Imports System.Runtime.InteropServices
-Imports ActiveReports.Export.Pdf
 Imports System.Resources
 Imports System.Data.OleDb
-Imports SYNONIX.DB_Functions
 Imports Microsoft.Office.Interop
-Imports SYNONIX.SYNONIXUtility
 
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form

@@ -1,4 +1,3 @@
-Imports ActiveReports
 Imports DotNetWidgets
 Imports System.ComponentModel
 

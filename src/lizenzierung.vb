@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 Imports System.Security.Cryptography
 Imports System.Text
-Imports System.Strings
 Imports System.Windows.Forms
 Imports System.Diagnostics
 Imports System.Reflection
