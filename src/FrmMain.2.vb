@@ -1,6 +1,0 @@
-Imports DotNetWidgets
-
-Partial Public Class FrmMain
-    Inherits System.Windows.Forms.Form
-
-End Class
