@@ -13,9 +13,9 @@ Partial Public Class FrmMain
         Me.menu_datei = New System.Windows.Forms.MenuItem
         Me.mnu_datei_drucker = New System.Windows.Forms.MenuItem
         Me.mnu_schnittstellen = New System.Windows.Forms.MenuItem
-        Me.MenuItem8 = New System.Windows.Forms.MenuItem
-        Me.MenuItem10 = New System.Windows.Forms.MenuItem
-        Me.MenuItem12 = New System.Windows.Forms.MenuItem
+        Me.mnu_import = New System.Windows.Forms.MenuItem
+        Me.mnu_import_formulare = New System.Windows.Forms.MenuItem
+        Me.mnu_import_textbausteine = New System.Windows.Forms.MenuItem
         Me.MenuItem3 = New System.Windows.Forms.MenuItem
         Me.mnu_login = New System.Windows.Forms.MenuItem
         Me.mnu_lizenzierung = New System.Windows.Forms.MenuItem
@@ -27,7 +27,7 @@ Partial Public Class FrmMain
         Me.MenuItem13 = New System.Windows.Forms.MenuItem
         Me.mnu_db_backup = New System.Windows.Forms.MenuItem
         Me.mnu_db_restore = New System.Windows.Forms.MenuItem
-        Me.MenuItem16 = New System.Windows.Forms.MenuItem
+        Me.mnu_stammdaten = New System.Windows.Forms.MenuItem
         Me.mnu_stammdaten_doctor = New System.Windows.Forms.MenuItem
         Me.mnu_stammdaten_patient = New System.Windows.Forms.MenuItem
         Me.mnu_benutzer_verwaltung = New System.Windows.Forms.MenuItem
@@ -88,12 +88,12 @@ Partial Public Class FrmMain
         Me.cm_add_favorite = New System.Windows.Forms.MenuItem
         Me.cm_del_favorite = New System.Windows.Forms.MenuItem
         Me.TreeView1 = New System.Windows.Forms.TreeView
-        Me.ContextMenu1 = New System.Windows.Forms.ContextMenu
+        Me.cmenu_tree = New System.Windows.Forms.ContextMenu
         Me.cnt_schnellzugriffleiste = New System.Windows.Forms.MenuItem
         Me.tree_imagelist = New System.Windows.Forms.ImageList(Me.components)
         Me.zugriff_imagelist = New System.Windows.Forms.ImageList(Me.components)
         Me.DotNetMenuProvider1 = New DotNetWidgets.DotNetMenuProvider
-        Me.tb1_btn_open = New DotNetWidgets.DotNetToolbarButtonItem
+        Me.tb1_btn_new = New DotNetWidgets.DotNetToolbarButtonItem
         Me.tb1 = New DotNetWidgets.DotNetToolbar
         Me.tb1_btn_edit = New DotNetWidgets.DotNetToolbarButtonItem
         Me.tb1_btn_delete = New DotNetWidgets.DotNetToolbarButtonItem
@@ -101,11 +101,11 @@ Partial Public Class FrmMain
         Me.tb1_btn_print = New DotNetWidgets.DotNetToolbarButtonItem
         Me.tb1_login = New DotNetWidgets.DotNetToolbarButtonItem
         Me.tb1_layout_save = New DotNetWidgets.DotNetToolbarButtonItem
-        Me.DotNetToolbarLabelItem1 = New DotNetWidgets.DotNetToolbarLabelItem
+        Me.tb1_lbl_mandant = New DotNetWidgets.DotNetToolbarLabelItem
         Me.tb1_Mandant = New DotNetWidgets.DotNetToolbarComboBoxItem
         Me.tb_imagelist = New System.Windows.Forms.ImageList(Me.components)
-        Me.Panel1 = New System.Windows.Forms.Panel
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.pan_infotext = New System.Windows.Forms.Panel
+        Me.lbl_infotext = New System.Windows.Forms.Label
         Me.ButtonBar1 = New ButtonBarBase
         Me.StatusBar1 = New System.Windows.Forms.StatusBar
         Me.PrintDialog = New System.Windows.Forms.PrintDialog
@@ -119,7 +119,7 @@ Partial Public Class FrmMain
         Me.HelpProvider1 = New System.Windows.Forms.HelpProvider
         Me.textbaustein_icon = New System.Windows.Forms.NotifyIcon(Me.components)
         CType(Me.datagrid, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.Panel1.SuspendLayout()
+        Me.pan_infotext.SuspendLayout()
         CType(Me.ButtonBar1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.TabControl1.SuspendLayout()
         Me.SuspendLayout()
@@ -132,7 +132,7 @@ Partial Public Class FrmMain
         '
         Me.DotNetMenuProvider1.SetDrawSpecial(Me.menu_datei, True)
         Me.menu_datei.Index = 0
-        Me.menu_datei.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_datei_drucker, Me.mnu_schnittstellen, Me.MenuItem8, Me.MenuItem3, Me.mnu_login, Me.mnu_lizenzierung, Me.mnu_db_sync, Me.MenuItem4, Me.mnu_datei_datenbank, Me.MenuItem16, Me.mnu_fachbereit_manager, Me.MenuItem17, Me.mnu_datei_beenden})
+        Me.menu_datei.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_datei_drucker, Me.mnu_schnittstellen, Me.mnu_import, Me.MenuItem3, Me.mnu_login, Me.mnu_lizenzierung, Me.mnu_db_sync, Me.MenuItem4, Me.mnu_datei_datenbank, Me.mnu_stammdaten, Me.mnu_fachbereit_manager, Me.MenuItem17, Me.mnu_datei_beenden})
         Me.menu_datei.Text = "Datei"
         '
         'mnu_datei_drucker
@@ -149,25 +149,25 @@ Partial Public Class FrmMain
         Me.mnu_schnittstellen.Text = "Schnittstellen"
         Me.mnu_schnittstellen.Visible = False
         '
-        'MenuItem8
+        'mnu_import
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem8, True)
-        Me.MenuItem8.Index = 2
-        Me.MenuItem8.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem10, Me.MenuItem12})
-        Me.MenuItem8.Text = "Importieren..."
-        Me.MenuItem8.Visible = False
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.mnu_import, True)
+        Me.mnu_import.Index = 2
+        Me.mnu_import.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_import_formulare, Me.mnu_import_textbausteine})
+        Me.mnu_import.Text = "Importieren..."
+        Me.mnu_import.Visible = False
         '
-        'MenuItem10
+        'mnu_import_formulare
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem10, True)
-        Me.MenuItem10.Index = 0
-        Me.MenuItem10.Text = "Formulare"
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.mnu_import_formulare, True)
+        Me.mnu_import_formulare.Index = 0
+        Me.mnu_import_formulare.Text = "Formulare"
         '
-        'MenuItem12
+        'mnu_import_textbausteine
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem12, True)
-        Me.MenuItem12.Index = 1
-        Me.MenuItem12.Text = "Textbausteine"
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.mnu_import_textbausteine, True)
+        Me.mnu_import_textbausteine.Index = 1
+        Me.mnu_import_textbausteine.Text = "Textbausteine"
         '
         'MenuItem3
         '
@@ -238,13 +238,13 @@ Partial Public Class FrmMain
         Me.mnu_db_restore.Index = 4
         Me.mnu_db_restore.Text = "Wiederherstellen"
         '
-        'MenuItem16
+        'mnu_stammdaten
         '
-        Me.DotNetMenuProvider1.SetDrawSpecial(Me.MenuItem16, True)
-        Me.MenuItem16.Index = 9
-        Me.MenuItem16.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_stammdaten_doctor, Me.mnu_stammdaten_patient, Me.mnu_benutzer_verwaltung})
-        Me.MenuItem16.Text = "Stammdaten.."
-        Me.MenuItem16.Visible = False
+        Me.DotNetMenuProvider1.SetDrawSpecial(Me.mnu_stammdaten, True)
+        Me.mnu_stammdaten.Index = 9
+        Me.mnu_stammdaten.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_stammdaten_doctor, Me.mnu_stammdaten_patient, Me.mnu_benutzer_verwaltung})
+        Me.mnu_stammdaten.Text = "Stammdaten.."
+        Me.mnu_stammdaten.Visible = False
         '
         'mnu_stammdaten_doctor
         '
@@ -653,7 +653,7 @@ Partial Public Class FrmMain
         'TreeView1
         '
         Me.TreeView1.BackColor = System.Drawing.SystemColors.Info
-        Me.TreeView1.ContextMenu = Me.ContextMenu1
+        Me.TreeView1.ContextMenu = Me.cmenu_tree
         Me.TreeView1.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TreeView1.HideSelection = False
         Me.TreeView1.HotTracking = True
@@ -665,9 +665,9 @@ Partial Public Class FrmMain
         Me.TreeView1.TabIndex = 1
         Me.TreeView1.Visible = False
         '
-        'ContextMenu1
+        'cmenu_tree
         '
-        Me.ContextMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cnt_schnellzugriffleiste})
+        Me.cmenu_tree.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cnt_schnellzugriffleiste})
         '
         'cnt_schnellzugriffleiste
         '
@@ -693,23 +693,23 @@ Partial Public Class FrmMain
         '
         Me.DotNetMenuProvider1.OwnerForm = Me
         '
-        'tb1_btn_open
+        'tb1_btn_new
         '
-        Me.tb1_btn_open.Enabled = False
-        Me.tb1_btn_open.ImageIndex = 0
-        Me.tb1_btn_open.Text = "Neu"
-        Me.tb1_btn_open.ToolTipText = "Neu"
+        Me.tb1_btn_new.Enabled = False
+        Me.tb1_btn_new.ImageIndex = 0
+        Me.tb1_btn_new.Text = "Neu"
+        Me.tb1_btn_new.ToolTipText = "Neu"
         '
         'tb1
         '
-        Me.tb1.Buttons.Add(Me.tb1_btn_open)
+        Me.tb1.Buttons.Add(Me.tb1_btn_new)
         Me.tb1.Buttons.Add(Me.tb1_btn_edit)
         Me.tb1.Buttons.Add(Me.tb1_btn_delete)
         Me.tb1.Buttons.Add(Me.tb1_btn_vorschau)
         Me.tb1.Buttons.Add(Me.tb1_btn_print)
         Me.tb1.Buttons.Add(Me.tb1_login)
         Me.tb1.Buttons.Add(Me.tb1_layout_save)
-        Me.tb1.Buttons.Add(Me.DotNetToolbarLabelItem1)
+        Me.tb1.Buttons.Add(Me.tb1_lbl_mandant)
         Me.tb1.Buttons.Add(Me.tb1_Mandant)
         Me.tb1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.tb1.ImageList = Me.tb_imagelist
@@ -759,10 +759,10 @@ Partial Public Class FrmMain
         Me.tb1_layout_save.ImageIndex = 5
         Me.tb1_layout_save.Text = "Grid Layout speichern"
         '
-        'DotNetToolbarLabelItem1
+        'tb1_lbl_mandant
         '
-        Me.DotNetToolbarLabelItem1.BeginGroup = True
-        Me.DotNetToolbarLabelItem1.Text = "Mandant"
+        Me.tb1_lbl_mandant.BeginGroup = True
+        Me.tb1_lbl_mandant.Text = "Mandant"
         '
         'tb1_Mandant
         '
@@ -779,27 +779,27 @@ Partial Public Class FrmMain
         Me.tb_imagelist.ImageStream = CType(resources.GetObject("tb_imagelist.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.tb_imagelist.TransparentColor = System.Drawing.Color.Transparent
         '
-        'Panel1
+        'pan_infotext
         '
-        Me.Panel1.Controls.Add(Me.Label1)
-        Me.Panel1.Dock = System.Windows.Forms.DockStyle.Top
-        Me.Panel1.Location = New System.Drawing.Point(0, 27)
-        Me.Panel1.Name = "Panel1"
-        Me.Panel1.Size = New System.Drawing.Size(784, 38)
-        Me.Panel1.TabIndex = 3
+        Me.pan_infotext.Controls.Add(Me.lbl_infotext)
+        Me.pan_infotext.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pan_infotext.Location = New System.Drawing.Point(0, 27)
+        Me.pan_infotext.Name = "pan_infotext"
+        Me.pan_infotext.Size = New System.Drawing.Size(784, 38)
+        Me.pan_infotext.TabIndex = 3
         '
-        'Label1
+        'lbl_infotext
         '
-        Me.Label1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.lbl_infotext.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Label1.BackColor = System.Drawing.SystemColors.ControlDark
-        Me.Label1.Font = New System.Drawing.Font("Arial", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label1.ForeColor = System.Drawing.Color.White
-        Me.Label1.Location = New System.Drawing.Point(0, 3)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(784, 32)
-        Me.Label1.TabIndex = 4
-        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.lbl_infotext.BackColor = System.Drawing.SystemColors.ControlDark
+        Me.lbl_infotext.Font = New System.Drawing.Font("Arial", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lbl_infotext.ForeColor = System.Drawing.Color.White
+        Me.lbl_infotext.Location = New System.Drawing.Point(0, 3)
+        Me.lbl_infotext.Name = "lbl_infotext"
+        Me.lbl_infotext.Size = New System.Drawing.Size(784, 32)
+        Me.lbl_infotext.TabIndex = 4
+        Me.lbl_infotext.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'ButtonBar1
         '
@@ -893,7 +893,7 @@ Partial Public Class FrmMain
         Me.Controls.Add(Me.TabControl1)
         Me.Controls.Add(Me.StatusBar1)
         Me.Controls.Add(Me.ButtonBar1)
-        Me.Controls.Add(Me.Panel1)
+        Me.Controls.Add(Me.pan_infotext)
         Me.Controls.Add(Me.tb1)
         Me.Controls.Add(Me.TreeView1)
         Me.Controls.Add(Me.datagrid)
@@ -905,7 +905,7 @@ Partial Public Class FrmMain
         Me.Text = "Dortebex Berichte 4"
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         CType(Me.datagrid, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.Panel1.ResumeLayout(False)
+        Me.pan_infotext.ResumeLayout(False)
         CType(Me.ButtonBar1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.TabControl1.ResumeLayout(False)
         Me.ResumeLayout(False)

@@ -2,7 +2,7 @@ Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents mnu_infotext As System.Windows.Forms.MenuItem
-    Friend WithEvents ContextMenu1 As System.Windows.Forms.ContextMenu
+    Friend WithEvents cmenu_tree As System.Windows.Forms.ContextMenu
     Friend WithEvents cnt_schnellzugriffleiste As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_new_formular As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem9 As System.Windows.Forms.MenuItem
@@ -21,11 +21,11 @@ Partial Public Class FrmMain
     Friend WithEvents mnu_formular_drucken As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_datei_drucker As System.Windows.Forms.MenuItem
     Friend WithEvents PrintDialog As System.Windows.Forms.PrintDialog
-    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem10 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_import As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_import_formulare As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_import_textbausteine As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_datei_beenden As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem16 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_stammdaten As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem17 As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_stammdaten_doctor As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_stammdaten_patient As System.Windows.Forms.MenuItem

@@ -128,7 +128,7 @@ Partial Public Class FrmMain
 
         Me.tb1_btn_delete.Enabled = True
         Me.tb1_btn_edit.Enabled = True
-        Me.tb1_btn_open.Enabled = True
+        Me.tb1_btn_new.Enabled = True
         Me.tb1_btn_vorschau.Enabled = True
         Me.tb1_btn_print.Enabled = True
 
@@ -215,11 +215,11 @@ Partial Public Class FrmMain
         Me.lbl_msg.Dock = DockStyle.Top
 
         ' The order sets the layout: WinForms docks from the last control in the collection to the
-        ' first, so tb1, Panel1 and the bars take their edges first. TreeView1 then splitter1 take
+        ' first, so tb1, pan_infotext and the bars take their edges first. TreeView1 then splitter1 take
         ' the left side, and datagrid, listed first, fills what remains.
         ' Mono keeps controls added again in place (.NET sends them to the back), so they are taken out first.
         Me.Controls.Clear() : Me.Controls.Add(Me.TabControl1)
-        Me.Controls.AddRange(New Control() {Me.datagrid, Me.lbl_msg, splitter1, Me.TreeView1, splitter2, Me.ButtonBar1, Me.StatusBar1, Me.Panel1, Me.tb1})
+        Me.Controls.AddRange(New Control() {Me.datagrid, Me.lbl_msg, splitter1, Me.TreeView1, splitter2, Me.ButtonBar1, Me.StatusBar1, Me.pan_infotext, Me.tb1})
 
 
     End Sub

@@ -15,11 +15,11 @@ Partial Public Class FrmMain
 
     Public Sub set_menu_items()
         Me.tb1.SuspendLayout()
-        Me.tb1_btn_open.Text = "Neu"
+        Me.tb1_btn_new.Text = "Neu"
         Me.tb1_btn_edit.Text = "Bearbeiten"
         Me.tb1_btn_delete.Text = "Löschen"
 
-        Me.tb1_btn_open.Enabled = True
+        Me.tb1_btn_new.Enabled = True
         Me.tb1_btn_edit.Enabled = True
         Me.tb1_btn_delete.Enabled = True
 
@@ -176,7 +176,7 @@ Partial Public Class FrmMain
                 Me.tb1_btn_vorschau.Enabled = False
                 Me.tb1_btn_print.Enabled = False
 
-                Me.tb1_btn_open.Enabled = True
+                Me.tb1_btn_new.Enabled = True
                 Me.tb1_btn_edit.Enabled = True
                 Me.tb1_btn_delete.Enabled = True
 
@@ -258,8 +258,8 @@ Partial Public Class FrmMain
         ' Builds the open button caption from the case above, e.g. "Neues" and "Formular" give
         ' "Neues Formular". A status matched by no case leaves both strings Nothing, and the
         ' caption becomes a single space.
-        Me.tb1_btn_open.ToolTipText = neu & " " & typ_name
-        Me.tb1_btn_open.Text = Me.tb1_btn_open.ToolTipText
+        Me.tb1_btn_new.ToolTipText = neu & " " & typ_name
+        Me.tb1_btn_new.Text = Me.tb1_btn_new.ToolTipText
 
         Me.tb1.ResumeLayout()
 
@@ -609,7 +609,7 @@ Partial Public Class FrmMain
 
     Private Sub mnu_infotext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_infotext.Click
         Me.mnu_infotext.Checked = Not Me.mnu_infotext.Checked
-        Me.Label1.Visible = Me.mnu_infotext.Checked
+        Me.lbl_infotext.Visible = Me.mnu_infotext.Checked
     End Sub
 
     '*************************************************************

@@ -219,8 +219,8 @@ Partial Public Class FrmMain
         End If
         ' FullPath "Formulare\ Favoriten" becomes "Formulare:  Favoriten", and the next line
         ' collapses the double space to "Formulare: Favoriten".
-        Label1.Text = Replace(current_node.FullPath, "\", ": ")
-        Label1.Text = Replace(Label1.Text, ":  ", ": ")
+        lbl_infotext.Text = Replace(current_node.FullPath, "\", ": ")
+        lbl_infotext.Text = Replace(lbl_infotext.Text, ":  ", ": ")
         ' Tags without the word "select" are IDs or empty strings, and they go to the info
         ' routines below instead of the grid.
         If InStr(1, LCase(current_node.Tag), "select") Then

@@ -23,9 +23,9 @@ Partial Public Class FrmMain
     Friend WithEvents DotNetMenuProvider1 As DotNetWidgets.DotNetMenuProvider
     Friend WithEvents tree_imagelist As System.Windows.Forms.ImageList
     Friend WithEvents tb1 As DotNetWidgets.DotNetToolbar
-    Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents tb1_btn_open As DotNetWidgets.DotNetToolbarButtonItem
+    Friend WithEvents pan_infotext As System.Windows.Forms.Panel
+    Friend WithEvents lbl_infotext As System.Windows.Forms.Label
+    Friend WithEvents tb1_btn_new As DotNetWidgets.DotNetToolbarButtonItem
     Friend WithEvents tb1_btn_edit As DotNetWidgets.DotNetToolbarButtonItem
     Friend WithEvents mnu_schnittstellen As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem7 As System.Windows.Forms.MenuItem
@@ -35,7 +35,7 @@ Partial Public Class FrmMain
     Friend WithEvents mnu_Ordnerliste As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
     Friend WithEvents mnu_OnlineSupporter As System.Windows.Forms.MenuItem
-    Friend WithEvents DotNetToolbarLabelItem1 As DotNetWidgets.DotNetToolbarLabelItem
+    Friend WithEvents tb1_lbl_mandant As DotNetWidgets.DotNetToolbarLabelItem
 
 #Region "Variablen"
     Private components As System.ComponentModel.IContainer

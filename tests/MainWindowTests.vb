@@ -132,7 +132,7 @@ Public Class MainWindowTests
         Assert.Equal(FrmMain.stat.patient, main.status)
         Assert.Equal(1, main.datagrid.RowCount)
         Assert.Equal("Muster", main.datagrid.GetRow(0).Cells("Name").Text)
-        Assert.Equal("Neuer Patient", main.tb1_btn_open.Text)
+        Assert.Equal("Neuer Patient", main.tb1_btn_new.Text)
         SelectNode("Mitarbeiter")
         Assert.Equal("Administrator", main.datagrid.GetRow(0).Cells("Kurzname").Text)
         Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
@@ -144,7 +144,7 @@ Public Class MainWindowTests
         WSS.BEN.BV = False
         SelectId(main.datagrid, 1)
         Using d As New DialogDriver(DialogDriver.Answer(DialogResult.OK))
-            main.tb1_btn_open.ToolItem.PerformClick()
+            main.tb1_btn_new.ToolItem.PerformClick()
             Assert.Equal("Benutzer bearbeiten", d.Titles(0))
         End Using
     End Sub
