@@ -14,33 +14,33 @@
     'Wird vom Windows Form-Designer benötigt.
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents lblMessage As System.Windows.Forms.Label
+    Friend WithEvents txtInput As System.Windows.Forms.TextBox
     Friend WithEvents btnOk As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Me.Label1 = New System.Windows.Forms.Label
-        Me.TextBox1 = New System.Windows.Forms.TextBox
+        Me.lblMessage = New System.Windows.Forms.Label
+        Me.txtInput = New System.Windows.Forms.TextBox
         Me.btnOk = New System.Windows.Forms.Button
         Me.btnCancel = New System.Windows.Forms.Button
         Me.SuspendLayout()
         '
-        'Label1
+        'lblMessage
         '
-        Me.Label1.Location = New System.Drawing.Point(8, 16)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(216, 80)
-        Me.Label1.TabIndex = 0
-        Me.Label1.Text = "Label1"
+        Me.lblMessage.Location = New System.Drawing.Point(8, 16)
+        Me.lblMessage.Name = "lblMessage"
+        Me.lblMessage.Size = New System.Drawing.Size(216, 80)
+        Me.lblMessage.TabIndex = 0
+        Me.lblMessage.Text = "Label1"
         '
-        'TextBox1
+        'txtInput
         '
-        Me.TextBox1.Location = New System.Drawing.Point(8, 128)
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.Size = New System.Drawing.Size(400, 20)
-        Me.TextBox1.TabIndex = 1
-        Me.TextBox1.Text = "TextBox1"
+        Me.txtInput.Location = New System.Drawing.Point(8, 128)
+        Me.txtInput.Name = "txtInput"
+        Me.txtInput.Size = New System.Drawing.Size(400, 20)
+        Me.txtInput.TabIndex = 1
+        Me.txtInput.Text = "TextBox1"
         '
         'btnOk
         '
@@ -64,8 +64,8 @@
         Me.ClientSize = New System.Drawing.Size(426, 164)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOk)
-        Me.Controls.Add(Me.TextBox1)
-        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.txtInput)
+        Me.Controls.Add(Me.lblMessage)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

@@ -20,7 +20,7 @@ Public Class MyInputBox
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         ' Only OK writes the result. Cancel leaves WSS.MyInputBoxRetstring unchanged, so callers
         ' read that value rather than DialogResult.
-        WSS.MyInputBoxRetstring = Me.TextBox1.Text
+        WSS.MyInputBoxRetstring = Me.txtInput.Text
         Me.Close()
     End Sub
 

@@ -348,9 +348,9 @@ Module WSS
     Public Function callMyInputBox(ByVal msg As String, ByVal title As String, ByVal name As String) As String
         MyInputBoxRetstring = ""
         Dim ibox As New MyInputBox
-        ibox.Label1.Text = msg
+        ibox.lblMessage.Text = msg
         ibox.Text = title
-        ibox.TextBox1.Text = name
+        ibox.txtInput.Text = name
         ibox.ShowDialog()
         ibox.Dispose()
         Return Trim(MyInputBoxRetstring)

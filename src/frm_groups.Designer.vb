@@ -18,7 +18,7 @@
     Friend WithEvents btn_cancel As System.Windows.Forms.Button
     Friend WithEvents datagrid As Janus.Windows.GridEX.GridEX
     Friend WithEvents btn_new As System.Windows.Forms.Button
-    Friend WithEvents brn_edit As System.Windows.Forms.Button
+    Friend WithEvents btn_edit As System.Windows.Forms.Button
     Friend WithEvents btn_delete As System.Windows.Forms.Button
 
     'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
@@ -30,7 +30,7 @@
         Me.btn_cancel = New System.Windows.Forms.Button
         Me.datagrid = New Janus.Windows.GridEX.GridEX
         Me.btn_new = New System.Windows.Forms.Button
-        Me.brn_edit = New System.Windows.Forms.Button
+        Me.btn_edit = New System.Windows.Forms.Button
         Me.btn_delete = New System.Windows.Forms.Button
         CType(Me.datagrid, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -72,13 +72,13 @@
         Me.btn_new.TabIndex = 18
         Me.btn_new.Text = "Neu"
         '
-        'brn_edit
+        'btn_edit
         '
-        Me.brn_edit.Location = New System.Drawing.Point(96, 240)
-        Me.brn_edit.Name = "brn_edit"
-        Me.brn_edit.Size = New System.Drawing.Size(80, 24)
-        Me.brn_edit.TabIndex = 19
-        Me.brn_edit.Text = "Bearbeiten"
+        Me.btn_edit.Location = New System.Drawing.Point(96, 240)
+        Me.btn_edit.Name = "btn_edit"
+        Me.btn_edit.Size = New System.Drawing.Size(80, 24)
+        Me.btn_edit.TabIndex = 19
+        Me.btn_edit.Text = "Bearbeiten"
         '
         'btn_delete
         '
@@ -94,7 +94,7 @@
         Me.CancelButton = Me.btn_cancel
         Me.ClientSize = New System.Drawing.Size(554, 271)
         Me.Controls.Add(Me.btn_delete)
-        Me.Controls.Add(Me.brn_edit)
+        Me.Controls.Add(Me.btn_edit)
         Me.Controls.Add(Me.btn_new)
         Me.Controls.Add(Me.datagrid)
         Me.Controls.Add(Me.btn_cancel)

@@ -186,7 +186,7 @@ Public Class frm_groups
 
     End Sub
 
-    Private Sub brn_edit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles brn_edit.Click
+    Private Sub btn_edit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_edit.Click
 
         edit_group()
 

@@ -516,9 +516,9 @@ Add:
         Dim x As New MyInputBox
         Dim res As String
         With x
-            .Label1.Text = msg
+            .lblMessage.Text = msg
             .Text = title
-            .TextBox1.Text = name
+            .txtInput.Text = name
             .ShowDialog()
             .Dispose()
         End With

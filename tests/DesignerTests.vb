@@ -50,7 +50,7 @@ Public Class DesignerTests
     ''' <summary>Types title into the input box and presses OK.</summary>
     Private Shared Function Title(ByVal text As String) As Action(Of Form)
         Return Sub(f As Form)
-                   f.Controls.Find("TextBox1", True)(0).Text = text
+                   f.Controls.Find("txtInput", True)(0).Text = text
                    CType(f.Controls.Find("btnOk", True)(0), Button).PerformClick()
                End Sub
     End Function

@@ -93,7 +93,7 @@ Public Class MasterDataTests
                                         f.Controls("DESCRIPTION").Text = "Herz"
                                         Click(f, "cmd_ok")
                                     End Sub)
-            main.tb1_btn_open.ToolItem.PerformClick()
+            main.tb1_btn_new.ToolItem.PerformClick()
         End Using
         Dim id As Integer = CInt(Sql("select ID from T_FACHBEREIT where TITLE = 'Kardiologie'"))
         Assert.True(id > 1)
@@ -208,7 +208,7 @@ Public Class MasterDataTests
         Dim frm As frm_groups = Open(New frm_groups)
         For Each name As String In New String() {"Befunde", "Briefe"}
             Using d As New DialogDriver(Sub(f As Form)
-                                            f.Controls("TextBox1").Text = name
+                                            f.Controls("txtInput").Text = name
                                             Click(f, "btnOk")
                                         End Sub)
                 Click(frm, "btn_new")
@@ -217,11 +217,11 @@ Public Class MasterDataTests
         Dim id As Integer = CInt(Sql("select ID from T_DESCGROUP where DESC_GROUP = 'Befunde'"))
 
         Using d As New DialogDriver(Sub(f As Form)
-                                        f.Controls("TextBox1").Text = "Befundberichte"
+                                        f.Controls("txtInput").Text = "Befundberichte"
                                         Click(f, "btnOk")
                                     End Sub)
             SelectId(frm.datagrid, id)
-            Click(frm, "brn_edit")
+            Click(frm, "btn_edit")
         End Using
         Assert.Equal("Befundberichte", Sql("select DESC_GROUP from T_DESCGROUP where ID = @p0", id))
 
