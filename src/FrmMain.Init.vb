@@ -142,7 +142,7 @@ Partial Public Class FrmMain
 
     Public Sub init_treeview()
         Try
-            Dim lastSelectet_item As String
+            Dim lastSelected_item As String
             Dim tn As TreeNode
             If TreeView1.SelectedNode IsNot Nothing Then
                 tn = TreeView1.SelectedNode
@@ -151,7 +151,7 @@ Partial Public Class FrmMain
                 Loop
                 ' Only the root node's path is kept, because after the rebuild only top-level
                 ' nodes are searched to restore the selection.
-                lastSelectet_item = tn.FullPath
+                lastSelected_item = tn.FullPath
             End If
 
 
@@ -172,11 +172,11 @@ Partial Public Class FrmMain
             WSS.WSC.CR_ID = 0
             WSS.WSC.BID = 0
 
-            ' If nothing was selected, lastSelectet_item stays Nothing, which VB compares equal to
+            ' If nothing was selected, lastSelected_item stays Nothing, which VB compares equal to
             ' "", so no node is reselected.
-            If lastSelectet_item <> "" Then
+            If lastSelected_item <> "" Then
                 For Each tn In TreeView1.Nodes
-                    If tn.FullPath = lastSelectet_item Then
+                    If tn.FullPath = lastSelected_item Then
                         TreeView1.SelectedNode = tn
                         TreeView1.SelectedNode.Expand()
                         Exit For

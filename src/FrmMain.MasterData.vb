@@ -19,10 +19,10 @@ Partial Public Class FrmMain
     ''' still used by a report are kept, and the administrator user is never deleted.
     ''' </summary>
     Sub stammdaten_delete()
-        Dim myCounter2 As Integer = 0
+        Dim deleted_count As Integer = 0
         Dim del_string, del_user_str As String
 
-        Dim msgstring As String
+        Dim row_kurzname As String
         Dim msg2 As String
         Dim table, MessageString, MessageStringPlur, MessageStringSing As String
         Select Case status
@@ -85,10 +85,10 @@ Partial Public Class FrmMain
             If status = stat.mitarbeiter Then
 
 
-                msgstring = LCase(item.GetRow.Cells("kurzname").Text)
+                row_kurzname = LCase(item.GetRow.Cells("kurzname").Text)
 
 
-                If msgstring <> "administrator" Then
+                If row_kurzname <> "administrator" Then
                     id_str.Append(item.GetRow.Cells(0).Text + ",")
                 Else
                     user_count -= 1
@@ -110,7 +110,7 @@ Partial Public Class FrmMain
                             MessageBox.Show("Der Empfänger """ + item.GetRow.Cells(3).Text + ", " + item.GetRow.Cells(4).Text + """ darf nicht gelöscht werden, da er in einem Bericht verwendet wird.", "Empfänger löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Else
                             id_str.Append(item.GetRow.Cells(0).Text + ",")
-                            myCounter2 += 1
+                            deleted_count += 1
                         End If
                     Case "T_PATIENTS"
 
@@ -125,11 +125,11 @@ Partial Public Class FrmMain
                             MessageBox.Show("Der Patient """ + item.GetRow.Cells(3).Text + ", " + item.GetRow.Cells(4).Text + """ darf nicht gelöscht werden, da er in einem Bericht verwendet wird.", "Patient löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Else
                             id_str.Append(item.GetRow.Cells(0).Text + ",")
-                            myCounter2 += 1
+                            deleted_count += 1
                         End If
                     Case Else
                         id_str.Append(item.GetRow.Cells(0).Text + ",")
-                        myCounter2 += 1
+                        deleted_count += 1
                 End Select
             End If
         Next
@@ -163,11 +163,11 @@ Partial Public Class FrmMain
             sql_cmd(del_user_str, False)
         End If
 
-        ' The summary appears only for a multi-selection. myCounter2 is never increased for
+        ' The summary appears only for a multi-selection. deleted_count is never increased for
         ' employees, so no count is shown for them.
         If user_count > 1 Then
-            If myCounter2 = 1 Then MessageBox.Show("Es wurde " + myCounter2.ToString + " " + MessageStringSing + " gelöscht.", "Löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            If myCounter2 > 1 Then MessageBox.Show("Es wurden " + myCounter2.ToString + " " + MessageStringPlur + " gelöscht.", "Löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If deleted_count = 1 Then MessageBox.Show("Es wurde " + deleted_count.ToString + " " + MessageStringSing + " gelöscht.", "Löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If deleted_count > 1 Then MessageBox.Show("Es wurden " + deleted_count.ToString + " " + MessageStringPlur + " gelöscht.", "Löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
     End Sub
@@ -319,7 +319,7 @@ Partial Public Class FrmMain
             If Not status_changed And Me.pan_berichte.Tag = 1 Then
 
                 '****************************** bericht status ändern **********************************
-                If WSC.status < 4 Then
+                If WSC.status < ber_status_max Then
                     bericht_updated += do_change_status(bs)
                     status_changed = True
                 Else
