@@ -131,7 +131,7 @@ Partial Public Class FrmMain
             ' only if the grid pass did not run.
             If datagrid.SelectedItems.Count > 0 AndAlso pan_formular.Tag = 0 Then
                 For Each sel_row As Object In datagrid.SelectedItems
-                    ' The grid must keep the name in column 0 and the name in column 1.
+                    ' The grid must keep the ID in column 0 and the name in column 1.
                     ' Non-numeric text in column 0 fails the Integer conversion and ends in the
                     ' Catch.
                     form_name = sel_row.GetRow.Cells(1).Text    ' obligatorisch! s.u.

@@ -514,7 +514,7 @@ Partial Public Class FrmMain
 #Region "row styles"
     Public Sub create_rowstyle()
         Dim i As Integer
-        For i = 1 To 4
+        For i = 1 To ber_status_max
             ' Style i takes the back color of root-table column i, so the grid needs columns 1 to
             ' 4, and rowstyle must already hold index 4. Index 0 is never filled here.
             Me.rowstyle(i) = New Janus.Windows.GridEX.GridEXFormatStyle

@@ -254,12 +254,10 @@ Partial Public Class FrmMain
 
         set_menu_items()
 
-        Dim layout_name As String
-        layout_name = get_status_name()
 
 
         ' Runs after the grid is refilled, and the layout name follows the current status.
-        WSS.load_grid_layout(datagrid, layout_name)
+        WSS.load_grid_layout(datagrid, get_status_name())
         datagrid.BuiltInTexts(GridEXBuiltInText.GroupByBoxInfo) = "Spaltenüberschrift hierhin ziehen, um nach dieser Spalte zu gruppieren"
     End Sub
     Sub check_rights()

@@ -42,7 +42,7 @@ Partial Public Class FrmMain
 
     Dim loaded_layout As New StringBuilder()
     Dim loading As Boolean = True
-    Dim als_vorlage As Boolean                          'hilfsvariable fr speichern vorlage
+    Dim als_vorlage As Boolean                          'hilfsvariable für speichern vorlage
     Dim da As New OleDb.OleDbDataAdapter                'daten adapter um datenbanksverbindung aufzubauen
     Dim ds_berichte As New DataSet
     Dim ds_formular As New DataSet
@@ -78,7 +78,7 @@ Partial Public Class FrmMain
     ''' VB gives the upper bound here, so this holds six styles, indexes 0 to 5.
     ''' </summary>
     Dim rowstyle(5) As Janus.Windows.GridEX.GridEXFormatStyle
-    Dim flag As Boolean                                 'hilfsflag um gleichen eintrag anzuhken / nur fr berichte
+    Dim flag As Boolean                                 'hilfsflag um gleichen eintrag anzuhaken / nur für berichte
     Dim treeLastIndex As New Collections.Hashtable
 #End Region
 
