@@ -2,7 +2,7 @@
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents cmd_new As System.Windows.Forms.Button
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lbl_message As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents cmd_old As System.Windows.Forms.Button
@@ -26,7 +26,7 @@
     'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.cmd_new = New System.Windows.Forms.Button
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.lbl_message = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label
         Me.cmd_old = New System.Windows.Forms.Button
@@ -42,13 +42,13 @@
         Me.cmd_new.TabIndex = 0
         Me.cmd_new.Text = "Neue Version verwenden"
         '
-        'Label1
+        'lbl_message
         '
-        Me.Label1.Location = New System.Drawing.Point(8, 8)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(416, 24)
-        Me.Label1.TabIndex = 1
-        Me.Label1.Text = "Label1"
+        Me.lbl_message.Location = New System.Drawing.Point(8, 8)
+        Me.lbl_message.Name = "lbl_message"
+        Me.lbl_message.Size = New System.Drawing.Size(416, 24)
+        Me.lbl_message.TabIndex = 1
+        Me.lbl_message.Text = "Label1"
         '
         'Label2
         '
@@ -101,7 +101,7 @@
         Me.Controls.Add(Me.cmd_old)
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.Label2)
-        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.lbl_message)
         Me.Controls.Add(Me.cmd_new)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False

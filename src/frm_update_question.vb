@@ -5,7 +5,7 @@
 Public Class frm_update_question
 
     Private Sub frm_update_question_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Label1.Text = "Von Formular " & cls_update.formular_name & " ist eine neue Version verfügbar." & vbLf & vbCr
+        lbl_message.Text = "Von Formular " & cls_update.formular_name & " ist eine neue Version verfügbar." & vbLf & vbCr
     End Sub
 
     Private Sub cmd_new_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_new.Click
