@@ -17,7 +17,7 @@ Public Class frm_select
     ''' <summary>
     ''' Text boxes from create_fields, keyed by column name so fill_fields can find them.
     ''' </summary>
-    Dim ht As New Collection
+    Dim field_boxes As New Collection
 
     Private Sub frm_select_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Any connection string set before the form loads is replaced here.
@@ -248,7 +248,7 @@ Public Class frm_select
                     tx.Top = ctr1
                     tx.Width = 250
                     Container.Controls.Add(tx)
-                    ht.Add(tx, tx.Name)
+                    field_boxes.Add(tx, tx.Name)
                     ctr1 = ctr1 + ctr2
                 Next
 
@@ -275,17 +275,17 @@ Public Class frm_select
         Try
 
 
-            ' 0 means no record. An empty ht means create_fields has not built any boxes.
+            ' 0 means no record. An empty field_boxes means create_fields has not built any boxes.
             If id = 0 Then Exit Sub
             'added 09.09.2004
-            If ht.Count = 0 Then Exit Sub
+            If field_boxes.Count = 0 Then Exit Sub
 
             get_id = sql & " where id = " & id
             wrk = db_functions.sql_query(get_id, wrk)
             Do While wrk.Read()
                 For fp = 1 To (wrk.FieldCount() - 1)
                     Dim tx As TextBox
-                    tx = ht(wrk.GetName(fp))
+                    tx = field_boxes(wrk.GetName(fp))
                     tx.Text = (wrk.GetValue(fp))
                 Next
             Loop
