@@ -258,11 +258,11 @@ Partial Public Class FrmMain
     ''' </summary>
     Sub change_status(ByVal bs As Integer)
         Dim CR_ID As Integer
-        Dim act_row As Integer
+        Dim act_id As Integer
         Dim status_nr As String = Nothing
         Dim bericht_updated As Integer = 0
         Dim status_changed As Boolean
-        Dim del_row As Integer
+        Dim row_count As Integer
         Try
 
             If status = stat.formular Then
@@ -283,8 +283,8 @@ Partial Public Class FrmMain
 
             ' The first selected ID and the row count are taken before any update, so
             ' extra_refresh can restore the position afterwards; without a selection it stays 0.
-            If datagrid.SelectedItems.Count > 0 Then act_row = datagrid.SelectedItems(0).GetRow.Cells(0).Value
-            del_row = datagrid.RowCount
+            If datagrid.SelectedItems.Count > 0 Then act_id = datagrid.SelectedItems(0).GetRow.Cells(0).Value
+            row_count = datagrid.RowCount
             If datagrid.Visible = True Then
                 If datagrid.SelectedItems.Count > 0 Then
                     ' The first pass only checks that all selected reports share one status. A
@@ -332,7 +332,7 @@ Partial Public Class FrmMain
             If Not status_changed Then
                 MsgBox("Bitte wahlen Sie einen Bericht", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
             End If
-            extra_refresh(1, act_row, del_row)
+            extra_refresh(1, act_id, row_count)
 
 
 

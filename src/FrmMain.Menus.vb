@@ -388,7 +388,7 @@ Partial Public Class FrmMain
     End Sub
 
     Public Sub save_settings()
-        Dim neu As Janus.Windows.ButtonBar.ButtonBarItem
+        Dim bar_item As Janus.Windows.ButtonBar.ButtonBarItem
         Dim group As Janus.Windows.ButtonBar.ButtonBarGroup
         Try
             If Me.butbar_changed Then
@@ -397,11 +397,11 @@ Partial Public Class FrmMain
                 ' butbar_changed is set.
                 db_functions.sql_cmd("delete from T_SETTINGS WHERE USERID = " & WSS.BEN.ID, False)
                 For Each group In Me.ButtonBar1.Groups
-                    For Each neu In group.Items
+                    For Each bar_item In group.Items
                         ' Items with an empty Tag are not saved, so they are gone after the next
                         ' load_settings.
-                        If neu.Tag <> "" Then
-                            Me.save_zugriff(neu.Text, neu.Tag, neu.SmallImageIndex)
+                        If bar_item.Tag <> "" Then
+                            Me.save_zugriff(bar_item.Text, bar_item.Tag, bar_item.SmallImageIndex)
                         End If
                     Next
                 Next
@@ -542,7 +542,7 @@ Partial Public Class FrmMain
 #End Region
 
     Private Sub expand_node(ByRef Tree As TreeView, ByVal fullpath As String)
-        Dim neu As String
+        Dim status_name As String
         Dim Node As TreeNode
 
 
@@ -552,10 +552,10 @@ Partial Public Class FrmMain
             Me.scan_node(Node, Tree, fullpath)
         Next
 
-        neu = Me.get_status_name()
+        status_name = Me.get_status_name()
         ' Puts the grid back on the row last stored for this view, but only if one was stored.
-        If Me.treeLastIndex.ContainsKey(neu) Then
-            Me.datagrid.MoveTo(Me.treeLastIndex(neu))
+        If Me.treeLastIndex.ContainsKey(status_name) Then
+            Me.datagrid.MoveTo(Me.treeLastIndex(status_name))
 
         End If
     End Sub
