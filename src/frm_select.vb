@@ -267,7 +267,7 @@ Public Class frm_select
     ''' created in create_fields.
     ''' </summary>
     Sub fill_fields(ByVal id)
-        Dim get_id As String
+        Dim sql_by_id As String
         Dim wrk As OleDbDataReader
         Dim fp As Integer
         Dim ctr2 = 100
@@ -280,8 +280,8 @@ Public Class frm_select
             'added 09.09.2004
             If field_boxes.Count = 0 Then Exit Sub
 
-            get_id = sql & " where id = " & id
-            wrk = db_functions.sql_query(get_id, wrk)
+            sql_by_id = sql & " where id = " & id
+            wrk = db_functions.sql_query(sql_by_id, wrk)
             Do While wrk.Read()
                 For fp = 1 To (wrk.FieldCount() - 1)
                     Dim tx As TextBox
@@ -292,7 +292,7 @@ Public Class frm_select
             wrk.Close()
 
         Catch ex As Exception
-            MsgBox(get_id & Chr(13) & ex.Message & Chr(13) & ex.StackTrace, MsgBoxStyle.Exclamation, _
+            MsgBox(sql_by_id & Chr(13) & ex.Message & Chr(13) & ex.StackTrace, MsgBoxStyle.Exclamation, _
                 "Fehler: frm_select: fill fields")
         End Try
     End Sub
@@ -343,7 +343,7 @@ Public Class frm_select
         Dim counter As Integer
         Dim docID As String
         Dim patID As String
-        Dim index As Integer
+        Dim sel_count As Integer
 
         Dim builder As StringBuilder = New StringBuilder()
         ' This local sql hides the form's sql, so grid_refresh still reloads with the list query.
@@ -361,7 +361,7 @@ Public Class frm_select
                     memo_id = datagrid.SelectedItems.Item(0).GetRow().Cells(0).Value
                 End If
             End If
-            index = datagrid.SelectedItems.Count
+            sel_count = datagrid.SelectedItems.Count
 
             If datagrid.SelectedItems.Count > 0 Then
                 For Each a As Object In datagrid.SelectedItems
@@ -402,7 +402,7 @@ Public Class frm_select
                     End If
                     ' The count is shown only when several rows were selected. It can be lower
                     ' than the selection when used records were skipped.
-                    If index > 1 Then
+                    If sel_count > 1 Then
                         If counter = 1 Then MessageBox.Show("Es wurde " & counter & " Eintrag gelöscht.", "Löschen", 0, MessageBoxIcon.Information)
                         If counter > 1 Then MessageBox.Show("Es wurden " & counter & " Einträge gelöscht.", "Löschen", 0, MessageBoxIcon.Information)
                     End If
