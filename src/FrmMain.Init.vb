@@ -1,5 +1,4 @@
 Imports System.io
-Imports ActiveReports.Viewer
 Imports word = Microsoft.Office.Interop.Word
 
 Partial Public Class FrmMain
@@ -129,7 +128,7 @@ Partial Public Class FrmMain
 
         Me.tb1_btn_delete.Enabled = True
         Me.tb1_btn_edit.Enabled = True
-        Me.tb1_btn_open.Enabled = True
+        Me.tb1_btn_new.Enabled = True
         Me.tb1_btn_vorschau.Enabled = True
         Me.tb1_btn_print.Enabled = True
 
@@ -143,7 +142,7 @@ Partial Public Class FrmMain
 
     Public Sub init_treeview()
         Try
-            Dim lastSelectet_item As String
+            Dim lastSelected_item As String
             Dim tn As TreeNode
             If TreeView1.SelectedNode IsNot Nothing Then
                 tn = TreeView1.SelectedNode
@@ -152,7 +151,7 @@ Partial Public Class FrmMain
                 Loop
                 ' Only the root node's path is kept, because after the rebuild only top-level
                 ' nodes are searched to restore the selection.
-                lastSelectet_item = tn.FullPath
+                lastSelected_item = tn.FullPath
             End If
 
 
@@ -173,11 +172,11 @@ Partial Public Class FrmMain
             WSS.WSC.CR_ID = 0
             WSS.WSC.BID = 0
 
-            ' If nothing was selected, lastSelectet_item stays Nothing, which VB compares equal to
+            ' If nothing was selected, lastSelected_item stays Nothing, which VB compares equal to
             ' "", so no node is reselected.
-            If lastSelectet_item <> "" Then
+            If lastSelected_item <> "" Then
                 For Each tn In TreeView1.Nodes
-                    If tn.FullPath = lastSelectet_item Then
+                    If tn.FullPath = lastSelected_item Then
                         TreeView1.SelectedNode = tn
                         TreeView1.SelectedNode.Expand()
                         Exit For
@@ -216,11 +215,11 @@ Partial Public Class FrmMain
         Me.lbl_msg.Dock = DockStyle.Top
 
         ' The order sets the layout: WinForms docks from the last control in the collection to the
-        ' first, so tb1, Panel1 and the bars take their edges first. TreeView1 then splitter1 take
+        ' first, so tb1, pan_infotext and the bars take their edges first. TreeView1 then splitter1 take
         ' the left side, and datagrid, listed first, fills what remains.
         ' Mono keeps controls added again in place (.NET sends them to the back), so they are taken out first.
         Me.Controls.Clear() : Me.Controls.Add(Me.TabControl1)
-        Me.Controls.AddRange(New Control() {Me.datagrid, Me.lbl_msg, splitter1, Me.TreeView1, splitter2, Me.ButtonBar1, Me.StatusBar1, Me.Panel1, Me.tb1})
+        Me.Controls.AddRange(New Control() {Me.datagrid, Me.lbl_msg, splitter1, Me.TreeView1, splitter2, Me.ButtonBar1, Me.StatusBar1, Me.pan_infotext, Me.tb1})
 
 
     End Sub

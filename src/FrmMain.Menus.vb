@@ -1,11 +1,7 @@
-Imports com.ms.win32
 Imports System.Runtime.InteropServices
-Imports ActiveReports.Export.Pdf
 Imports System.Resources
 Imports System.Data.OleDb
-Imports SYNONIX.DB_Functions
 Imports Microsoft.Office.Interop
-Imports SYNONIX.SYNONIXUtility
 
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form
@@ -19,11 +15,11 @@ Partial Public Class FrmMain
 
     Public Sub set_menu_items()
         Me.tb1.SuspendLayout()
-        Me.tb1_btn_open.Text = "Neu"
+        Me.tb1_btn_new.Text = "Neu"
         Me.tb1_btn_edit.Text = "Bearbeiten"
         Me.tb1_btn_delete.Text = "Löschen"
 
-        Me.tb1_btn_open.Enabled = True
+        Me.tb1_btn_new.Enabled = True
         Me.tb1_btn_edit.Enabled = True
         Me.tb1_btn_delete.Enabled = True
 
@@ -180,7 +176,7 @@ Partial Public Class FrmMain
                 Me.tb1_btn_vorschau.Enabled = False
                 Me.tb1_btn_print.Enabled = False
 
-                Me.tb1_btn_open.Enabled = True
+                Me.tb1_btn_new.Enabled = True
                 Me.tb1_btn_edit.Enabled = True
                 Me.tb1_btn_delete.Enabled = True
 
@@ -262,8 +258,8 @@ Partial Public Class FrmMain
         ' Builds the open button caption from the case above, e.g. "Neues" and "Formular" give
         ' "Neues Formular". A status matched by no case leaves both strings Nothing, and the
         ' caption becomes a single space.
-        Me.tb1_btn_open.ToolTipText = neu & " " & typ_name
-        Me.tb1_btn_open.Text = Me.tb1_btn_open.ToolTipText
+        Me.tb1_btn_new.ToolTipText = neu & " " & typ_name
+        Me.tb1_btn_new.Text = Me.tb1_btn_new.ToolTipText
 
         Me.tb1.ResumeLayout()
 
@@ -392,7 +388,7 @@ Partial Public Class FrmMain
     End Sub
 
     Public Sub save_settings()
-        Dim neu As Janus.Windows.ButtonBar.ButtonBarItem
+        Dim bar_item As Janus.Windows.ButtonBar.ButtonBarItem
         Dim group As Janus.Windows.ButtonBar.ButtonBarGroup
         Try
             If Me.butbar_changed Then
@@ -401,11 +397,11 @@ Partial Public Class FrmMain
                 ' butbar_changed is set.
                 db_functions.sql_cmd("delete from T_SETTINGS WHERE USERID = " & WSS.BEN.ID, False)
                 For Each group In Me.ButtonBar1.Groups
-                    For Each neu In group.Items
+                    For Each bar_item In group.Items
                         ' Items with an empty Tag are not saved, so they are gone after the next
                         ' load_settings.
-                        If neu.Tag <> "" Then
-                            Me.save_zugriff(neu.Text, neu.Tag, neu.SmallImageIndex)
+                        If bar_item.Tag <> "" Then
+                            Me.save_zugriff(bar_item.Text, bar_item.Tag, bar_item.SmallImageIndex)
                         End If
                     Next
                 Next
@@ -518,7 +514,7 @@ Partial Public Class FrmMain
 #Region "row styles"
     Public Sub create_rowstyle()
         Dim i As Integer
-        For i = 1 To 4
+        For i = 1 To ber_status_max
             ' Style i takes the back color of root-table column i, so the grid needs columns 1 to
             ' 4, and rowstyle must already hold index 4. Index 0 is never filled here.
             Me.rowstyle(i) = New Janus.Windows.GridEX.GridEXFormatStyle
@@ -546,7 +542,7 @@ Partial Public Class FrmMain
 #End Region
 
     Private Sub expand_node(ByRef Tree As TreeView, ByVal fullpath As String)
-        Dim neu As String
+        Dim status_name As String
         Dim Node As TreeNode
 
 
@@ -556,10 +552,10 @@ Partial Public Class FrmMain
             Me.scan_node(Node, Tree, fullpath)
         Next
 
-        neu = Me.get_status_name()
+        status_name = Me.get_status_name()
         ' Puts the grid back on the row last stored for this view, but only if one was stored.
-        If Me.treeLastIndex.ContainsKey(neu) Then
-            Me.datagrid.MoveTo(Me.treeLastIndex(neu))
+        If Me.treeLastIndex.ContainsKey(status_name) Then
+            Me.datagrid.MoveTo(Me.treeLastIndex(status_name))
 
         End If
     End Sub
@@ -613,7 +609,7 @@ Partial Public Class FrmMain
 
     Private Sub mnu_infotext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_infotext.Click
         Me.mnu_infotext.Checked = Not Me.mnu_infotext.Checked
-        Me.Label1.Visible = Me.mnu_infotext.Checked
+        Me.lbl_infotext.Visible = Me.mnu_infotext.Checked
     End Sub
 
     '*************************************************************

@@ -3,15 +3,6 @@ Imports System.Data.OleDb
 Imports System.Windows.Forms
 Imports System.Drawing
 Imports Janus.Windows.GridEX
-Imports enums
-Imports system_management
-Imports db_functions
-Imports WSS.BEN
-Imports WSS.WSC
-Imports settings
-Imports mail_functions
-Imports EndUserDesigner.My.Resources
-Imports word_functions
 #End Region
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form
@@ -28,10 +19,10 @@ Partial Public Class FrmMain
     ''' still used by a report are kept, and the administrator user is never deleted.
     ''' </summary>
     Sub stammdaten_delete()
-        Dim myCounter2 As Integer = 0
+        Dim deleted_count As Integer = 0
         Dim del_string, del_user_str As String
 
-        Dim msgstring As String
+        Dim row_kurzname As String
         Dim msg2 As String
         Dim table, MessageString, MessageStringPlur, MessageStringSing As String
         Select Case status
@@ -94,10 +85,10 @@ Partial Public Class FrmMain
             If status = stat.mitarbeiter Then
 
 
-                msgstring = LCase(item.GetRow.Cells("kurzname").Text)
+                row_kurzname = LCase(item.GetRow.Cells("kurzname").Text)
 
 
-                If msgstring <> "administrator" Then
+                If row_kurzname <> "administrator" Then
                     id_str.Append(item.GetRow.Cells(0).Text + ",")
                 Else
                     user_count -= 1
@@ -119,7 +110,7 @@ Partial Public Class FrmMain
                             MessageBox.Show("Der Empfänger """ + item.GetRow.Cells(3).Text + ", " + item.GetRow.Cells(4).Text + """ darf nicht gelöscht werden, da er in einem Bericht verwendet wird.", "Empfänger löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Else
                             id_str.Append(item.GetRow.Cells(0).Text + ",")
-                            myCounter2 += 1
+                            deleted_count += 1
                         End If
                     Case "T_PATIENTS"
 
@@ -134,11 +125,11 @@ Partial Public Class FrmMain
                             MessageBox.Show("Der Patient """ + item.GetRow.Cells(3).Text + ", " + item.GetRow.Cells(4).Text + """ darf nicht gelöscht werden, da er in einem Bericht verwendet wird.", "Patient löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Else
                             id_str.Append(item.GetRow.Cells(0).Text + ",")
-                            myCounter2 += 1
+                            deleted_count += 1
                         End If
                     Case Else
                         id_str.Append(item.GetRow.Cells(0).Text + ",")
-                        myCounter2 += 1
+                        deleted_count += 1
                 End Select
             End If
         Next
@@ -172,11 +163,11 @@ Partial Public Class FrmMain
             sql_cmd(del_user_str, False)
         End If
 
-        ' The summary appears only for a multi-selection. myCounter2 is never increased for
+        ' The summary appears only for a multi-selection. deleted_count is never increased for
         ' employees, so no count is shown for them.
         If user_count > 1 Then
-            If myCounter2 = 1 Then MessageBox.Show("Es wurde " + myCounter2.ToString + " " + MessageStringSing + " gelöscht.", "Löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            If myCounter2 > 1 Then MessageBox.Show("Es wurden " + myCounter2.ToString + " " + MessageStringPlur + " gelöscht.", "Löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If deleted_count = 1 Then MessageBox.Show("Es wurde " + deleted_count.ToString + " " + MessageStringSing + " gelöscht.", "Löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If deleted_count > 1 Then MessageBox.Show("Es wurden " + deleted_count.ToString + " " + MessageStringPlur + " gelöscht.", "Löschen", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
     End Sub
@@ -267,11 +258,11 @@ Partial Public Class FrmMain
     ''' </summary>
     Sub change_status(ByVal bs As Integer)
         Dim CR_ID As Integer
-        Dim act_row As Integer
+        Dim act_id As Integer
         Dim status_nr As String = Nothing
         Dim bericht_updated As Integer = 0
         Dim status_changed As Boolean
-        Dim del_row As Integer
+        Dim row_count As Integer
         Try
 
             If status = stat.formular Then
@@ -292,8 +283,8 @@ Partial Public Class FrmMain
 
             ' The first selected ID and the row count are taken before any update, so
             ' extra_refresh can restore the position afterwards; without a selection it stays 0.
-            If datagrid.SelectedItems.Count > 0 Then act_row = datagrid.SelectedItems(0).GetRow.Cells(0).Value
-            del_row = datagrid.RowCount
+            If datagrid.SelectedItems.Count > 0 Then act_id = datagrid.SelectedItems(0).GetRow.Cells(0).Value
+            row_count = datagrid.RowCount
             If datagrid.Visible = True Then
                 If datagrid.SelectedItems.Count > 0 Then
                     ' The first pass only checks that all selected reports share one status. A
@@ -328,7 +319,7 @@ Partial Public Class FrmMain
             If Not status_changed And Me.pan_berichte.Tag = 1 Then
 
                 '****************************** bericht status ändern **********************************
-                If WSC.status < 4 Then
+                If WSC.status < ber_status_max Then
                     bericht_updated += do_change_status(bs)
                     status_changed = True
                 Else
@@ -341,7 +332,7 @@ Partial Public Class FrmMain
             If Not status_changed Then
                 MsgBox("Bitte wahlen Sie einen Bericht", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
             End If
-            extra_refresh(1, act_row, del_row)
+            extra_refresh(1, act_id, row_count)
 
 
 
