@@ -177,7 +177,7 @@ Public Class UserControl1
                         ' True means theResult must still be fetched with theQuery at the end; the
                         ' gendered cases set it to False because they have already put the word
                         ' into theResult.
-                        Dim IsSetYet As Boolean = True 'traduce anche qualcosa come "cara signora"
+                        Dim query_pending As Boolean = True
 
                         If WSS.WSC.patient_id Then
                             ' The prefix is matched anywhere in placeholder_name and without regard to case, but
@@ -229,7 +229,7 @@ Public Class UserControl1
                                     Case "Pat_Mail"
                                         theQuery = "select top 1 email from T_PATIENTS where ID = " & CStr(WSS.WSC.patient_id)
                                     Case "Pat_Herr_Frau"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Herr"
@@ -239,7 +239,7 @@ Public Class UserControl1
                                                 theResult = "Herr/Frau"
                                         End Select
                                     Case "Pat_er_sie"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "er"
@@ -249,7 +249,7 @@ Public Class UserControl1
                                                 theResult = "er/sie"
                                         End Select
                                     Case "Pat_Er_Sie"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Er"
@@ -259,7 +259,7 @@ Public Class UserControl1
                                                 theResult = "Er/Sie"
                                         End Select
                                     Case "Pat_ihm_ihr"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "ihm"
@@ -269,7 +269,7 @@ Public Class UserControl1
                                                 theResult = "ihm/ihr"
                                         End Select
                                     Case "Pat_sein_ihr"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "sein"
@@ -279,7 +279,7 @@ Public Class UserControl1
                                                 theResult = "sein/ihr"
                                         End Select
                                     Case "Pat_Sein_Ihr"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Sein"
@@ -289,7 +289,7 @@ Public Class UserControl1
                                                 theResult = "Sein/Ihr"
                                         End Select
                                     Case "Pat_seine_ihre"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "seine"
@@ -299,7 +299,7 @@ Public Class UserControl1
                                                 theResult = "seine/ihre"
                                         End Select
                                     Case "Pat_Seine_Ihre"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Seine"
@@ -309,7 +309,7 @@ Public Class UserControl1
                                                 theResult = "Seine/Ihre"
                                         End Select
                                     Case "Pat_der_die"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "der"
@@ -319,7 +319,7 @@ Public Class UserControl1
                                                 theResult = "der/die"
                                         End Select
                                     Case "Pat_Der_Die"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Der"
@@ -329,7 +329,7 @@ Public Class UserControl1
                                                 theResult = "Der/Die"
                                         End Select
                                     Case "Pat_Patient_Patientin"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Patient"
@@ -388,7 +388,7 @@ Public Class UserControl1
                                     Case "Emp_Fachrichtung"
                                         theQuery = "select top 1 fachrichtung from T_DOCTORS where ID = " & CStr(WSS.WSC.doctor_id)
                                     Case "Emp_Anrede"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Sehr geehrter"
@@ -398,7 +398,7 @@ Public Class UserControl1
                                                 theResult = "Sehr geehrte(r)"
                                         End Select
                                     Case "Emp_Arzt_Ärztin"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Arzt"
@@ -408,7 +408,7 @@ Public Class UserControl1
                                                 theResult = "Arzt/Ärztin"
                                         End Select
                                     Case "Emp_Herr_Frau"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Herr"
@@ -418,7 +418,7 @@ Public Class UserControl1
                                                 theResult = "Herr/Frau"
                                         End Select
                                     Case "Emp_er_sie"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "er"
@@ -428,7 +428,7 @@ Public Class UserControl1
                                                 theResult = "er/sie"
                                         End Select
                                     Case "Emp_Er_Sie"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Er"
@@ -438,7 +438,7 @@ Public Class UserControl1
                                                 theResult = "Er/Sie"
                                         End Select
                                     Case "Emp_ihm_ihr"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "ihm"
@@ -448,7 +448,7 @@ Public Class UserControl1
                                                 theResult = "ihm/ihr"
                                         End Select
                                     Case "Emp_sein_ihr"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "sein"
@@ -458,7 +458,7 @@ Public Class UserControl1
                                                 theResult = "sein/ihr"
                                         End Select
                                     Case "Emp_Sein_Ihr"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Sein"
@@ -468,7 +468,7 @@ Public Class UserControl1
                                                 theResult = "Sein/Ihr"
                                         End Select
                                     Case "Emp_seine_ihre"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "seine"
@@ -478,7 +478,7 @@ Public Class UserControl1
                                                 theResult = "seine/ihre"
                                         End Select
                                     Case "Emp_Seine_Ihre"
-                                        IsSetYet = False
+                                        query_pending = False
                                         Select Case iSex
                                             Case "M"
                                                 theResult = "Seine"
@@ -497,8 +497,8 @@ Public Class UserControl1
                         ' Nothing is appended when there is neither a query nor a fixed word. This
                         ' covers unknown names and prefixes whose id is not set, so such
                         ' placeholders disappear from the text.
-                        If theQuery <> "" Or Not IsSetYet Then
-                            If IsSetYet Then theResult = db_functions.one_shot_query(theQuery, False)
+                        If theQuery <> "" Or Not query_pending Then
+                            If query_pending Then theResult = db_functions.one_shot_query(theQuery, False)
                             res = res & theResult
                         End If
                     End If

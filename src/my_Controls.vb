@@ -6,7 +6,7 @@
 <System.ComponentModel.DefaultPropertyAttribute("Title")> _
 Public Class my_Label
 
-#Region "Contruktor"
+#Region "Konstruktor"
   ''' <summary>
   ''' Fields keep their defaults: sizes 0 (shown as "0.00 cm"), Text and Font Nothing, colours
   ''' Color.Empty.
@@ -16,7 +16,7 @@ Public Class my_Label
   End Sub
 #End Region
 
-#Region "Propertys"
+#Region "Properties"
   'CategoryAttribute - Eintrag in der Kategorie Bezeichner. 
   'BrowsableAttribute - Browsable Kennzeichner.
   'DefaultValueAttribute - Standardwert.
@@ -166,13 +166,13 @@ End Class
 <System.ComponentModel.DefaultPropertyAttribute("Title")> _
 Public Class my_DBField
 
-#Region "Contruktor"
+#Region "Konstruktor"
   Public Sub New()
 
   End Sub
 #End Region
 
-#Region "Propertys"
+#Region "Properties"
   'CategoryAttribute - Eintrag in der Kategorie Bezeichner. 
   'BrowsableAttribute - Browsable Kennzeichner.
   'DefaultValueAttribute - Standardwert.
@@ -301,13 +301,13 @@ End Class
 <System.ComponentModel.DefaultPropertyAttribute("Title")> _
 Public Class my_Checkbox
 
-#Region "Contruktor"
+#Region "Konstruktor"
   Public Sub New()
 
   End Sub
 #End Region
 
-#Region "Propertys"
+#Region "Properties"
   'CategoryAttribute - Eintrag in der Kategorie Bezeichner. 
   'BrowsableAttribute - Browsable Kennzeichner.
   'DefaultValueAttribute - Standardwert.

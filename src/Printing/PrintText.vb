@@ -25,7 +25,7 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 #End Region
 
 
-#Region " Construtor "
+#Region " Konstruktor "
 
 	Public Sub New()
 		Preview = True
@@ -71,7 +71,7 @@ Public Class PrintText ' Klasse die die Drucken von nur Coletten erlaubt
 #End Region
 
 
-#Region " Propertys "
+#Region " Eigenschaften "
 
 	Public Property ForeColor() As Brush
 		Get
